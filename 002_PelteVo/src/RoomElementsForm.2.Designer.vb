@@ -1,0 +1,52 @@
+Partial Class RoomElementsForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents cbPlintheNM As CheckBox
+    Friend WithEvents cbPlafondNM As CheckBox
+    Friend WithEvents cbFenetreNM As CheckBox
+    Friend WithEvents cbPorteNM As CheckBox
+    Friend WithEvents cbMursNM As CheckBox
+    Friend WithEvents cbPlinthe As CheckBox
+    Friend WithEvents cbFenetre As CheckBox
+    Friend WithEvents cbPlafond As CheckBox
+    Friend WithEvents cbPorte As CheckBox
+    Friend WithEvents cbMurs As CheckBox
+    Friend WithEvents rvtPlinthes As ComboBox
+    Friend WithEvents subPlinthes As ComboBox
+    Friend WithEvents Label8 As Label
+    Friend WithEvents rvtPlafond As ComboBox
+    Friend WithEvents subPlafond As ComboBox
+    Friend WithEvents rvtFenetres As ComboBox
+    Friend WithEvents subFenetres As ComboBox
+    Friend WithEvents rvtPortes As ComboBox
+    Friend WithEvents subPortes As ComboBox
+    Friend WithEvents Label6 As Label
+    Friend WithEvents Label5 As Label
+    Friend WithEvents Label4 As Label
+    Friend WithEvents rvtMurs As ComboBox
+    Friend WithEvents SubMurs As ComboBox
+    Friend WithEvents nbFnetres As NumericUpDown
+    Friend WithEvents nbPortes As NumericUpDown
+    Friend WithEvents nbMurs As NumericUpDown
+    Friend WithEvents menuclicdroitUd As ContextMenuStrip
+    Friend WithEvents listeLocalisations As ComboBox
+    Friend WithEvents raisMurs As ComboBox
+    Friend WithEvents raisPortes As ComboBox
+    Friend WithEvents raisFenetres As ComboBox
+    Friend WithEvents raisPlafonds As ComboBox
+    Friend WithEvents raisPlinthes As ComboBox
+    Friend WithEvents TabControl1 As TabControl
+    Friend WithEvents TabPage1 As TabPage
+    Friend WithEvents ButtonAjoutePieceListe As Button
+    Friend WithEvents Label1 As Label
+    Friend WithEvents Label3 As Label
+    Friend WithEvents Label2 As Label
+    Friend WithEvents Button3 As Button
+    Friend WithEvents murDepart As ComboBox
+    Friend WithEvents cbBatiPorte As CheckBox
+    Friend WithEvents raisBatiPorte As ComboBox
+    Friend WithEvents rvtBatiPorte As ComboBox
+    Friend WithEvents subBatiporte As ComboBox
+    Friend WithEvents cbBatiPorteNM As CheckBox
+    Friend WithEvents cbDormFenetre As CheckBox
+End Class

@@ -1,0 +1,57 @@
+Partial Class RoomElementsForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents raisDormFenetres As System.Windows.Forms.ComboBox
+    Friend WithEvents rvtDormFenetres As System.Windows.Forms.ComboBox
+    Friend WithEvents subDormFenetres As System.Windows.Forms.ComboBox
+    Friend WithEvents cbDormFenetreNM As System.Windows.Forms.CheckBox
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents adresse As System.Windows.Forms.TextBox
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents CheckBoxAjouteEnFin As System.Windows.Forms.CheckBox
+    Friend WithEvents nomFichierXML As System.Windows.Forms.TextBox
+    Friend WithEvents ItemCopier As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Itemcoller As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ItemModifier As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents chkConserveLesInformations As System.Windows.Forms.CheckBox
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents supprimeLigne As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents collerInsert As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents Button5 As System.Windows.Forms.Button
+    Friend WithEvents CheckBoxAjouteEltEnFin As System.Windows.Forms.CheckBox
+    Friend WithEvents revtTxt As System.Windows.Forms.TextBox
+    Friend WithEvents substratTxt As System.Windows.Forms.TextBox
+    Friend WithEvents zoneTxt As System.Windows.Forms.TextBox
+    Friend WithEvents ElementTxt As System.Windows.Forms.TextBox
+    Friend WithEvents listeZone As System.Windows.Forms.ListBox
+    Friend WithEvents ListeRevet As System.Windows.Forms.ListBox
+    Friend WithEvents ListeSubstrat As System.Windows.Forms.ListBox
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents ListeElement As System.Windows.Forms.ListBox
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents raisAutres As System.Windows.Forms.ComboBox
+    Friend WithEvents cbAutresNM As System.Windows.Forms.CheckBox
+    Friend WithEvents ButtonAjouteElementListe As System.Windows.Forms.Button
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents CheckBox4 As System.Windows.Forms.CheckBox
+    Friend WithEvents Button6 As System.Windows.Forms.Button
+    Friend WithEvents Button7 As System.Windows.Forms.Button
+    Friend WithEvents Button8 As System.Windows.Forms.Button
+    Friend WithEvents Button9 As System.Windows.Forms.Button
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents listeNiveaux As System.Windows.Forms.ComboBox
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents CheckBox5 As System.Windows.Forms.CheckBox
+    Friend WithEvents Button10 As System.Windows.Forms.Button
+    Friend WithEvents ErrorProvider1 As System.Windows.Forms.ErrorProvider
+    Friend WithEvents nbUds As System.Windows.Forms.Label
+    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+End Class

@@ -1,0 +1,50 @@
+Partial Class RoomElementsForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Panel1 As Panel
+    Friend WithEvents Panel2 As Panel
+    Friend WithEvents Button4 As Button
+    Friend WithEvents Label14 As Label
+    Friend WithEvents ComboBox1 As ComboBox
+    Friend WithEvents cbxEffacerAvantEnvoi As CheckBox
+    Friend WithEvents cbxCollerEnInsertion As CheckBox
+    Friend WithEvents cbxEffaceApresEnvoi As CheckBox
+    Friend WithEvents cbxValAleatoires As CheckBox
+    Friend WithEvents TabControl2 As TabControl
+    Friend WithEvents TabPage4 As TabPage
+    Friend WithEvents dgvUds As DataGridView
+    Friend WithEvents ListBoxLocauxUDs As ListBox
+    Friend WithEvents BtnMesAleatoiresNeg As Button
+    Friend WithEvents TabPage5 As TabPage
+    Friend WithEvents dgvMesuresDT As DataGridView
+    Friend WithEvents TableLayoutPanel2 As TableLayoutPanel
+    Friend WithEvents TableLayoutPanel3 As TableLayoutPanel
+    Friend WithEvents Button12 As Button
+    Friend WithEvents ListBoxLocauxMesuresDisto As ListBox
+    Friend WithEvents Button13 As Button
+    Friend WithEvents Panel3 As Panel
+    Friend WithEvents menuClicDroitMesuresDt As ContextMenuStrip
+    Friend WithEvents ToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem5 As ToolStripMenuItem
+    Friend WithEvents Button14 As Button
+    Friend WithEvents cbFenetreIntExt As CheckBox
+    Friend WithEvents cbPorteIntExt As CheckBox
+    Friend WithEvents posFenMurs As TextBox
+    Friend WithEvents posPorteMurs As TextBox
+    Friend WithEvents Button16 As Button
+    Friend WithEvents Button15 As Button
+    Friend WithEvents troisiemeMesureToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents Button18 As Button
+    Friend WithEvents Button19 As Button
+    Friend WithEvents cbVolets As CheckBox
+    Friend WithEvents raisVolets As ComboBox
+    Friend WithEvents rvtVolets As ComboBox
+    Friend WithEvents subVolets As ComboBox
+    Friend WithEvents cbVoletsNM As CheckBox
+    Friend WithEvents btnSaveElement As Button
+    Friend WithEvents btnListesPerso As Button
+    Friend WithEvents btnListesStd As Button
+    Friend WithEvents btnSaveSub As Button
+    Friend WithEvents btnSaveRevet As Button
+End Class
