@@ -5,8 +5,9 @@ using System.Xml;
 using System.Windows.Forms;
 using System.Collections.Generic;
 using WinSCP;
+using dossierUDs;
 
-namespace dossierUDs
+namespace dossierUDs2023
 {
     public class fonctions
     {
@@ -26,6 +27,12 @@ namespace dossierUDs
         //variable utilisée pour l'import-export des fichiers sur fénx.
         //permet de d'assurer la connexion et la non deconnexion avec hote.
         private static bool statutConnexion;
+        private static TypeConnection typeConnexion;
+        public enum TypeConnection { filaire, WiFiDirecte }
+        /// <summary>liaison (filaire ou Wi-Fi) de la connexion en cours</summary>
+        public TypeConnection ConnexionType { get { return typeConnexion; } }
+        /// <summary>une session est-elle ouverte avec le fénx ?</summary>
+        public bool isConnected { get { return _Session_Connexion != null && _Session_Connexion.Opened; } }
 
         /// <summary>
         /// setup des paramètres pour la dll
@@ -219,8 +226,9 @@ namespace dossierUDs
         /// <summary>
         /// fonction qui retourne les dates de dernières et anciennes mesures
         /// </summary>
+        /// <param name="spectre">sans effet : les dates ne portent pas de spectre</param>
         /// <returns>Structure de dates</returns>
-        public dates recherche()
+        public dates recherche(bool spectre = false)
         {
             dates dates_ = new dates();
             if (_password == "!FEnX2016")
@@ -286,6 +294,10 @@ namespace dossierUDs
             public double offset;
             public long livetime;
             public bool Fenx2;
+            public string nomFichier;
+            public double duréeMesure; // secondes
+            public double valeurRaieL;
+            public double valeurRaieK;
         }
 
         /// <summary>
@@ -294,7 +306,7 @@ namespace dossierUDs
         /// <param name="date_depart">start datetime</param>
         /// <param name="date_fin">end datetime</param>
         /// <returns>list of measure</returns>
-        public List<mesure> recherche(DateTime date_depart, DateTime date_fin, bool spectre = false)
+        public List<mesure> recherche(DateTime date_depart, DateTime date_fin, bool spectre = false, bool disableAutoFenxDetection = false)
         {
             List<mesure> mesures = new List<mesure>();
             if (_password == "!FEnX2016")
@@ -307,7 +319,7 @@ namespace dossierUDs
                 int connectReturn = 0;
                 if (statutConnexion == false)//default
                 {
-                    connectReturn = connexion();
+                    connectReturn = connexion(disableAutoFenxDetection);
                 }
                 if (connectReturn == 0)
                 {
@@ -330,6 +342,8 @@ namespace dossierUDs
                                 NapServer.nap_get_measure(Convert.ToInt16(info.Name.Substring(8, 6)), out dataAboutMeasure);
 
                                 mesure_.idNap = Convert.ToInt16(info.Name.Substring(8, 6));
+                                mesure_.nomFichier = info.Name;
+                                mesure_.duréeMesure = NapServer.fromNapServerTimePeriod(dataAboutMeasure.spectrumInformation.duration).TotalSeconds;
                                 mesure_.concentration = dataAboutMeasure.detectionResult.value;
                                 mesure_.sigma = dataAboutMeasure.detectionResult.sigma;
                                 mesure_.resultat = dataAboutMeasure.detectionResult.decision.ToString();
@@ -371,7 +385,7 @@ namespace dossierUDs
         /// </summary>
         /// <param name="id">the nap id</param>
         /// <returns>La mesure recherchée</returns>
-        public mesure recherche(int id, bool spectre = false)
+        public mesure recherche(int id, bool spectre = false, bool disableAutoFenxDetection = false)
         {
             mesure mesure_ = new mesure();
             if (_password == "!FEnX2016")
@@ -382,7 +396,7 @@ namespace dossierUDs
                 string spectretxt = "";
                 if (statutConnexion == false)//default
                 {
-                    connectReturn = connexion();
+                    connectReturn = connexion(disableAutoFenxDetection);
                 }
                 // When the connection fails, the returned struct has idNap 0 and default values.
                 // Callers can only detect this by checking idNap.
@@ -393,6 +407,8 @@ namespace dossierUDs
                     NapServer.nap_get_measure(id, out dataAboutMeasure);
 
                     mesure_.idNap = id;
+                    mesure_.nomFichier = classfile.name_measure_file(id);
+                    mesure_.duréeMesure = NapServer.fromNapServerTimePeriod(dataAboutMeasure.spectrumInformation.duration).TotalSeconds;
                     mesure_.concentration = dataAboutMeasure.detectionResult.value;
                     mesure_.sigma = dataAboutMeasure.detectionResult.sigma;
                     mesure_.resultat = dataAboutMeasure.detectionResult.decision.ToString();
@@ -484,6 +500,8 @@ namespace dossierUDs
             public double evchannel;
             public double offset;
             public string livetime;
+            public double valeurRaieL;
+            public double valeurRaieK;
         }
         public struct mesureindexee
         {
@@ -499,6 +517,8 @@ namespace dossierUDs
             public double evchannel;
             public double offset;
             public string livetime;
+            public double valeurRaieL;
+            public double valeurRaieK;
         }
         public struct lnv
         {
@@ -814,15 +834,16 @@ namespace dossierUDs
         /// <summary>
         /// Fonction pour se connecter au FEnX pour SFTP ou USB et connexion au Cantor
         /// </summary>
+        /// <param name="disableAutoFenxDetection">true : pas de recherche du profil Wi-Fi, connexion filaire directe</param>
         /// <returns>0 si connecter -1 si connexion échouée -2 Exception n'est pas passée.</returns>
-        public int connexion()
+        public int connexion(bool disableAutoFenxDetection = false)
         {
             if (_password == "!FEnX2016")
             {
                 try
                 {
                     bool wifi = false;
-                    try
+                    if (disableAutoFenxDetection == false) try
                     {
                         NativeWifi.WlanClient wclient1 = new NativeWifi.WlanClient();
                         foreach (NativeWifi.WlanClient.WlanInterface wlanIface in wclient1.Interfaces)
@@ -890,6 +911,7 @@ namespace dossierUDs
                     // catch returns -2 and the flag keeps its previous value.
                     if (_Session_Connexion.Opened == true)
                         statutConnexion = true;
+                    typeConnexion = TypeConnection.filaire;
                 }
                 return connectNapServer(hostName);
             }
@@ -1059,8 +1081,9 @@ namespace dossierUDs
         /// </summary>
         /// <param name="surFEnX">fichier sur le fenx (true) ou sur le pc (false)</param>
         /// <param name="chemin">le chemin du dossier à lister</param>
+        /// <param name="cheminFEnX">le dossier à lister sur le fénx (par défaut celui des Uds)</param>
         /// <returns>Liste des fichiers du chemin</returns>
-        public List<string> ListFile(bool surFEnX, string chemin = "")
+        public List<string> ListFile(bool surFEnX, string chemin = "", string cheminFEnX = "")
         {
             if (_password == "!FEnX2016")
             {
@@ -1070,9 +1093,9 @@ namespace dossierUDs
                     if (surFEnX == true)
                     {
                         Liste = new List<string>();
-                        // The FEnX listing always reads the Uds folder and ignores chemin, which
-                        // is only used for the PC side.
-                        RemoteDirectoryInfo directory = _Session_Connexion.ListDirectory(this.cheminFEnXFileUds);
+                        // The FEnX listing reads cheminFEnX, or the Uds folder when it is empty, and
+                        // ignores chemin, which is only used for the PC side.
+                        RemoteDirectoryInfo directory = _Session_Connexion.ListDirectory(cheminFEnX == "" ? this.cheminFEnXFileUds : cheminFEnX);
 
                         // The list created above is replaced by one sized to the file count. Only
                         // names containing ".xml" anywhere are kept, so a name such as "a.xml.bak"
@@ -1125,11 +1148,11 @@ namespace dossierUDs
         /// <param name="cheminFichierFEnX">le chemin du fichier Fénx</param>
         /// <param name="nomFichierFEnX">le nom du fichier du fénx pour sauvegarde</param>
         /// <returns>0 si ok, -1 ou -2 si erreur </returns>
-        public int importFileWithSpectrum(string nomFichierPC, string cheminFichierPC, string cheminFichierFEnX = "", string nomFichierFEnX = "", string ip = "", string ssh = "", bool wifi = false)
+        public int importFileWithSpectrum(string nomFichierPC, string cheminFichierPC, string cheminFichierFEnX = "", string nomFichierFEnX = "", string ip = "", string ssh = "", bool wifi = false, bool fichierBrut = false)
         {
             if (_password == "!FEnX2016")
             {
-                return import(true, nomFichierPC, cheminFichierPC, cheminFichierFEnX, nomFichierFEnX, ip, ssh, wifi);
+                return import(true, nomFichierPC, cheminFichierPC, cheminFichierFEnX, nomFichierFEnX, ip, ssh, wifi, fichierBrut);
             }
             else
             {
@@ -1146,11 +1169,11 @@ namespace dossierUDs
         /// <param name="cheminFichierFEnX">le chemin du fichier Fénx</param>
         /// <param name="nomFichierFEnX">le nom du fichier du fénx pour sauvegarde</param>
         /// <returns>0 si ok, -1 ou -2 si erreur </returns>
-        public int importFile(string nomFichierPC, string cheminFichierPC, string cheminFichierFEnX = "", string nomFichierFEnX = "", string ip = "", string ssh = "", bool wifi = false)
+        public int importFile(string nomFichierPC, string cheminFichierPC, string cheminFichierFEnX = "", string nomFichierFEnX = "", string ip = "", string ssh = "", bool wifi = false, bool fichierBrut = false)
         {
             if (_password == "!FEnX2016")
             {
-                return import(false, nomFichierPC, cheminFichierPC, cheminFichierFEnX, nomFichierFEnX, ip, ssh, wifi);
+                return import(false, nomFichierPC, cheminFichierPC, cheminFichierFEnX, nomFichierFEnX, ip, ssh, wifi, fichierBrut);
             }
             else
             {
@@ -1167,7 +1190,7 @@ namespace dossierUDs
         /// <param name="cheminFichierFEnX">le chemin du fichier Fénx</param>
         /// <param name="nomFichierFEnX">le nom du fichier du fénx pour sauvegarde</param>
         /// <returns>0 si ok, -1 ou -2 si erreur </returns>
-        private int import(bool spectre, string nomFichierPC, string cheminFichierPC, string cheminFichierFEnX = "", string nomFichierFEnX = "", string ip = "", string ssh = "", bool wifi = false)
+        private int import(bool spectre, string nomFichierPC, string cheminFichierPC, string cheminFichierFEnX = "", string nomFichierFEnX = "", string ip = "", string ssh = "", bool wifi = false, bool fichierBrut = false)
         {
             int retour = 0;
             try
@@ -1216,11 +1239,10 @@ namespace dossierUDs
                     {
                         this.msgLog.Log(" Importation réussie");
 
-                        // Files whose full remote name contains any of these fragments are only
-                        // copied. They are not parsed as dossiers, because updateFileXML expects a
-                        // Dossier root. A new non-dossier file name that is fetched through import
-                        // must be added here, or updateFileXML will try to load it as XML.
-                        if (nomFichierFEnxComplet.Contains("maj002.ok") == false && nomFichierFEnxComplet.Contains("maj001.ok") == false && nomFichierFEnxComplet.Contains("shock.xml") == false && nomFichierFEnxComplet.Contains("config_current") == false && nomFichierFEnxComplet.Contains("config_unit") == false && nomFichierFEnxComplet.Contains("info.txt")==false)
+                        // Files imported with fichierBrut, or whose full remote name contains any
+                        // of these fragments, are only copied. They are not parsed as dossiers,
+                        // because updateFileXML expects a Dossier root.
+                        if (fichierBrut == false && nomFichierFEnxComplet.Contains("maj002.ok") == false && nomFichierFEnxComplet.Contains("maj001.ok") == false && nomFichierFEnxComplet.Contains("shock.xml") == false && nomFichierFEnxComplet.Contains("config_current") == false && nomFichierFEnxComplet.Contains("config_unit") == false && nomFichierFEnxComplet.Contains("info.txt")==false)
                         {
                             // The return value of updateFileXML is ignored. The import reports 0
                             // once the transfer succeeded, even if the measurement refresh failed
@@ -1351,6 +1373,7 @@ namespace dossierUDs
                 mySessionOptions.Password = "<SSH_PASSWORD>";
                 _Session_Connexion.Open(mySessionOptions);
                 statutConnexion = true;
+                typeConnexion = wifi ? TypeConnection.WiFiDirecte : TypeConnection.filaire;
                 // Opened converts to 1 or 0, so subtracting 1 maps an open session to 0 and a
                 // closed one to -1, matching the return codes used elsewhere. No NapServer
                 // connection is attempted here, so this is the path exportFile takes when only
@@ -2379,6 +2402,7 @@ namespace dossierUDs
                     // connectNapServer overwrites this value, so the SFTP result only survives
                     // when statutConnectCantor is already 0.
                     retour = Convert.ToInt16(_Session_Connexion.Opened) - 1;
+                    typeConnexion = TypeConnection.WiFiDirecte;
                     // statutConnectCantor is static and only connectNapServer sets it to 0. Once a
                     // NapServer connection has succeeded, later Wi-Fi reconnections skip it, even
                     // after Deconnexion has called nap_disconnect, because Deconnexion never
