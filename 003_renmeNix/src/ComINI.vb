@@ -124,7 +124,7 @@ ByVal lpFileName As String) As Int64
         ' Each name ends in a null, so splitting on nulls gives one entry per name. For example,
         ' "a\0b\0\0" gives Retour = 4 and the entries "a" and "b". An empty file gives Retour = 0
         ' and an empty collection.
-        For i = 0 To Retour - 1
+        For i = 0 To Len(Resultat) - 1
             If Resultat(i) = vbNullChar Then
                 Call Collect.Add(Chaine)
                 Chaine = ""
@@ -168,7 +168,7 @@ ByVal lpFileName As String) As Int64
         Marshal.FreeHGlobal(Buffer)
         Collect = New Collection
         Chaine = ""
-        For i = 0 To Retour - 1
+        For i = 0 To Len(Resultat) - 1
             If Resultat(i) = vbNullChar Then
                 Call Collect.Add(Chaine)
                 Chaine = ""

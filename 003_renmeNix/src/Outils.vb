@@ -15,12 +15,12 @@ Public Class Outils
    Public listeFichiers As New List(Of String)
 
   Public Function GetUserName() As String
-        If TypeOf My.User.CurrentPrincipal Is Security.Principal.WindowsPrincipal Then
+        If TypeOf My.User.CurrentPrincipal Is Global.System.Security.Principal.WindowsPrincipal Then
             'The application is using Windows authentication. The name parts are separated by a backslash.(windows) (ou ce nom est le domaine/nom utilisateur)
             Dim parts() As String = Split(My.User.Name, "\")
             Return (parts(1))
         Else
-            Return (Split(System.Security.Principal.WindowsIdentity.GetCurrent.Name, "\")(1))
+            Return (Split(System.Security.Principal.WindowsIdentity.GetCurrent.Name, "\").Last)
         End If
 
     End Function
@@ -159,7 +159,7 @@ Public Class Outils
             Dim Buffer As String
 
             Locale = GetUserDefaultLCID()
-            nSize = GetLocaleInfo(Locale, LOCALE_SDECIMAL, vbNullString, 0) - 1
+            nSize = GetLocaleInfo(Locale, LOCALE_SDECIMAL, "", 0) - 1
             Buffer = Space(nSize)
             GetLocaleInfo(Locale, LOCALE_SDECIMAL, Buffer, nSize)
 
