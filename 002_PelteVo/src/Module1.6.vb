@@ -5,7 +5,6 @@ Partial Module Module1
 
 
 
-    Public Const LOCALE_SDECIMAL As Integer = &HE
 
     ' Gestion programme
     ''' <summary>

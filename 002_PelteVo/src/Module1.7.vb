@@ -66,7 +66,7 @@ Partial Friend Module Module1
 
             ' Column K's header is "Pb" in French and the resource text otherwise, so that the
             ' import step can find the element column in either language.
-            If CurrentLang = langue.Francais Then
+            If CurrentLang = langue.fr Then
                 testElemExcel = "Pb"
             Else
                 testElemExcel = Resources.GetString("id147").ToString

@@ -6,7 +6,7 @@ Imports System.Deployment.Application
 Imports Microsoft.Office.Interop
 Imports renmeNix
 Imports oneDriveConvert
-Imports NativeWifiDeMesuresFEnXDll
+Imports NativeWifi
 
 Partial Module Module1 'modul Fen
     'parametres du reseau wifi

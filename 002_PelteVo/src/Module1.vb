@@ -33,7 +33,7 @@ Partial Module Module1
     '______________________________________________________________ objets types en lecture et écriture des fichiers INI
     'INI type communs
     Public ClsOutils As renmeNix.Outils
-    Public IniFile As renmeNix.IniFile
+    Public IniFile As renmeNix.ComINI
     Public logTxt As renmeNix.LogErreur
     Public TrouveMesuresPB As Boolean
 
@@ -44,7 +44,7 @@ Partial Module Module1
     Public Const LOCALE_SDECIMAL = 14
     Public LesepWindows As String
 
-    Public oneDrive As New oneDriveConvert.Class1
+    Public oneDrive As New oneDriveConvert.OneDrivePathConverter
 
     Public ChemDossiers As String
     Public ChemDust As String
@@ -127,14 +127,19 @@ Partial Module Module1
     Public repSubstrats As String
     Public repRevetements As String
 
-    Public client As NativeWifiDeMesuresFEnXDll.WlanClient
+    Public client As NativeWifi.WlanClient
 
     ' Handle to the cancellation token source.
     Public serviceWlanActif As Boolean
     Public _cts As CancellationTokenSource
 
     Public Sub Main()
-
+        ' Ce que faisait le cadre d'application VB : styles visuels, utilisateur Windows, puis
+        ' l'instance par défaut d'accueil (les modules écrivent dans accueil.statusText).
+        Application.EnableVisualStyles()
+        Application.SetCompatibleTextRenderingDefault(False)
+        My.User.InitializeWithWindowsUser()
+        Application.Run(My.Forms.accueil)
     End Sub
     Public Function versionCompareEgal(versionToCheck As String, versionRef As String) As versionResult
         Try

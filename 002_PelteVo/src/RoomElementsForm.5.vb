@@ -52,7 +52,7 @@ Partial Public Class RoomElementsForm
         ' The background colour of a row depends only on the active analyser and is picked once
         ' for every row added in this call.
         Select Case CurrentAnalyseur
-            Case Analyseur.Capiquip
+            Case typeAnalyseur.FEnX
                 brosse = New SolidBrush(Color.FromArgb(30, 107, 176))
             Case Else
                 brosse = New SolidBrush(Color.White)

@@ -9,7 +9,7 @@ Public Class accueil
     ''' in the designer code load the texts for the thread UI culture.
     ''' </summary>
     Public Sub New()
-        IniFile = New renmeNix.IniFile
+        IniFile = New renmeNix.ComINI
         logTxt = New LogErreur(True)
         logTxt.nomFichierLog = "Log_Peltevo.txt"
         '------------------------------------------------------------------------------------------------------------------------------------------------------------------------
@@ -225,7 +225,7 @@ Public Class accueil
             ' If the wireless client cannot be created, serviceWlanActif becomes False, but the
             ' surveillance below still starts.
             Try
-                client = New NativeWifiDeMesuresFEnXDll.WlanClient
+                client = New NativeWifi.WlanClient
                 serviceWlanActif = True
             Catch ex As Exception
                 serviceWlanActif = False
@@ -348,7 +348,7 @@ Public Class accueil
         'afficher le formulaire de selection si le clic dorit est effectué sur un local
         If e.Button = Windows.Forms.MouseButtons.Right Then
             'effacer les items du menu contextuel
-            frmUd.menuclicdroitUd.Items.Clear()
+            RoomElementsForm.menuclicdroitUd.Items.Clear()
             Select Case e.ColumnIndex
                 ' A right-click on column 1 to 9, 14 or 15 first opens the choice list. The
                 ' context menu is then shown for every column, after its items have been cleared.
@@ -361,7 +361,7 @@ Public Class accueil
                     Exit Select
             End Select
             'affichage du menu contextuel
-            frmUd.menuclicdroitUd.Show(System.Windows.Forms.Control.MousePosition)
+            RoomElementsForm.menuclicdroitUd.Show(System.Windows.Forms.Control.MousePosition)
         End If
     End Sub
 

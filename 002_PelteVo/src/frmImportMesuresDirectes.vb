@@ -22,7 +22,7 @@ Public Class frmImportMesuresDirectes
         accueil.StopSurveillance()
         DateTimePicker1.Format = DateTimePickerFormat.Custom
         DateTimePicker2.Format = DateTimePickerFormat.Custom
-        If CurrentLang = typeLangue.francais Then
+        If CurrentLang = langue.fr Then
             DateTimePicker1.CustomFormat = "dd - MMMMM - yyyy - HH:mm"
             DateTimePicker2.CustomFormat = "dd - MMMMM - yyyy - HH:mm"
         Else

@@ -667,7 +667,7 @@ Public Class frmListechoix
                     ListView1.Items.Clear()
                     ' The background follows the analyser, while the item text is white in both
                     ' cases.
-                    If CurrentAnalyseur = AnalyseurEnUse.Theodolite Then
+                    If CurrentAnalyseur = typeAnalyseur.FEnX Then
                         ListView1.BackColor = Color.FromArgb(30, 107, 176)
                     Else
                         ListView1.BackColor = Color.White
