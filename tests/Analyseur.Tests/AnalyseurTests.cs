@@ -33,7 +33,10 @@ public class AnalyseurTests
         File.SetLastWriteTime(f, debut.AddHours(2));
     }
 
-    static string Local() { string d = Path.Combine(Path.GetTempPath(), "pc-" + Guid.NewGuid().ToString("N")); Directory.CreateDirectory(d); return d; }
+    // Chaque dossier (PC ou analyseur) sous un seul dossier temporaire, vidé à chaque exécution.
+    static readonly string Racine = Path.Combine(Path.GetTempPath(), "Analyseur.Tests");
+    static AnalyseurTests() { if (Directory.Exists(Racine)) Directory.Delete(Racine, true); }
+    static string Local() { string d = Path.Combine(Racine, Guid.NewGuid().ToString("N")); Directory.CreateDirectory(d); return d; }
 
     // Un analyseur neuf : trois mesures, poussières, config, dossiers XML.
     static string Analyseur(string wifi = null)
