@@ -145,13 +145,9 @@ int GetPrivateProfileStringA(const char *app, const char *key, const char *def, 
     int debut, fin, i, len = 0, r;
     Ini t;
     charge(file, &t, chemin);
-    if (!app || !key) {
-        /* no section: every section name; no key: every key name of the section */
-        debut = app ? trouve_section(&t, app, &fin) : -1;
-        for (i = 0; i < t.n; i++) {
-            if (!app && est_section(t.l[i], nom)) ajoute(&liste, &len, nom);
-            if (app && debut >= 0 && i > debut && i < fin && est_cle(t.l[i], nom, &valeur, tmp)) ajoute(&liste, &len, nom);
-        }
+    if (!app) {                       /* no section: every section name */
+        for (i = 0; i < t.n; i++)
+            if (est_section(t.l[i], nom)) ajoute(&liste, &len, nom);
         r = copie_liste(buf, size, liste ? liste : "", len);
         free(liste);
         libere(&t);
