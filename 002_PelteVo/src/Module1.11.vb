@@ -235,7 +235,7 @@ Partial Module Module1
         repRevetements = revetements
         FileXmlDataBaseUnit = My.Application.Info.DirectoryPath & "\" & RepDataBase & "\database_unit.xml"
         IniFile.SetCle(FichiniPelteVo, "configuration", "type analyseur", modele.ToString, "")
-        accueil.PictureBoxLogoFENX.Load(ChemAppli & "\" & logo)
+        accueil.PictureBoxLogoFENX.Load(ChemAppli & "/" & logo)
     End Sub
 #End Region
 
