@@ -11,7 +11,7 @@ Public Class frmGraphSpectre
         DoubleBuffered = True
         BackColor = Color.White
         With NewFrmMesures.dgvMesures.CurrentRow
-            Text = texteLangue("Spectre de la mesure ", "Spectrum of measure ") & .Cells("num").Value.ToString
+            Text = texteLangue("Spectre de la mesure ", "Spectrum of measure ") & .Cells("num").Value & ""
             comptes = .Cells("spectre").Value.ToString.Split({","c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(v) Val(v)).ToArray
             evChannel = Val(.Cells("Evchannel").Value & "")
             offset = If(NewFrmMesures.dgvMesures.Columns.Contains("Offset"), Val(.Cells("Offset").Value & ""), 0)
