@@ -8,6 +8,7 @@ exe=002_PelteVo/src/bin/Debug/PelteVo.exe
 make -s -C stubs/native || exit 1
 dotnet build 002_PelteVo/src/PelteVo.vbproj -nologo -v q -clp:ErrorsOnly >/dev/null || exit 1
 export MONO_IOMAP=all
+export LD_PRELOAD="$PWD/stubs/native/libchemins.so"
 lance="mono"
 [ -z "${DISPLAY:-}" ] && lance="xvfb-run -a mono"
 exec $lance "$exe" "$@"

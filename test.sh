@@ -12,7 +12,7 @@ dlls=$(ls tests/*/bin/Debug/*.Tests.dll)
 lance="mono"
 [ -z "${DISPLAY:-}" ] && lance="xvfb-run -a mono"
 mkdir -p testresults
-$lance "$runner" $dlls -noshadow -parallel none -xml testresults/resultats.xml
+LD_PRELOAD="$PWD/stubs/native/libchemins.so" $lance "$runner" $dlls -noshadow -parallel none -xml testresults/resultats.xml
 python3 - <<'PY'
 import sys, xml.etree.ElementTree as ET
 a = ET.parse("testresults/resultats.xml").getroot().findall("assembly")

@@ -275,7 +275,7 @@ Public Class accueil
                 repElements = "elements"
                 repSubstrats = "substrats"
                 repRevetements = "revetements"
-                PictureBoxLogoFENX.Load(ChemAppli & "/fenx1.png")
+                PictureBoxLogoFENX.Load(ChemAppli & "\fenx1.png")
             ElseIf IniFile.GetCle(FichiniPelteVo, "configuration", "type analyseur", "", "") = typeAnalyseur.FEnX2.ToString Then
                 CurrentAnalyseur = typeAnalyseur.FEnX2
                 RepDataBase = "database2"
@@ -283,7 +283,7 @@ Public Class accueil
                 repElements = "element"
                 repSubstrats = "substrat"
                 repRevetements = "revetement"
-                PictureBoxLogoFENX.Load(ChemAppli & "/fenx2.png")
+                PictureBoxLogoFENX.Load(ChemAppli & "\fenx2.png")
             Else
                 ' For any other or missing value, the model is asked for. The folder variables are
                 ' not set in this method in that case.
