@@ -1,0 +1,80 @@
+Imports System.Reflection
+
+''' <summary>
+''' Ferme les fenêtres modales que le code de PelteVo ouvre pendant un test (boîtes de message,
+''' InputBox, dialogues), en notant le texte des boîtes de message : aucune ne reste ouverte.
+''' Reponse est le bouton choisi dans les boîtes de message ; Dialogue, s'il est donné, reçoit les
+''' autres fenêtres modales (le test les remplit et les valide), sinon elles sont fermées.
+''' </summary>
+Public Class Boites
+    Implements IDisposable
+
+    Public ReadOnly Textes As New List(Of String)
+    Public Reponse As DialogResult = DialogResult.Yes
+    Public Dialogue As Action(Of Form)
+    Private ReadOnly minuterie As New Timer With {.Interval = 100}
+
+    Public Sub New()
+        AddHandler minuterie.Tick, AddressOf Tic
+        minuterie.Start()
+    End Sub
+
+    Private Sub Tic(sender As Object, e As EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If Not f.Modal OrElse Not f.Visible Then Continue For
+            Dim texte As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+            If texte IsNot Nothing Then
+                Textes.Add(CStr(texte.GetValue(f)))
+                f.DialogResult = Reponse
+                f.Close()
+            ElseIf Dialogue IsNot Nothing Then
+                Dialogue(f)
+            Else
+                f.Close()
+            End If
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        minuterie.Dispose()
+    End Sub
+End Class
+
+''' <summary>
+''' PelteVo dans le processus de test. Son dossier d'application est celui des tests (ComINI et
+''' My.Application.Info y mènent ; les catalogues, listes et images livrés y sont copiés par le
+''' build) : on y écrit un peltevo.ini de départ dont les dossiers vont dans un dossier temporaire
+''' neuf, puis la fenêtre d'accueil s'ouvre (instance par défaut, comme au lancement), détection
+''' automatique de l'analyseur coupée.
+''' </summary>
+Public Class Programme
+    Implements IDisposable
+
+    Public ReadOnly Dossiers As String = Path.Combine(Path.GetTempPath(), "peltevo-" & Guid.NewGuid.ToString("N"))
+    Public ReadOnly Boites As New Boites
+    Private ReadOnly ini As String = Path.Combine(PelteVo.ChemAppli, "peltevo.ini")
+
+    Public Sub New(Optional configuration As String = "type analyseur=FEnX")
+        Directory.CreateDirectory(Dossiers)
+        File.WriteAllText(ini, "[configuration]" & vbCrLf & "chemin enregistrement dossiers=" & Dossiers & vbCrLf & configuration.Replace(vbLf, vbCrLf) & vbCrLf)
+        PelteVo.My.MySettings.Default("disableAutoDetectFenx") = True
+        PelteVo.My.MyProject.Forms.accueil.Show()
+        Application.DoEvents()
+    End Sub
+
+    Public ReadOnly Property Accueil As PelteVo.accueil
+        Get
+            Return PelteVo.My.MyProject.Forms.accueil
+        End Get
+    End Property
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Boites.Dispose()
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            f.Dispose()
+        Next
+        PelteVo.My.MyProject.Forms.accueil = Nothing
+        File.Delete(ini)
+        Directory.Delete(Dossiers, True)
+    End Sub
+End Class
