@@ -134,7 +134,9 @@ Partial Module Module1
                 Exit Sub
             End If
             Dim niveau As String = .listeNiveaux.Text.Trim
-            Dim numPiece As Integer = retrouveNumeroPiece(If(niveau <> "", niveau & ";", "") & .listeLocalisations.Text)
+            Dim nomPiece As String = If(niveau <> "", niveau & ";", "") & .listeLocalisations.Text
+            VerifieListBoxLocaux(nomPiece)
+            Dim numPiece As Integer = retrouveNumeroPiece(nomPiece)
             If numPiece = -1 Then numPiece = valMaxNumLocal() + 1
             Dim posX As Integer = Asc(.murDepart.Text & "A")
             If .cbMurs.Checked Then

@@ -438,9 +438,10 @@ Partial Module Module1
         Dim numMes As Integer = 0
         Dim numUd As Integer = 1
 
-        ' Requires at least one selected cell. Its column index is kept so the selection can be
-        ' put back on the same column after the grid is rebound.
-        Dim indexColSelect = NewFrmUd.dgvMesuresDT.SelectedCells(0).OwningColumn.Index
+        ' The column index of the selected cell is kept so the selection can be put back on the
+        ' same column after the grid is rebound (Mono's grid selects no cell when the first rows
+        ' arrive: column 0 then).
+        Dim indexColSelect = If(NewFrmUd.dgvMesuresDT.SelectedCells.Count = 0, 0, NewFrmUd.dgvMesuresDT.SelectedCells(0).OwningColumn.Index)
 
         ' Unbinding the grid stops every row edit below from refreshing it. The view is bound
         ' again once the loop ends.

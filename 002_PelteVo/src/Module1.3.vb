@@ -316,10 +316,8 @@ Partial Module Module1
         ' on efface le tableau au cas ou il y aurait déjà des données dedans...
         Try
 
-            ' Rows.Clear throws on a grid bound to a DataSource, and the empty Catch hides it.
-            ' tableMesuresDt is not emptied here, so the rows loaded below are added to whatever
-            ' it already holds.
-            If NewFrmUd.dgvMesuresDT.RowCount > 0 Then NewFrmUd.dgvMesuresDT.Rows.Clear()
+            ' The grid is bound to tableMesuresDt, so the table itself is emptied.
+            If NewFrmUd.dgvMesuresDT.RowCount > 0 Then tableMesuresDt.Rows.Clear()
         Catch ex As Exception
 
         End Try
@@ -334,7 +332,7 @@ Partial Module Module1
         ' round.
         Dim ot As New Outils
         ' on décrypte le contenu du fichier...
-        If Not XmlDirect Then fichier = ot.AES_Decrypt(fichier, "AES_KEY_PLACEHOLDER")
+        If Not XmlDirect Then fichier = ot.AES_Decrypt(fichier, "FILE_ENCRYPTION_KEY")
 
         Dim xmlDoc2 As New XmlDocument()
         Try

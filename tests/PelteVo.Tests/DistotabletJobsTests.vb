@@ -1,0 +1,208 @@
+Imports System.Reflection
+Imports Xunit
+Imports PelteVo
+Imports Microsoft.Office.Interop
+
+''' <summary>
+''' Travaux Distotablet (/DT) et voisins (J21, J26 à J32) : tableau des mesures, brouillons,
+''' étalons, mesures inutiles, transfert et enregistrement Excel, préférences, listes. Le classeur
+''' que Distotablet laisse ouvert est un fichier au format du stand-in Excel
+''' (PELTEVO_EXCEL_CLASSEUR) ; distotablet.ini est à côté (ChemDisto, comme /PATH:). Les nombres
+''' de peltevo.ini sont écrits à la française, comme les écrit la fenêtre des préférences.
+''' </summary>
+Public Class DistotabletJobsTests
+    Implements IDisposable
+
+    Private Shared ReadOnly DossierDt As String = Path.Combine(Path.GetTempPath(), "peltevo-dt-" & Guid.NewGuid.ToString("N"))
+    Private Const Config As String = "type analyseur=FEnX" & vbLf & "valeur maxi négatif=0,25" & vbLf & "valeur seuil positif=1,0"
+    Private Const Cle As String = "FILE_ENCRYPTION_KEY"
+
+    Shared Sub New()
+        Directory.CreateDirectory(DossierDt)
+        File.WriteAllText(Path.Combine(DossierDt, "client.xls"), String.Join(vbLf,
+            "[MESURES_PB]", "@no_dossier=A1", "A1=Dossier 42", "B1=Mes",
+            "[DIVERS]", "@DEB_LOCAUX_NON_VISITES=C10", "@locaux_non_visites=C10:C14", "@effondrement=B2", "@COULURES=B3", "@MOISISSURES=B4",
+            "[P_Cuisine]", "[P_Salon]"))
+        File.WriteAllText(Path.Combine(DossierDt, "distotablet.ini"), String.Join(vbCrLf,
+            "[etages]", "etage1=RDC", "etage2=R+1", "[construction mur]", "mur1=Plâtre", "mur2=Brique",
+            "[revetements mur]", "mur1=Peinture", "mur2=Papier peint", "[porte]", "p1=Vernis", "[construction porte]", "p1=Bois",
+            "[observations]", "obs1=Neuf", "obs3=Brut", "[mesure]", "me1=Radiateur", "me2=Garde-corps", ""))
+        Environment.SetEnvironmentVariable("PELTEVO_EXCEL_CLASSEUR", Path.Combine(DossierDt, "client.xls"))
+    End Sub
+
+    ' Chaque test part d'un programme neuf : pas de tableau de mesures, pas de brouillon.
+    Public Sub New()
+        Dispose()
+        For Each f As String In Directory.GetFiles(DossierDt, "*_mesures_*")
+            File.Delete(f)
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        LancementAvecDisto = False : InstanceExcelExist = False : MesuresAvecDisto = False
+        ChemDisto = "" : ChemFichierExcel = "" : ExObj = Nothing
+        tableMesuresDt = Nothing : NewFrmUd = Nothing : NewFrmMesures = Nothing
+    End Sub
+
+    ' PelteVo lancé avec /DT /PATH:<DossierDt>
+    Private Shared Function LanceDt(Optional configuration As String = Config) As Programme
+        LancementAvecDisto = True
+        ChemDisto = DossierDt
+        Return New Programme(configuration)
+    End Function
+
+    Private Shared Function Feuille(nom As String) As Excel.Worksheet
+        Return ExObj.ActiveWorkbook.Worksheets(nom)
+    End Function
+
+    Private Shared Function Colonne(nom As String) As String()
+        Return tableMesuresDt.Rows.Cast(Of DataRow).Select(Function(r) r(nom).ToString).ToArray
+    End Function
+
+    ' Une pièce de deux murs (A, B) en plâtre et une porte non mesurée, dans Cuisine
+    Private Shared Sub AjouteCuisine(f As RoomElementsForm)
+        f.listeLocalisations.Text = "Cuisine"
+        f.cbMurs.Checked = True : f.nbMurs.Value = 2 : f.SubMurs.Text = "Plâtre" : f.rvtMurs.Text = "Peinture"
+        For Each c As CheckBox In {f.cbPorte, f.cbFenetre, f.cbDormFenetre, f.cbVolets, f.cbPlinthe, f.cbBatiPorte, f.cbPlafond}
+            c.Checked = c Is f.cbPorte
+        Next
+        f.cbPorteNM.Checked = True : f.raisPortes.Text = "Neuf"
+        f.ButtonAjoutePieceListe.PerformClick()
+    End Sub
+
+    ' Teneurs saisies dans le tableau, dans l'ordre des lignes de la table
+    Private Shared Sub Teneurs(ParamArray valeurs As String())
+        For i As Integer = 0 To valeurs.Length - 1
+            tableMesuresDt.Rows(i)("Teneur") = valeurs(i)
+            tableMesuresDt.Rows(i)("Précision") = "0,05"
+        Next
+    End Sub
+
+    Private Shared Function Champ(o As Object, nom As String) As Object
+        Dim t As Type = o.GetType
+        Do Until t.GetField(nom, BindingFlags.NonPublic Or BindingFlags.Instance) IsNot Nothing
+            t = t.BaseType
+        Loop
+        Return t.GetField(nom, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(o)
+    End Function
+
+    ' Remplit le nom de fichier de la boîte Ouvrir/Enregistrer (Mono) et la valide
+    Private Shared Sub ChoisitFichier(f As Form, fichier As String)
+        Dim dlg As Object = Champ(f, "owner")
+        CType(Champ(dlg, "fileNameComboBox"), ComboBox).Text = fichier
+        CType(Champ(dlg, "openSaveButton"), Button).PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub J26_TableauMesuresDt_piecesElementCopieNumerotationValeurs()
+        Using p As Programme = LanceDt()
+            Dim f As RoomElementsForm = NewFrmUd
+            Assert.Equal("Dossier 42", f.nomFichierXML.Text)
+            Assert.Equal(1, f.TabControl2.SelectedIndex)
+            ' Listes de distotablet.ini et pièces P_* du classeur
+            Assert.Equal({"", "RDC", "R+1"}, f.listeNiveaux.Items.Cast(Of String))
+            Assert.Equal({"", "Plâtre", "Brique"}, f.SubMurs.Items.Cast(Of String))
+            Assert.Equal({"", "Neuf", "Brut"}, f.raisMurs.Items.Cast(Of String))
+            Assert.Equal({"Cuisine", "Salon", "__________"}, f.listeLocalisations.Items.Cast(Of String))
+
+            f.ButtonAjoutePieceListe.PerformClick()
+            Assert.Equal({"Saisissez ou choisissez une localisation"}, p.Boites.Textes)
+            AjouteCuisine(f)
+            f.TabControl1.SelectedTab = f.TabPage2
+            f.listeLocalisations.Text = "Salon" : f.listeNiveaux.Text = "R+1" : f.ElementTxt.Text = "Radiateur"
+            f.ButtonAjouteElementListe.PerformClick()
+            Assert.Equal({"1", "2", "3", "4", "5", "6", "7"}, Colonne("num"))
+            Assert.Equal({"A", "A", "B", "B", "", "", ""}, Colonne("zone"))
+            Assert.Equal({"", "", "", "", "Non mesurée", "", ""}, Colonne("Statut"))
+            Assert.Equal({"000", "000", "000", "000", "000", "001", "001"}, Colonne("OrdrePiece"))
+            Assert.Equal({"Cuisine", "R+1;Salon"}, f.ListBoxLocauxMesuresDisto.Items.Cast(Of String))
+
+            ' Copier les deux lignes du mur B, coller à la fin, renuméroter
+            f.dgvMesuresDT.ClearSelection()
+            f.dgvMesuresDT.Rows(2).Cells("num").Selected = True
+            f.dgvMesuresDT.Rows(3).Cells("num").Selected = True
+            f.CopierLesLignesDeLaSélectionToolStripMenuItem.PerformClick()
+            f.CollerLesLignesÀLaFinToolStripMenuItem.PerformClick()
+            Assert.Equal(9, tableMesuresDt.Rows.Count)
+            Assert.Equal({"B", "B"}, Colonne("zone").Skip(7))
+            f.Button14.PerformClick()
+            Assert.Equal(Enumerable.Range(1, 9).Select(Function(i) i.ToString), Colonne("num"))
+
+            ' Valeurs négatives au hasard sur la sélection, sauf la porte non mesurée
+            f.dgvMesuresDT.SelectAll()
+            f.BtnMesAleatoiresNeg.PerformClick()
+            For Each r As DataRow In tableMesuresDt.Rows
+                Dim t As Double = CDbl(r("Teneur"))
+                If r("Statut").ToString = "" Then Assert.InRange(t, 0.1, 0.25) Else Assert.Equal(0, t)
+            Next
+
+            ' Valeur de l'analyseur : refusée sans analyseur, puis lue dans sa dernière mesure
+            Dim clic = Sub(ligne As Integer)
+                           f.dgvMesuresDT.CurrentCell = f.dgvMesuresDT.Rows(ligne).Cells("acquireFenx")
+                           GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.dgvMesuresDT, {New DataGridViewCellEventArgs(f.dgvMesuresDT.CurrentCell.ColumnIndex, ligne)})
+                       End Sub
+            clic(0)
+            Assert.Equal("Analyseur non connecté", p.Boites.Textes.Last)
+            Dim an As String = Path.Combine(DossierDt, "analyseur")
+            Directory.CreateDirectory(Path.Combine(an, "data/cantor/data/measure"))
+            File.WriteAllText(Path.Combine(an, "data/cantor/data/measure/measure_000007"), "<t><i a=""id"">7</i><t a=""detectionResult""><d a=""value"">0.42</d><d a=""sigma"">0.06</d><i a=""decision"">1</i></t>" &
+                              "<t a=""spectrumInformation""><td a=""startDate"">2024:03:05T09:10:00.000</td><tp a=""duration"">3.5</tp><tp a=""liveTime"">3.25</tp></t></t>")
+            Environment.SetEnvironmentVariable("PELTEVO_ANALYSEUR", an)
+            Dim mdp As String = Echange_FENX.MdpAcces
+            Echange_FENX.MdpAcces = "!FEnX2016"
+            p.Accueil.nomFenxConnecte.Text = "FENX-0042"
+            Try
+                clic(0)
+            Finally
+                Environment.SetEnvironmentVariable("PELTEVO_ANALYSEUR", Nothing)
+                Echange_FENX.MdpAcces = mdp
+                dossierFenx = Nothing
+            End Try
+            ' FEnX v1 : valeurs tronquées plus le delta correctif de 0,05
+            Assert.Equal({"0,47", "0,11", "05/03/2024"}, {"Teneur", "Précision", "Date"}.Select(Function(c) tableMesuresDt.Rows(0)(c).ToString))
+
+            ' Filtre sur une pièce, puis toutes
+            f.ListBoxLocauxMesuresDisto.SelectedIndex = 1
+            afficheUniquementMesuresDuLocal(f.ListBoxLocauxMesuresDisto.Text)
+            Assert.Equal(2, f.dgvMesuresDT.Rows.Count)
+            f.Button12.PerformClick()
+            Assert.Equal(9, f.dgvMesuresDT.Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J27_BrouillonMesures_enregistreRepriseAuLancementEtALaFermeture()
+        Dim brouillon As String = Path.Combine(DossierDt, "brouillon_mesures_Dossier 42.dra")
+        Dim clair = Function() New renmeNix.Outils().AES_Decrypt(File.ReadAllText(brouillon), Cle)
+        Using p As Programme = LanceDt()
+            AjouteCuisine(NewFrmUd)
+            Teneurs("2,50", "0,30")
+            p.Accueil.EnregistreLaSaisieEnCoursToolStripMenuItem.PerformClick()
+            Assert.False(File.Exists(Path.ChangeExtension(brouillon, ".xml")))
+            Dim xml As XDocument = XDocument.Parse(clair())
+            Assert.Equal({"Cuisine", "Cuisine", "Cuisine", "Cuisine", "Cuisine"}, xml.Descendants("Local").Select(Function(x) x.Value))
+            Assert.Equal({"2,50", "0,30", "0", "0", "0"}, xml.Descendants("Concentration").Select(Function(x) x.Value))
+        End Using
+        Dispose()
+        ' Lancement suivant : le brouillon du dossier du classeur est rechargé
+        Using p As Programme = LanceDt()
+            Assert.Equal("Dossier 42", NewFrmUd.nomFichierXML.Text)
+            Assert.Equal({"2,50", "0,30", "0", "0", "0"}, Colonne("Teneur"))
+            Assert.Equal({"0002", "0002", "0003", "0003", "0004"}, Colonne("numUd"))
+            ' Une ligne de plus, puis la fermeture de la fenêtre enregistre le brouillon
+            NewFrmUd.listeLocalisations.Text = "Salon"
+            NewFrmUd.TabControl1.SelectedTab = NewFrmUd.TabPage2
+            NewFrmUd.ElementTxt.Text = "Garde-corps"
+            NewFrmUd.cbAutresNM.Checked = True
+            NewFrmUd.ButtonAjouteElementListe.PerformClick()
+            NewFrmUd.Close()
+            Assert.Contains("<Element>Garde-corps</Element>", clair())
+            ' Reprise par le menu : la boîte Ouvrir choisit le brouillon, qui remplace le tableau
+            p.Boites.Dialogue = Sub(f) ChoisitFichier(f, brouillon)
+            p.Accueil.ReprendreUnBrouillonMesuresToolStripMenuItem.PerformClick()
+            Assert.Equal({"Cuisine", "Cuisine", "Cuisine", "Cuisine", "Cuisine", "Salon"}, Colonne("Localisation"))
+            Assert.Empty(p.Boites.Textes)
+        End Using
+    End Sub
+
+End Class
