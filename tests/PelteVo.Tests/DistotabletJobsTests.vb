@@ -205,4 +205,87 @@ Public Class DistotabletJobsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub J28_Etalons_valeurObligatoireDebutEtRst()
+        Using p As Programme = LanceDt()
+            AjouteCuisine(NewFrmUd)
+            Dim erreurs As New List(Of String)
+            p.Boites.Dialogue = Sub(f)
+                                    Dim m As mesuresEtalons = CType(f, mesuresEtalons)
+                                    m.ComboBox1.SelectedIndex = 0
+                                    m.RadioButtonDEBUT.Checked = True
+                                    For Each v As String In {"", "abc", "0,33"}
+                                        m.TextBox1.Text = v
+                                        m.Button1.PerformClick()
+                                        erreurs.Add(m.ErrorProvider1.GetError(m.TextBox1))
+                                    Next
+                                    m.ComboBox1.SelectedIndex = 2
+                                    m.RadioButtonRST.Checked = True
+                                    m.TextBox1.Text = "1,1"
+                                    m.Button1.PerformClick()
+                                    m.Close()
+                                End Sub
+            p.Accueil.MesuresDétalonnageToolStripMenuItem.PerformClick()
+            Assert.Equal({"Valeur obligatoire", "Valeur numérique obligatoire", ""}, erreurs)
+            ' Chaque vérification en tête du tableau ; DEBUT prend le n° 1, RST le nombre de lignes + 1
+            Assert.Equal({"Verif Etal RST", "Verif Etal DEBUT", "Cuisine"}, Colonne("Localisation").Take(3))
+            Assert.Equal({"7", "1", "2", "3", "4", "5", "6"}, Colonne("num"))
+            Assert.Equal({"1,10", "0,33"}, Colonne("Teneur").Take(2))
+            Assert.Equal({"1.04;0.06;SRM2573;BRINOLOR", "0.31;0.02;SRM2575;BRINOLOR"}, Colonne("Observations").Take(2))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J29_MesuresInutiles_sauvegardeAvantPuisSuppressionApresPositif()
+        Using p As Programme = LanceDt()
+            AjouteCuisine(NewFrmUd)
+            Teneurs("2,50", "0,30", "0,10", "0,20")
+            ' Plomb avant travaux : rien n'est supprimé, tout est renuméroté
+            NewFrmUd.chkPlombTrx.Checked = True
+            p.Accueil.SupprimeLesMesuresInutilesToolStripMenuItem.PerformClick()
+            Assert.Equal(5, tableMesuresDt.Rows.Count)
+            NewFrmUd.chkPlombTrx.Checked = False
+            p.Accueil.SupprimeLesMesuresInutilesToolStripMenuItem.PerformClick()
+            Assert.Equal({"2,50", "0,10", "0,20", "0"}, Colonne("Teneur"))
+            Assert.Equal({"1", "2", "3", "4"}, Colonne("num"))
+            ' Chaque passage a d'abord sauvegardé les mesures (date et heure dans le nom)
+            Dim sauvegarde As String = Directory.GetFiles(DossierDt, "sauvegarde_mesures_Dossier 42_DT_" & Now.ToString("yyyy-MM-dd") & "-*.dra").Single
+            Assert.Contains("<Concentration>0,30</Concentration>", New renmeNix.Outils().AES_Decrypt(File.ReadAllText(sauvegarde), Cle))
+            Assert.Empty(p.Boites.Textes)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J30_TransfertDansDistotablet_feuilleEffaceePuisRemplie()
+        Using p As Programme = LanceDt()
+            Dim plomb As Excel.Worksheet = Feuille("MESURES_PB")
+            p.Accueil.TransfertDesMesuresDansDistotabletToolStripMenuItem.PerformClick()
+            Assert.Equal({"Pas de mesures présentes"}, p.Boites.Textes)
+            AjouteCuisine(NewFrmUd)
+            Teneurs("2,50", "0,30", "0,10", "0,20")
+            plomb.Range("B2").Value = "vieux" : plomb.Range("N20").Value = "vieux"
+            NewFrmUd.cbxEffacerAvantEnvoi.Checked = True
+            p.Boites.Reponse = DialogResult.No
+            p.Accueil.TransfertDesMesuresDansDistotabletToolStripMenuItem.PerformClick()
+            Assert.Equal("vieux", plomb.Range("B2").Value)
+            p.Boites.Reponse = DialogResult.Yes
+            p.Accueil.TransfertDesMesuresDansDistotabletToolStripMenuItem.PerformClick()
+            Assert.Equal("Transfert dans client.xls effectué", p.Boites.Textes.Last)
+            Dim ligne = Function(r As Integer) "BCDEFHIJKLN".Select(Function(c) plomb.Range(c & r).Value)
+            Assert.Equal({"1", "'A/Mur", "'Plâtre/Peinture", "Non dégradé/", "0", 2.5, "", 0.05, "'/", "Cuisine", "'" & Now.ToString("dd/MM/yyyy")}, ligne(2))
+            Assert.Equal({"5", "'/Porte", "'/Brut", "Non mesuré/", "0", 0.0, "", 0.0, "'/Neuf", "Cuisine", "'" & Now.ToString("dd/MM/yyyy")}, ligne(6))
+            Assert.Equal("=IF(AND(RC[1]>=1,RC[1]<>""NA""),""Pos"",""Nég"")", plomb.Range("G3").FormulaR1C1)
+            Assert.Equal("Mes", plomb.Range("B1").Value)
+            Assert.Null(plomb.Range("B7").Value) : Assert.Null(plomb.Range("N20").Value)
+            ' Classeur sans feuille MESURES_PB : rien n'est transféré
+            plomb.Name = "AUTRE"
+            Try
+                p.Accueil.TransfertDesMesuresDansDistotabletToolStripMenuItem.PerformClick()
+            Finally
+                plomb.Name = "MESURES_PB"
+            End Try
+            Assert.Equal("La feuille MESURES_PB est absente du classeur actif.", p.Boites.Textes.Last)
+        End Using
+    End Sub
+
 End Class
