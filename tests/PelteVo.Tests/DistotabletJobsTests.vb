@@ -288,4 +288,49 @@ Public Class DistotabletJobsTests
         End Using
     End Sub
 
+    ' Ouvre dans frmMesures des mesures directes (fichier .fex crypté par PelteVo), comme la liste des dossiers
+    Private Shared Sub OuvreMesuresDirectes()
+        File.WriteAllText(ChemDossiers & "\directes.xml", "<Fenx><Informations typeMesures=""mesuresDirectesFormatFEX""><Date>05/03/2024</Date><Nom>directes</Nom>" &
+            "<Localisation>12 rue Haute</Localisation><NumeroSerie>0123</NumeroSerie><Appareil>FEnX</Appareil></Informations><Mesures>" &
+            "<Mesure numMesure=""7"" imgResult=""POSITIVE""><Concentration>2,50</Concentration><Precision>0,20</Precision><Date>05/03/2024 09:10:00</Date></Mesure>" &
+            "<Mesure numMesure=""8"" imgResult=""NEGATIVE""><Concentration>0,30</Concentration><Precision>0,05</Precision><Date>06/03/2024 10:00:00</Date></Mesure></Mesures></Fenx>")
+        crypteFichier(ChemDossiers & "\directes.xml", ".fex")
+        creeFormMesures(False, True)
+        lectureDesMesuresDirectesDuFichier("directes")
+    End Sub
+
+    <Fact>
+    Public Sub J21_MesuresExcel_classeurEnregistrePuisClasseurDistotablet()
+        Using p As New Programme(Config)
+            creeFormMesures(False, True)
+            p.Accueil.EnregistrerAuFormatExcelxlsxToolStripMenuItem.PerformClick()
+            Assert.Equal({"Aucune mesure"}, p.Boites.Textes)
+            OuvreMesuresDirectes()
+            Dim xlsx As String = Path.Combine(p.Dossiers, "mesures.xlsx")
+            p.Boites.Dialogue = Sub(f) ChoisitFichier(f, xlsx)
+            p.Accueil.EnregistrerAuFormatExcelxlsxToolStripMenuItem.PerformClick()
+            ' Texte enregistré par le stand-in : drapeaux, modèle et n° de série, en-têtes, mesures
+            Dim lignes As String() = File.ReadAllLines(xlsx)
+            Assert.Equal("[Feuil1]", lignes(0))
+            For Each l As String In {"A1=H:NON", "E1=FEnX", "F1='0123", "G1=CREP", "A2=N°", "K2=Pb", "P2=Livetime", "A3=7", "J3=Positif", "K3=2.5", "L3=0.2", "N3='05/03/2024", "A4=8", "J4=Négatif", "K4=0.3"}
+                Assert.Contains(l, lignes)
+            Next
+            Assert.Equal({"Aucune mesure"}, p.Boites.Textes)
+        End Using
+        Dispose()
+        Using p As Programme = LanceDt()
+            OuvreMesuresDirectes()
+            NewFrmMesures.lvLocauxNV.Items.Add(New ListViewItem({"Cave", "Fermée"}))
+            NewFrmMesures.lvLocauxNV.Items.Add(New ListViewItem({"Grenier", "Sans accès"}))
+            NewFrmMesures.risqueHumidite.Checked = True
+            p.Accueil.EnregistrerAuFormatExcelxlsxToolStripMenuItem.PerformClick()
+            Assert.Equal({"Stockage dans client.xls effectué"}, p.Boites.Textes)
+            Dim plomb As Excel.Worksheet = Feuille("MESURES_PB"), divers As Excel.Worksheet = Feuille("DIVERS")
+            Assert.Equal({"7", "/", 2.5, 0.2, "'05/03/2024", "8", 0.3}, {"B2", "C2", "H2", "J2", "N2", "B3", "H3"}.Select(Function(a) plomb.Range(a).Value))
+            Assert.Null(plomb.Range("B4").Value)
+            ' Locaux non visités et risques dans DIVERS, par leurs noms
+            Assert.Equal({"NON", "NON", "OUI", "Cave", "X", "Fermée", "Grenier"}, {"B2", "B3", "B4", "C10", "D10", "G10", "C11"}.Select(Function(a) divers.Range(a).Value))
+        End Using
+    End Sub
+
 End Class
