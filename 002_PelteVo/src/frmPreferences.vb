@@ -120,7 +120,7 @@ Public Class frmPreferences
             Return
         End If
         If NewFrmUd IsNot Nothing Then NewFrmUd.traiterOuvertureAvecLesMurs.Checked = CheckBoxTraiteOuvOrdreMurs.Checked
-        accueil.EnregistrerAuFormatCSVAvecLesValeursToolStripMenuItem.Visible = CheckBoxTraiteOuvOrdreMurs.Checked
+        accueil.EnregistrerAuFormatCSVAvecLesValeursToolStripMenuItem.Visible = CbxSaisieTeneurDansUd.Checked
 
 
         ' This key lives in the "Distotablet" section, not in "configuration".

@@ -42,6 +42,7 @@ Public Class DistotabletJobsTests
         LancementAvecDisto = False : InstanceExcelExist = False : MesuresAvecDisto = False
         ChemDisto = "" : ChemFichierExcel = "" : ExObj = Nothing
         tableMesuresDt = Nothing : NewFrmUd = Nothing : NewFrmMesures = Nothing
+        CurrentLang = langue.fr : CurrentCultureInfo = New Globalization.CultureInfo("fr-FR") : FichiniListes = "listes.ini"
     End Sub
 
     ' PelteVo lancé avec /DT /PATH:<DossierDt>
@@ -330,6 +331,53 @@ Public Class DistotabletJobsTests
             Assert.Null(plomb.Range("B4").Value)
             ' Locaux non visités et risques dans DIVERS, par leurs noms
             Assert.Equal({"NON", "NON", "OUI", "Cave", "X", "Fermée", "Grenier"}, {"B2", "B3", "B4", "C10", "D10", "G10", "C11"}.Select(Function(a) divers.Range(a).Value))
+        End Using
+    End Sub
+
+    ' Clic différé : la minuterie de Boites doit pouvoir fermer la boîte de message qu'il ouvre
+    Private Shared Sub Valide(b As Button)
+        b.BeginInvoke(New MethodInvoker(AddressOf b.PerformClick))
+    End Sub
+
+    Private Shared Function Ini(cle As String) As String
+        Return IniFile.GetCle(FichiniPelteVo, "configuration", cle, "", "")
+    End Function
+
+    <Fact>
+    Public Sub J31_Preferences_anglaisRefuseAvecFenxPuisReglagesEtLangueGardes()
+        Using p As New Programme(Config)
+            Dim etape As Integer = 0
+            p.Boites.Dialogue = Sub(f)
+                                    Dim pr As frmPreferences = CType(f, frmPreferences)
+                                    If etape = 0 Then
+                                        etape = 1 : pr.langueUtilisee.Text = "English" : Valide(pr.OK_Button)
+                                    ElseIf etape = 1 AndAlso pr.langueUtilisee.Text = "Français" Then
+                                        etape = 2
+                                        pr.socNom.Text = "Labo Plomb" : pr.valseuil.Text = "1,5" : pr.ComboBox1.Text = "Neuf"
+                                        pr.CheckBoxSpectres.Checked = True : pr.triParNom.Checked = True
+                                        pr.CbxSaisieTeneurDansUd.Checked = True : pr.CheckBoxTraiteOuvOrdreMurs.Checked = False
+                                        Valide(pr.OK_Button)
+                                    End If
+                                End Sub
+            p.Accueil.ParamètresToolStripMenuItem.PerformClick()
+            Assert.Equal({"La langue anglaise n'est pas disponible avec le FEnX"}, p.Boites.Textes)
+            Assert.Equal({"Labo Plomb", "1,5", "Neuf", "OUI", "nom", "True", "NON", "Français"},
+                         {"société nom", "valeur seuil positif", "valeur observation par défaut sur non mesuré", "importation spectres", "tri", "saisie teneur dans Ud", "Ouvertures avec les murs", "langue"}.Select(AddressOf Ini))
+            Assert.Equal(1.5, valSeuilPositif)
+            ' Le menu des UD avec leurs valeurs suit la saisie de la teneur dans les UD
+            Assert.True(p.Accueil.EnregistrerAuFormatCSVAvecLesValeursToolStripMenuItem.Available)
+        End Using
+        ' Avec le FEnX2, l'anglais est gardé et demande un redémarrage
+        Using p As New Programme(Config.Replace("FEnX", "FEnX2"))
+            Dim fait As Boolean = False
+            p.Boites.Dialogue = Sub(f)
+                                    Dim pr As frmPreferences = CType(f, frmPreferences)
+                                    If Not fait Then fait = True : pr.langueUtilisee.Text = "English" : Valide(pr.OK_Button)
+                                End Sub
+            p.Accueil.ParamètresToolStripMenuItem.PerformClick()
+            Assert.Equal({"You need to restart the application to apply language setting"}, p.Boites.Textes)
+            Assert.Equal("English", Ini("langue"))
+            Assert.Equal(langue.en, CurrentLang)
         End Using
     End Sub
 
