@@ -256,7 +256,7 @@ Public Class modifTables
                     ' and i only counts saved rows, so the keys stay consecutive from valeur1; the
                     ' load loop stops at the first missing key.
                     If row.Cells("nist").Value IsNot Nothing Then
-                        IniFile.SetCle("peltevo.ini", "Etalons", "valeur" & i, row.Cells("nist").Value.ToString & ";" & row.Cells("valEtalon").Value.ToString & ";" & row.Cells("valincertitude").Value.ToString, "")
+                        IniFile.SetCle("peltevo.ini", "Etalons", "valeur" & i, row.Cells("valEtalon").Value.ToString & ";" & row.Cells("valincertitude").Value.ToString & ";" & row.Cells("nist").Value.ToString & ";" & CStr(row.Cells("fabricant").Value), "")
                         i = i + 1
                     End If
                 Next

@@ -250,7 +250,7 @@ Public Class DistotabletJobsTests
             Assert.Equal({"2,50", "0,10", "0,20", "0"}, Colonne("Teneur"))
             Assert.Equal({"1", "2", "3", "4"}, Colonne("num"))
             ' Chaque passage a d'abord sauvegardé les mesures (date et heure dans le nom)
-            Dim sauvegarde As String = Directory.GetFiles(DossierDt, "sauvegarde_mesures_Dossier 42_DT_" & Now.ToString("yyyy-MM-dd") & "-*.dra").Single
+            Dim sauvegarde As String = Directory.GetFiles(DossierDt, "sauvegarde_mesures_Dossier 42_DT_" & Now.ToString("yyyy-MM-dd") & "-*.dra").Max
             Assert.Contains("<Concentration>0,30</Concentration>", New renmeNix.Outils().AES_Decrypt(File.ReadAllText(sauvegarde), Cle))
             Assert.Empty(p.Boites.Textes)
         End Using
@@ -378,6 +378,50 @@ Public Class DistotabletJobsTests
             Assert.Equal({"You need to restart the application to apply language setting"}, p.Boites.Textes)
             Assert.Equal("English", Ini("langue"))
             Assert.Equal(langue.en, CurrentLang)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J32_ModifTables_etalonsEnQuatreChampsEtCataloguePersonnel()
+        Dim perso As String = Path.Combine(ChemAppli, "database", "database_unit_perso.xml")
+        Dim origine As String = File.ReadAllText(perso)
+        Using p As New Programme(Config)
+            Dim etalons As New List(Of String())
+            Dim etape As Integer = 0
+            p.Boites.Dialogue = Sub(f)
+                                    Dim m As modifTables = CType(f, modifTables)
+                                    Dim lignes = Function() m.DataGridView1.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)).ToArray).ToList
+                                    If etape = 0 Then
+                                        etape = 1
+                                        m.Button1.PerformClick() ' aucune liste choisie : rien
+                                        m.ComboBox1.SelectedIndex = 5
+                                        etalons.AddRange(lignes())
+                                        m.DataGridView1.Rows.Add("1.5", "0.1", "SRM2576", "NIST")
+                                        m.Button1.PerformClick()
+                                        m.ComboBox1.SelectedIndex = 1
+                                        m.DataGridView1.Rows.Add("Grenier", "Attic")
+                                        Valide(m.Button1)
+                                    ElseIf etape = 1 AndAlso p.Boites.Textes.Count = 1 Then
+                                        ' Rouverte : les étalons enregistrés se relisent en quatre champs
+                                        etape = 2
+                                        m.ComboBox1.SelectedIndex = 5
+                                        etalons.AddRange(lignes())
+                                        m.Close()
+                                    End If
+                                End Sub
+            Try
+                p.Accueil.ModificationDesListesToolStripMenuItem.PerformClick()
+                Assert.Equal({"Enregistrement effectué"}, p.Boites.Textes)
+                Dim locaux = XDocument.Load(perso).Root.Element("locaux").Elements("item")
+                Assert.Equal({"Cuisine", "Séjour", "Grenier"}, locaux.Select(Function(x) x.Element("title").Value))
+                Assert.Equal({"vide.png", "Grenier", "Attic"}, locaux.Last.Elements.Select(Function(x) x.Value))
+            Finally
+                File.WriteAllText(perso, origine)
+            End Try
+            ' Enregistrés valeur;incertitude;NIST;fabricant, comme à la lecture (et comme les étalons de départ)
+            Dim attendus As String() = {"0.31;0.02;SRM2575;BRINOLOR", "0.71;0.08;SRM2574;BRINOLOR", "1.04;0.06;SRM2573;BRINOLOR", "1.5;0.1;SRM2576;NIST"}
+            Assert.Equal(attendus, Enumerable.Range(1, 4).Select(Function(i) IniFile.GetCle(FichiniPelteVo, "Etalons", "valeur" & i, "", "")))
+            Assert.Equal(attendus.Take(3).Concat(attendus), etalons.Select(Function(e) String.Join(";", e)))
         End Using
     End Sub
 
