@@ -33,8 +33,8 @@ public class AnalyseurTests
         File.SetLastWriteTime(f, debut.AddHours(2));
     }
 
-    // Chaque dossier (PC ou analyseur) sous un seul dossier temporaire, vidé à chaque exécution.
-    static readonly string Racine = Path.Combine(Path.GetTempPath(), "Analyseur.Tests");
+    // Chaque dossier (PC ou analyseur) sous un seul dossier temporaire propre au processus, vidé au départ.
+    static readonly string Racine = Path.Combine(Path.GetTempPath(), "Analyseur.Tests-" + System.Diagnostics.Process.GetCurrentProcess().Id);
     static AnalyseurTests() { if (Directory.Exists(Racine)) Directory.Delete(Racine, true); }
     static string Local() { string d = Path.Combine(Racine, Guid.NewGuid().ToString("N")); Directory.CreateDirectory(d); return d; }
 
