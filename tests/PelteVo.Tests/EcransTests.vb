@@ -46,8 +46,8 @@ Public Class EcransTests
     <Theory>
     <InlineData("frmImportMesuresDirectes", "Button3", "Lire les dates", "Read dates")>
     <InlineData("frmListechoix", "Button2", "Annuler", "Cancel")>
-    <InlineData("frmListeDossiersMesures", "", "Dossiers de mesures", "Measurement folders")>
-    <InlineData("frmMesures", "CheckBoxavantTrx", "Mesures avant travaux", "Measurements before works")>
+    <InlineData("frmListeDossiersMesures", "", "Dossiers de mesures", "Measure folders")>
+    <InlineData("frmMesures", "CheckBoxavantTrx", "Mesures avant travaux", "Measures before works")>
     <InlineData("frmPreferences", "TabPage2", "Rapport", "Report")>
     <InlineData("modifTables", "Button1", "Enregistrer", "Save")>
     <InlineData("mesuresEtalons", "Button1", "Ajouter", "Ajouter")>
