@@ -1806,6 +1806,7 @@ namespace dossierUDs2023
                                                                             }
                                                                         }
                                                                         break;
+                                                                    case "precision":
                                                                     case "sigma":
                                                                         try
                                                                         {
@@ -2196,9 +2197,8 @@ namespace dossierUDs2023
                                                             foreach (XmlNode node2 in node_Mesure.ChildNodes)
                                                             {
                                                                 // Measures under Uds keep sigma in a "Precision"
-                                                                // element, while justesses use "Sigma". readFile
-                                                                // reads "sigma" for both, so a value stored as
-                                                                // Precision is not loaded into mesureindexee.sigma.
+                                                                // element, while justesses use "Sigma"; readFile
+                                                                // reads either into sigma.
                                                                 if (node2.Name.ToLower() == "precision")
                                                                     precision = 1;
                                                                 if (node2.Name.ToLower() == "concentration")

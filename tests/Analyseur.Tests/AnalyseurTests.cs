@@ -87,6 +87,7 @@ public class AnalyseurTests
         Assert.Equal(0, f.importFile("dossier1.xml", pc, "", "", "", "", false, false));
         fonctions.mesureindexee m = f.readFile("dossier1.xml", pc).ud[0].mesures[0];
         Assert.Equal(1.8, m.concentration);
+        Assert.Equal(0.2, m.sigma); // écrite en Precision, relue en sigma
         Assert.Equal(D2, m.date);
         Assert.Equal(0, f.killProcessWinscp());
         Assert.Equal(0, f.Deconnexion());
