@@ -330,7 +330,7 @@ Module Echange_FENX
 
                         If Not XmlDirect Then
                             ' Only the decrypted copy is deleted; the .fex stays in place.
-                            My.Computer.FileSystem.DeleteFile(ChemDossiers & "\" & NomFichierFex, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                            FileIO.FileSystem.DeleteFile(ChemDossiers & "\" & NomFichierFex, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
                         End If
                     Else
                         leNoeudInfos = leFichier.SelectSingleNode("//Dossier/Informations")
@@ -370,7 +370,7 @@ Module Echange_FENX
                         End If
 
                         If Not XmlDirect Then
-                            My.Computer.FileSystem.DeleteFile(ChemDossiers & "\" & NomFichierFex, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                            FileIO.FileSystem.DeleteFile(ChemDossiers & "\" & NomFichierFex, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
                         End If
 
                     End If

@@ -636,12 +636,12 @@ Partial Module Module1
             ' The .xml and .fex files each have their own Try, so a failure on one does not stop
             ' the other. Files go to the recycle bin, a dialog appears only on error, and errors
             ' are then ignored.
-            My.Computer.FileSystem.DeleteFile(ChemDossiers & "\" & itemDossier.Text & ".xml", Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
+            FileIO.FileSystem.DeleteFile(ChemDossiers & "\" & itemDossier.Text & ".xml", Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
         Catch ex As Exception
         End Try
 
         Try
-            My.Computer.FileSystem.DeleteFile(ChemDossiers & "\" & itemDossier.Text & ".fex", Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
+            FileIO.FileSystem.DeleteFile(ChemDossiers & "\" & itemDossier.Text & ".fex", Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
         Catch ex As Exception
         End Try
 

@@ -1,0 +1,107 @@
+Imports System.Reflection
+Imports System.Xml
+Imports Xunit
+
+''' <summary>
+''' Jobs des mesures (J14 à J23) dans le processus : un dossier d'analyseur fait ici
+''' (PELTEVO_ANALYSEUR : mesures, dossiers, poussières, chocs, config_unit, info.txt), PelteVo
+''' mené par ses menus et ses fenêtres ; les fenêtres modales sont remplies par p.Boites.Dialogue.
+''' </summary>
+Public Class MesuresJobsTests
+    Implements IDisposable
+
+    ' Le mot de passe que fonctions (006) compare lui-même : donné ici seulement, dans ce test.
+    Private Const MotDePasse As String = "!FEnX2016"
+    Private ReadOnly analyseur As String = Path.Combine(Path.GetTempPath(), "fenx-" & Guid.NewGuid.ToString("N"))
+
+    Public Sub New()
+        PelteVo.Echange_FENX.MdpAcces = MotDePasse
+        Ecrit("data/studiel/info.txt", "FENXV1" & vbLf & "Serial Number" & vbTab & "0042" & vbLf & "Controller version" & vbTab & "v4.2.1" & vbLf & "Cantor version" & vbTab & "v1.5.2")
+        Ecrit("usr/lib/maj003.ok", "")
+        Ecrit("data/studiel/config/config_unit", "<Data><Config_Unit><SN_Analyzer>FENX0042</SN_Analyzer></Config_Unit></Data>")
+        Ecrit("data/studiel/shock/shock.xml", "<history_shocks><shock>05/03/2024 choc 12g</shock></history_shocks>")
+        Mesure(1, "0.45", "0.05", 1, #2024-03-05 09:10:00#, "3 7 2")
+        Mesure(2, "1.8", "0.2", 0, #2024-04-10 10:00:00#, "5 6 9 4")
+        Mesure(3, "0.9", "0.1", 2, #2024-05-20 11:30:00#, "1 2")
+        Ecrit("data/norvito/files/Dupont.xml", Dossier("Dupont", "Lyon", "<Ud id=""1""><Local>Salon</Local><Zone>A</Zone><Element>Mur</Element><Statut>à mesurer</Statut><Mesures><Mesure Id=""1""/><Mesure Id=""2""/></Mesures></Ud>"))
+        Ecrit("data/norvito/files/Martin.xml", Dossier("Martin", "Nice", "<Ud id=""1""><Local>Cuisine</Local><Element>Porte</Element><Statut>à mesurer</Statut><Mesures><Mesure Id=""3""/></Mesures></Ud>"))
+        Environment.SetEnvironmentVariable("PELTEVO_ANALYSEUR", analyseur)
+        Environment.SetEnvironmentVariable("PELTEVO_WIFI", Nothing)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        PelteVo.Echange_FENX.MdpAcces = "<ACCESS_PASSWORD>"
+        Environment.SetEnvironmentVariable("PELTEVO_ANALYSEUR", Nothing)
+        If Directory.Exists(analyseur) Then Directory.Delete(analyseur, True)
+    End Sub
+
+    Private Function Ecrit(chemin As String, texte As String) As String
+        Dim f As String = Path.Combine(analyseur, chemin)
+        Directory.CreateDirectory(Path.GetDirectoryName(f))
+        File.WriteAllText(f, texte)
+        Return f
+    End Function
+
+    Private Shared Function Dossier(nom As String, lieu As String, uds As String) As String
+        Return "<Dossier><Informations><Date>01-06-2024 09:05:00</Date><Nom>" & nom & "</Nom><Localisation>" & lieu & "</Localisation></Informations><Uds>" & uds & "</Uds></Dossier>"
+    End Function
+
+    ' Une mesure au format XML de l'analyseur (comme tests/Analyseur.Tests).
+    Private Sub Mesure(id As Integer, valeur As String, sigma As String, decision As Integer, debut As Date, spectre As String)
+        Dim f As String = Ecrit("data/cantor/data/measure/measure_" & id.ToString("000000"),
+            "<t><i a=""id"">" & id & "</i><t a=""instrument""/><t a=""acqConditions""/><t a=""customData""/>" &
+            "<t a=""detectionResult""><d a=""value"">" & valeur & "</d><d a=""sigma"">" & sigma & "</d><i a=""decision"">" & decision & "</i></t>" &
+            "<t a=""spectrumInformation""><td a=""startDate"">" & debut.ToString("yyyy:MM:dd'T'HH:mm:ss.fff") & "</td><tp a=""duration"">3.5</tp>" &
+            "<tp a=""liveTime"">3.25</tp><d a=""evChannel"">10.5</d><d a=""offset"">-2</d></t><v a=""spectrum"">" & spectre & "</v></t>")
+        File.SetLastWriteTime(f, debut.AddHours(2))
+    End Sub
+
+    ' Le clic de l'utilisateur sur un contrôle (PictureBox, bouton...), par son gestionnaire.
+    Private Shared Sub Clique(c As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+        Application.DoEvents()
+    End Sub
+
+    ' Coche tout dans listeDossierToImport, donne le mot de passe à motdepasse, valide.
+    Private Shared Sub Valide(f As Form, Optional mdp As String = MotDePasse)
+        If TypeOf f Is PelteVo.listeDossierToImport Then
+            Dim l As CheckedListBox = CType(f, PelteVo.listeDossierToImport).CheckedListBox1
+            For i As Integer = 0 To l.Items.Count - 1
+                l.SetItemChecked(i, True)
+            Next
+        ElseIf TypeOf f Is PelteVo.motdepasse Then
+            CType(f, PelteVo.motdepasse).TextBox1.Text = mdp
+        End If
+        f.DialogResult = DialogResult.OK
+        f.Close()
+    End Sub
+
+    ' Le contenu en clair d'un .fex du dossier des dossiers.
+    Private Shared Function Clair(fex As String) As XmlDocument
+        Dim doc As New XmlDocument
+        doc.LoadXml(New renmeNix.Outils().AES_Decrypt(File.ReadAllText(fex), "FILE_ENCRYPTION_KEY"))
+        Return doc
+    End Function
+
+    <Fact>
+    Public Sub J14_ImportDesDossiersDeLAnalyseur()
+        Using p As New Programme("type analyseur=FEnX" & vbLf & "importation spectres=OUI")
+            ' Analyseur non vérifié : le menu refuse (id185).
+            p.Accueil.ImporterDepuisLanalyseurToolStripMenuItem.PerformClick()
+            Assert.Single(p.Boites.Textes)
+            Clique(p.Accueil.PictureBoxLogoConnexion)
+            Assert.Equal("0042", p.Accueil.nomFenxConnecte.Text)
+            p.Boites.Dialogue = Sub(f) Valide(f)
+            p.Accueil.ImporterDepuisLanalyseurToolStripMenuItem.PerformClick()
+            Assert.Contains(p.Boites.Textes, Function(t) t.Contains("choc 12g"))
+            Assert.Equal({"Dupont.fex", "Martin.fex"}, Directory.GetFiles(p.Dossiers).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
+            Dim d As XmlDocument = Clair(Path.Combine(p.Dossiers, "Dupont.fex"))
+            Assert.Equal("0042", d.SelectSingleNode("/Dossier/Informations/NumeroSerie").InnerText)
+            Assert.Equal("1,8", d.SelectSingleNode("//Mesure[@Id='2']/Concentration").InnerText)
+            Assert.StartsWith("5,6,9,4", d.SelectSingleNode("//Mesure[@Id='2']/spectre").InnerText)
+            Dim lv As ListView = PelteVo.My.MyProject.Forms.frmListeDossiersMesures.lvDossiers
+            Assert.Equal("Dupont Martin", String.Join(" ", lv.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).OrderBy(Function(t) t)))
+        End Using
+    End Sub
+
+End Class
