@@ -84,6 +84,7 @@ Partial Module Module1
         ' Columns take their index from the order of Add. The trailing numbers record those
         ' indexes, so inserting a column shifts every index after it.
         With NewFrmMesures.dgvMesures
+            .AllowUserToAddRows = False ' avant les colonnes : Mono ne dimensionne pas une colonne AllCells sur la ligne d'ajout
             .Columns.Add(ImpSel)       '0
             .Columns.Add(ImpZn)        '1
             .Columns.Add(ImpUd)        '2 numUd

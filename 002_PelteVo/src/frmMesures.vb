@@ -62,7 +62,7 @@ Public Class frmMesures
         End With
         'definition des menus contextuels
         With menuclicdroit.Items
-            .Item("itemmodifier").Text = Resources.GetString("id168").ToString
+            .Item("ItemModifier").Text = Resources.GetString("id168").ToString
             .Item("supprimeLigne").Text = Resources.GetString("id169").ToString
         End With
         creeDgvMesures(CheckBoxavantTrx.Checked)

@@ -23,8 +23,8 @@ Public Class MesuresJobsTests
         Mesure(1, "0.45", "0.05", 1, #2024-03-05 09:10:00#, "3 7 2")
         Mesure(2, "1.8", "0.2", 0, #2024-04-10 10:00:00#, "5 6 9 4")
         Mesure(3, "0.9", "0.1", 2, #2024-05-20 11:30:00#, "1 2")
-        Ecrit("data/norvito/files/Dupont.xml", Dossier("Dupont", "Lyon", "<Ud id=""1""><Local>Salon</Local><Zone>A</Zone><Element>Mur</Element><Statut>à mesurer</Statut><Mesures><Mesure Id=""1""/><Mesure Id=""2""/></Mesures></Ud>"))
-        Ecrit("data/norvito/files/Martin.xml", Dossier("Martin", "Nice", "<Ud id=""1""><Local>Cuisine</Local><Element>Porte</Element><Statut>à mesurer</Statut><Mesures><Mesure Id=""3""/></Mesures></Ud>"))
+        Ecrit("data/norvito/files/Dupont.xml", Dossier("Dupont", "Lyon", "<Ud id=""1""><Local>Salon</Local><Zone>A</Zone><Element>Mur</Element><Statut>à mesurer</Statut><Mesures><Mesure Id=""1""><Resultat>Négative</Resultat></Mesure><Mesure Id=""2""><Resultat>Positive</Resultat></Mesure></Mesures></Ud>"))
+        Ecrit("data/norvito/files/Martin.xml", Dossier("Martin", "Nice", "<Ud id=""1""><Local>Cuisine</Local><Element>Porte</Element><Statut>à mesurer</Statut><Mesures><Mesure Id=""3""><Resultat>Indéterminée</Resultat></Mesure></Mesures></Ud>"))
         Environment.SetEnvironmentVariable("PELTEVO_ANALYSEUR", analyseur)
         Environment.SetEnvironmentVariable("PELTEVO_WIFI", Nothing)
     End Sub
@@ -83,24 +83,107 @@ Public Class MesuresJobsTests
         Return doc
     End Function
 
+    ' J14 : vérification manuelle de l'analyseur, puis import de tous ses dossiers.
+    Private Shared Sub ImporteDeLAnalyseur(p As Programme)
+        Clique(p.Accueil.PictureBoxLogoConnexion)
+        p.Boites.Dialogue = Sub(f) Valide(f)
+        p.Accueil.ImporterDepuisLanalyseurToolStripMenuItem.PerformClick()
+        p.Boites.Dialogue = Nothing
+    End Sub
+
+    Private Shared ReadOnly Property Liste As PelteVo.frmListeDossiersMesures
+        Get
+            Return PelteVo.My.MyProject.Forms.frmListeDossiersMesures
+        End Get
+    End Property
+
+    ' Un clic sur un dossier de la liste puis sur un article de son menu.
+    Private Shared Sub Choisit(nom As String, article As ToolStripMenuItem)
+        Dim i As ListViewItem = Liste.lvDossiers.Items.Cast(Of ListViewItem).First(Function(x) x.Text = nom)
+        i.Selected = True
+        i.Focused = True
+        article.PerformClick()
+        Application.DoEvents()
+    End Sub
+
     <Fact>
     Public Sub J14_ImportDesDossiersDeLAnalyseur()
         Using p As New Programme("type analyseur=FEnX" & vbLf & "importation spectres=OUI")
             ' Analyseur non vérifié : le menu refuse (id185).
             p.Accueil.ImporterDepuisLanalyseurToolStripMenuItem.PerformClick()
             Assert.Single(p.Boites.Textes)
-            Clique(p.Accueil.PictureBoxLogoConnexion)
+            ImporteDeLAnalyseur(p)
             Assert.Equal("0042", p.Accueil.nomFenxConnecte.Text)
-            p.Boites.Dialogue = Sub(f) Valide(f)
-            p.Accueil.ImporterDepuisLanalyseurToolStripMenuItem.PerformClick()
             Assert.Contains(p.Boites.Textes, Function(t) t.Contains("choc 12g"))
             Assert.Equal({"Dupont.fex", "Martin.fex"}, Directory.GetFiles(p.Dossiers).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
             Dim d As XmlDocument = Clair(Path.Combine(p.Dossiers, "Dupont.fex"))
             Assert.Equal("0042", d.SelectSingleNode("/Dossier/Informations/NumeroSerie").InnerText)
             Assert.Equal("1,8", d.SelectSingleNode("//Mesure[@Id='2']/Concentration").InnerText)
             Assert.StartsWith("5,6,9,4", d.SelectSingleNode("//Mesure[@Id='2']/spectre").InnerText)
-            Dim lv As ListView = PelteVo.My.MyProject.Forms.frmListeDossiersMesures.lvDossiers
-            Assert.Equal("Dupont Martin", String.Join(" ", lv.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).OrderBy(Function(t) t)))
+            Assert.Equal("Dupont Martin", String.Join(" ", Liste.lvDossiers.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).OrderBy(Function(t) t)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J15_ImportDesDossiersDeLaCarteSD()
+        ' La carte SD : studiel\dossiers, studiel\config, studiel\shock et cantor\data\measure.
+        Dim carte As String = Path.Combine(analyseur, "carte")
+        For Each d As String In {"studiel/config", "studiel/shock", "cantor/data/measure"}
+            Directory.CreateDirectory(Path.Combine(carte, d))
+            For Each f As String In Directory.GetFiles(Path.Combine(analyseur, "data", d))
+                File.Copy(f, Path.Combine(carte, d, Path.GetFileName(f)))
+            Next
+        Next
+        Directory.CreateDirectory(Path.Combine(carte, "studiel/dossiers"))
+        For Each f As String In Directory.GetFiles(Path.Combine(analyseur, "data/norvito/files"))
+            File.Copy(f, Path.Combine(carte, "studiel/dossiers", Path.GetFileName(f)))
+        Next
+        Using p As New Programme("type analyseur=")
+            ' Modèle non choisi (fenêtre typeFenx fermée) : refusé (id179).
+            PelteVo.Module1.CurrentAnalyseur = PelteVo.typeAnalyseur.NC
+            p.Accueil.ImporterDepuisLaCarteSDToolStripMenuItem.PerformClick()
+            Assert.Single(p.Boites.Textes)
+            Assert.Empty(Directory.GetFiles(p.Dossiers))
+        End Using
+        ' Le dossier choisi la dernière fois (chemin parcourir) sert quand le choix est fermé.
+        Using p As New Programme("type analyseur=FEnX" & vbLf & "chemin parcourir=" & Path.Combine(carte, "studiel/dossiers"))
+            p.Boites.Dialogue = Sub(f) Valide(f)
+            p.Accueil.ImporterDepuisLaCarteSDToolStripMenuItem.PerformClick()
+            Assert.Contains(p.Boites.Textes, Function(t) t.Contains("choc 12g"))
+            Assert.Equal({"Dupont.fex", "Martin.fex"}, Directory.GetFiles(p.Dossiers).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
+            Dim d As XmlDocument = Clair(Path.Combine(p.Dossiers, "Martin.fex"))
+            Assert.Equal("0042 FENX", d.SelectSingleNode("/Dossier/Informations/NumeroSerie").InnerText & " " & d.SelectSingleNode("/Dossier/Informations/Appareil").InnerText)
+            Assert.Equal(#2024-05-20 11:30:00#, Date.Parse(d.SelectSingleNode("//Mesure[@Id='3']/Date").InnerText))
+            Assert.Equal(2, Liste.lvDossiers.Items.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J16_ListeOuvertureEtSuppressionDesDossiers()
+        Using p As New Programme("type analyseur=FEnX")
+            ' Aucun dossier : la liste est vide, l'ouverture refusée (id058).
+            p.Accueil.ListeDesFichiersDeMesuresExistantsToolStripMenuItem.PerformClick()
+            Assert.Empty(Liste.lvDossiers.Items)
+            Liste.OuvrirToolStripMenuItem.PerformClick()
+            Assert.Single(p.Boites.Textes)
+            ImporteDeLAnalyseur(p)
+            p.Accueil.ListeDesFichiersDeMesuresExistantsToolStripMenuItem.PerformClick()
+            Dim lignes = Liste.lvDossiers.Items.Cast(Of ListViewItem).Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(x) x.Text)))
+            Assert.Equal({"Dupont|Lyon|2024/06/01|1|2", "Martin|Nice|2024/06/01|1|1"}, lignes.OrderBy(Function(l) l))
+            ' Suppression refusée puis acceptée : le .fex part avec la ligne.
+            p.Boites.Reponse = DialogResult.No
+            Choisit("Martin", Liste.SupprimerToolStripMenuItem)
+            Assert.True(File.Exists(Path.Combine(p.Dossiers, "Martin.fex")))
+            p.Boites.Reponse = DialogResult.Yes
+            Choisit("Martin", Liste.SupprimerToolStripMenuItem)
+            Assert.False(File.Exists(Path.Combine(p.Dossiers, "Martin.fex")))
+            Assert.Single(Liste.lvDossiers.Items)
+            ' Ouverture : frmMesures reçoit les mesures du dossier.
+            Choisit("Dupont", Liste.ToolStripMenuItem1)
+            Dim m As PelteVo.frmMesures = PelteVo.Module1.NewFrmMesures
+            Assert.Equal("Dupont Lyon 0042", m.nomDossierLu.Text & " " & m.localisation.Text & " " & m.NumserieAnalyseur.Text.Split(" "c).Last)
+            Assert.Equal({"1|Salon|Mur|0,45", "2|Salon|Mur|1,80"}, m.dgvMesures.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("num").Value & "|" & r.Cells("local").Value & "|" & r.Cells("élément").Value & "|" & r.Cells("teneur").Value))
+            Assert.Equal({"Dupont.fex"}, Directory.GetFiles(p.Dossiers).Select(Function(f) Path.GetFileName(f)))
         End Using
     End Sub
 
