@@ -76,6 +76,25 @@ Public Class MesuresJobsTests
         f.Close()
     End Sub
 
+    ' Une réponse tapée dans une InputBox, puis OK.
+    Private Shared Sub Repond(f As Form, texte As String)
+        Dim t As Control = f
+        While Not TypeOf t Is TextBox
+            t = t.Controls.Cast(Of Control).FirstOrDefault(Function(c) TypeOf c Is TextBox OrElse c.Controls.Count > 0)
+        End While
+        t.Text = texte
+        f.AcceptButton.PerformClick()
+    End Sub
+
+    ' Un événement de la grille de mesures (CellClick, CellDoubleClick, CellMouseClick) sur une cellule.
+    Private Shared Sub Cellule(g As DataGridView, evenement As String, ligne As Integer, colonne As String)
+        g.CurrentCell = g.Rows(ligne).Cells(colonne)
+        Dim c As Integer = g.Columns(colonne).Index
+        Dim e As Object = If(evenement = "CellMouseClick", New DataGridViewCellMouseEventArgs(c, ligne, 1, 1, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)), New DataGridViewCellEventArgs(c, ligne))
+        GetType(DataGridView).GetMethod("On" & evenement, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {e})
+        Application.DoEvents()
+    End Sub
+
     ' Le contenu en clair d'un .fex du dossier des dossiers.
     Private Shared Function Clair(fex As String) As XmlDocument
         Dim doc As New XmlDocument
@@ -184,6 +203,56 @@ Public Class MesuresJobsTests
             Assert.Equal("Dupont Lyon 0042", m.nomDossierLu.Text & " " & m.localisation.Text & " " & m.NumserieAnalyseur.Text.Split(" "c).Last)
             Assert.Equal({"1|Salon|Mur|0,45", "2|Salon|Mur|1,80"}, m.dgvMesures.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("num").Value & "|" & r.Cells("local").Value & "|" & r.Cells("élément").Value & "|" & r.Cells("teneur").Value))
             Assert.Equal({"Dupont.fex"}, Directory.GetFiles(p.Dossiers).Select(Function(f) Path.GetFileName(f)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J17_RevueDesMesuresEtSpectre()
+        Using p As New Programme("type analyseur=FEnX" & vbLf & "importation spectres=OUI")
+            ImporteDeLAnalyseur(p)
+            Choisit("Dupont", Liste.OuvrirToolStripMenuItem)
+            Dim m As PelteVo.frmMesures = PelteVo.Module1.NewFrmMesures
+            Dim g As DataGridView = m.dgvMesures
+            ' Spectre de la mesure 2 (double-clic sur son numéro).
+            Cellule(g, "CellDoubleClick", 1, "num")
+            Assert.StartsWith("5,6,9,4,", g.Rows(1).Cells("spectre").Value)
+            Dim s As Form = PelteVo.Module1.NewFrmSpectre
+            Assert.Equal("Spectre de la mesure 2", s.Text)
+            Using b As New Bitmap(s.Width, s.Height)
+                s.DrawToBitmap(b, New Rectangle(0, 0, s.Width, s.Height))
+                Assert.True(Enumerable.Range(0, b.Width).Any(Function(x) b.GetPixel(x, b.Height \ 2).ToArgb = Color.Blue.ToArgb), "courbe du spectre")
+            End Using
+            ' Local changé par la liste de choix.
+            g.CurrentCell = g.Rows(0).Cells("local")
+            p.Boites.Dialogue = Sub(f)
+                                    Dim l As PelteVo.frmListechoix = CType(f, PelteVo.frmListechoix)
+                                    l.ListBox1.SelectedItem = "Cuisine"
+                                    l.TextBox1.Text = l.ListBox1.Text
+                                    l.Button1.PerformClick()
+                                End Sub
+            m.ItemModifier.PerformClick()
+            Assert.Equal("Cuisine", g.Rows(0).Cells("local").Value)
+            ' Teneur corrigée (InputBox) : au-dessus du seuil, le résultat devient positif.
+            p.Boites.Dialogue = Sub(f) Repond(f, "2.5")
+            Cellule(g, "CellDoubleClick", 0, "teneur")
+            Assert.Equal("2,50", g.Rows(0).Cells("teneur").Value)
+            Assert.Equal("Positif", g.Rows(0).Cells("résultat").ToolTipText)
+            ' Précision corrigée, copie de la teneur dans le presse-papiers.
+            p.Boites.Dialogue = Sub(f) Repond(f, "0.3")
+            Cellule(g, "CellDoubleClick", 0, "précision")
+            Assert.Equal("0,30", g.Rows(0).Cells("précision").Value)
+            Cellule(g, "CellClick", 1, "teneur")
+            Assert.Equal("1,80", Clipboard.GetText())
+            ' Avant travaux : état, dégradation et résultat cachés.
+            m.CheckBoxavantTrx.Checked = True
+            Assert.False(g.Columns("résultat").Visible)
+            ' Suppression d'une ligne (croix), refusée puis confirmée.
+            p.Boites.Reponse = DialogResult.No
+            Cellule(g, "CellMouseClick", 1, "selection")
+            Assert.Equal(2, g.Rows.Count)
+            p.Boites.Reponse = DialogResult.Yes
+            Cellule(g, "CellMouseClick", 1, "selection")
+            Assert.Equal("1", g.Rows.Cast(Of DataGridViewRow).Single.Cells("num").Value)
         End Using
     End Sub
 
