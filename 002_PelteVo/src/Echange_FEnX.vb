@@ -1247,9 +1247,9 @@ Module Echange_FENX
                             End If
                         ElseIf el.Name = "d" AndAlso el.HasAttributes Then
                             If el.FirstAttribute.Name = "a" And el.FirstAttribute.Value = "sigma" Then
-                                uneMesure.sigma = CDbl(el.Value).ToString("f2")
+                                uneMesure.sigma = Val(el.Value).ToString("f2")
                             ElseIf el.FirstAttribute.Name = "a" And el.FirstAttribute.Value = "value" Then
-                                uneMesure.concentration = CDbl(el.Value).ToString("f2")
+                                uneMesure.concentration = Val(el.Value).ToString("f2")
                             End If
                         End If
                     Next
@@ -1268,7 +1268,7 @@ Module Echange_FENX
                         If element.Name = "tp" AndAlso element.HasAttributes Then
                             If element.FirstAttribute.Name = "a" And element.FirstAttribute.Value = "liveTime" Then
                                 ' liveTime is scaled by 1,000,000, so 0.25 becomes 250000.
-                                uneMesure.livetime = CDbl(element.Value) * 1000000
+                                uneMesure.livetime = Val(element.Value) * 1000000
                             End If
 
                         ElseIf element.Name = "td" AndAlso element.HasAttributes Then

@@ -256,4 +256,42 @@ Public Class MesuresJobsTests
         End Using
     End Sub
 
+    ' Les lignes de frmMesures : numéro, teneur, résultat (info-bulle), spectre présent.
+    Private Shared Function Lignes() As String()
+        Return PelteVo.Module1.NewFrmMesures.dgvMesures.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells("num").Value, r.Cells("teneur").Value, r.Cells("résultat").ToolTipText, r.Cells("spectre").Value)).ToArray
+    End Function
+
+    <Fact>
+    Public Sub J18_MesuresDirectesParDatesDeLAnalyseurEtDeLaCarte()
+        Using p As New Programme("type analyseur=FEnX" & vbLf & "importation spectres=OUI" & vbLf & "chemin parcourir=" & Path.Combine(analyseur, "data/cantor/data/measure"))
+            Clique(p.Accueil.PictureBoxLogoConnexion)
+            Dim fait As Boolean
+            ' Dates lues sur l'analyseur, début ramené au 1er avril ; mot de passe faux : sans spectres.
+            p.Boites.Dialogue = Sub(f)
+                                    If TypeOf f Is PelteVo.motdepasse Then Valide(f, "faux") : Exit Sub
+                                    If fait Then Exit Sub
+                                    fait = True
+                                    Dim d As PelteVo.frmImportMesuresDirectes = CType(f, PelteVo.frmImportMesuresDirectes)
+                                    d.Button3.PerformClick()
+                                    Assert.Equal(#2024-05-20 11:30:00#, d.DateTimePicker2.Value)
+                                    d.DateTimePicker1.Value = #2024-04-01#
+                                    ' Posté : le mot de passe demandé ensuite passe par un nouveau tic des Boites.
+                                    d.BeginInvoke(New Action(AddressOf d.Button1.PerformClick))
+                                End Sub
+            p.Accueil.DepuisLanalyseurToolStripMenuItem.PerformClick()
+            Assert.Equal({"2|1,80|Positif|", "3|0,90|Indéterminé|"}, Lignes())
+            Assert.Equal("Mesures directes", PelteVo.Module1.NewFrmMesures.mesuresDirectesLabel.Text)
+            ' Carte SD (dossier de chemin parcourir) : dates des fichiers, toutes les mesures.
+            fait = False
+            p.Boites.Dialogue = Sub(f)
+                                    If fait Then Exit Sub
+                                    fait = True
+                                    CType(f, PelteVo.frmImportMesuresDirectes).Button1.PerformClick()
+                                End Sub
+            p.Accueil.DepuisLaCarteSDToolStripMenuItem.PerformClick()
+            Assert.Equal({"1|0,45|Négatif|", "2|1,80|Positif|", "3|0,90|Indéterminé|"}, Lignes())
+            Assert.Equal("20/05/2024", PelteVo.Module1.NewFrmMesures.dgvMesures.Rows(2).Cells("date").Value)
+        End Using
+    End Sub
+
 End Class
