@@ -551,8 +551,8 @@ Module Echange_FENX
             tableDust = New DataTable
 
             tableDust.Columns.Add("Delete", Type.GetType("System.String"))
-            tableDust.Columns.Add("Num", Type.GetType("System.String"))
-            tableDust.Columns.Add("Date", Type.GetType("System.String"))
+            tableDust.Columns.Add("num", Type.GetType("System.String"))
+            tableDust.Columns.Add("date", Type.GetType("System.String"))
             tableDust.Columns.Add("Concentration", Type.GetType("System.Double"))
             tableDust.Columns.Add("Sigma", Type.GetType("System.Double"))
             tableDust.Columns.Add("Commentaires", Type.GetType("System.String"))

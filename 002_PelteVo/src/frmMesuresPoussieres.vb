@@ -2,7 +2,7 @@
 Public Class frmMesuresPoussieres
     Inherits Form
 
-    Friend WithEvents dgvPoussieres As New DataGridView With {.Dock = DockStyle.Fill}
+    Friend WithEvents dgvPoussieres As New DataGridView With {.Dock = DockStyle.Fill, .AllowUserToAddRows = False}
     Friend WithEvents btnActualiser As New Button With {.Dock = DockStyle.Bottom}
 
     Public Sub New()

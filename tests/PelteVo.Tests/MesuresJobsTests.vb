@@ -25,6 +25,10 @@ Public Class MesuresJobsTests
         Mesure(3, "0.9", "0.1", 2, #2024-05-20 11:30:00#, "1 2")
         Ecrit("data/norvito/files/Dupont.xml", Dossier("Dupont", "Lyon", "<Ud id=""1""><Local>Salon</Local><Zone>A</Zone><Element>Mur</Element><Statut>à mesurer</Statut><Mesures><Mesure Id=""1""><Resultat>Négative</Resultat></Mesure><Mesure Id=""2""><Resultat>Positive</Resultat></Mesure></Mesures></Ud>"))
         Ecrit("data/norvito/files/Martin.xml", Dossier("Martin", "Nice", "<Ud id=""1""><Local>Cuisine</Local><Element>Porte</Element><Statut>à mesurer</Statut><Mesures><Mesure Id=""3""><Resultat>Indéterminée</Resultat></Mesure></Mesures></Ud>"))
+        Ecrit("data/studiel/dust/dustcount", "2")
+        For Each x In {({"0007", "2024-05-20 11:30:00", "12.5", "1.5"}), ({"0008", "2024-05-21 09:00:00", "3.25", "0.5"})}
+            Ecrit("data/studiel/dust/" & x(0) & ".xml", "<Dust><Date>" & x(1) & "</Date><Mesure 1><Concentration>1</Concentration></Mesure 1><Moyenne><Concentration>" & x(2) & "</Concentration><Sigma>" & x(3) & "</Sigma><Resultat>POSITIVE</Resultat></Moyenne></Dust>")
+        Next
         Environment.SetEnvironmentVariable("PELTEVO_ANALYSEUR", analyseur)
         Environment.SetEnvironmentVariable("PELTEVO_WIFI", Nothing)
     End Sub
@@ -291,6 +295,26 @@ Public Class MesuresJobsTests
             p.Accueil.DepuisLaCarteSDToolStripMenuItem.PerformClick()
             Assert.Equal({"1|0,45|Négatif|", "2|1,80|Positif|", "3|0,90|Indéterminé|"}, Lignes())
             Assert.Equal("20/05/2024", PelteVo.Module1.NewFrmMesures.dgvMesures.Rows(2).Cells("date").Value)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J20_PoussieresImporteesPuisEnCsv()
+        Using p As New Programme("type analyseur=FEnX")
+            ' Analyseur non vérifié : refusé (id185), pas de fenêtre.
+            p.Accueil.IMmporterLesMesuresDePoussièresToolStripMenuItem.PerformClick()
+            Assert.Single(p.Boites.Textes)
+            Clique(p.Accueil.PictureBoxLogoConnexion)
+            p.Accueil.IMmporterLesMesuresDePoussièresToolStripMenuItem.PerformClick()
+            Dim g As DataGridView = PelteVo.My.MyProject.Forms.frmMesuresPoussieres.dgvPoussieres
+            Assert.Equal({"0008|3,25|0,5", "0007|12,5|1,5"}, g.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells("num").Value, r.Cells("Concentration").FormattedValue, r.Cells("Sigma").FormattedValue)))
+            PelteVo.My.MyProject.Forms.frmMesuresPoussieres.btnActualiser.PerformClick()
+            Assert.Equal(2, g.Rows.Count)
+            Assert.Empty(Directory.GetFiles(Path.Combine(p.Dossiers, "Poussières"), "*.xml"))
+            p.Boites.Reponse = DialogResult.No
+            p.Accueil.EnregistreLesMesuresPoussièresAuFormatCSVToolStripMenuItem.PerformClick()
+            Dim csv As String = Directory.GetFiles(Path.Combine(p.Dossiers, "Poussières"), "Export_Poussières_*.csv").Single
+            Assert.Equal("num;date;Concentration;Sigma;Commentaires|0008;21/05/2024 09:00;3,25;0,5;|0007;20/05/2024 11:30;12,5;1,5;", String.Join("|", File.ReadAllLines(csv)))
         End Using
     End Sub
 
