@@ -248,32 +248,44 @@ Partial Module Module1
     Public Sub EnregistrerMesuresAuFormatXML_FEX(typeMesures As typesMesures)
         If NewFrmMesures Is Nothing Then Exit Sub
         Dim f As frmMesures = NewFrmMesures
-        Dim fichier As String = ChemDossiers & "\" & f.nomDossierLu.Text & ".xml"
+        ' Les mesures directes n'ont pas de nom de dossier : elles prennent le libellé id023 et l'heure.
+        Dim directes As Boolean = f.mesuresDirectesLabel.Text = Resources.GetString("id023").ToString
+        Dim nom As String = If(f.nomDossierLu.Text <> "", f.nomDossierLu.Text, Resources.GetString("id023").ToString & " " & Now.ToString("yyyy-MM-dd HH-mm"))
+        Dim fichier As String = ChemDossiers & "\" & nom & ".xml"
         Try
+            ' typeMesures et imgResult (codes de l'analyseur), dates en français : ce que relisent
+            ' actualiseListeDossiersMesures et lectureDesMesuresDirectesDuFichier.
             Dim doc As New XDocument(New XElement("Fenx",
-                New XElement("Informations", New XAttribute("typeMesures", typeMesures.ToString),
-                    New XElement("Date", Now.ToString("d", MyCultureInfoFr)), New XElement("Nom", f.nomDossierLu.Text),
+                New XElement("Informations", New XAttribute("typeMesures", If(directes, "Mesures directes", "Mesures indexées")),
+                    New XElement("Date", Now.ToString("d", MyCultureInfoFr)), New XElement("Nom", nom),
                     New XElement("Localisation", f.localisation.Text), New XElement("NumeroSerie", f.NumserieAnalyseur.Text.Substring(f.NumserieAnalyseur.Text.IndexOf(":") + 1).Trim),
                     New XElement("Appareil", f.typeFenx.Text)),
                 New XElement("Mesures", f.dgvMesures.Rows.Cast(Of DataGridViewRow).Select(Function(r) New XElement("Mesure",
-                    New XAttribute("numMesure", texteCellule(r, "num")), New XAttribute("imgResult", r.Cells("résultat").ToolTipText & ""),
+                    New XAttribute("numMesure", texteCellule(r, "num")), New XAttribute("imgResult", codeResultat(r.Cells("résultat").ToolTipText & "")),
                     New XElement("Local", texteCellule(r, "local")), New XElement("Zone", texteCellule(r, "zone")),
                     New XElement("Element", texteCellule(r, "élément")), New XElement("Substrat", texteCellule(r, "substrat")),
                     New XElement("Revetement", texteCellule(r, "revetement")), New XElement("Etat", texteCellule(r, "état")),
                     New XElement("Degradation", texteCellule(r, "dégradation")), New XElement("Concentration", texteCellule(r, "teneur")),
                     New XElement("Precision", texteCellule(r, "précision")), New XElement("Spectre", texteCellule(r, "spectre")),
                     New XElement("EvChannel", texteCellule(r, "Evchannel")), New XElement("Offset", texteCellule(r, "Offset")),
-                    New XElement("Date", texteCellule(r, "date")))))))
+                    If(texteCellule(r, "date") = "", Nothing, New XElement("Date", Date.Parse(texteCellule(r, "date"), CurrentCultureInfo).ToString("g", MyCultureInfoFr))))))))
             doc.Save(fichier)
             If typeMesures = typesMesures.mesuresDirectesFormatFEX Or typeMesures = typesMesures.mesuresIndexeesFormatFEX Then
-                crypteFichier(fichier, ".fex", True)
+                crypteFichier(fichier, ".fex", True, Not XmlDirect)
             Else
-                MessageBox.Show(String.Format(Resources.GetString("id107").ToString, fichier), NomApp, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show(Resources.GetString("id127").ToString & " " & fichier, NomApp, MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
         Catch ex As Exception
-            MessageBox.Show(String.Format(Resources.GetString("id102").ToString, ex.Message), NomApp, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(ex.Message, NomApp, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
+
+    ' Code de résultat de l'analyseur pour le texte de l'info-bulle (Positif = POSITIVE...)
+    Private Function codeResultat(texte As String) As String
+        Dim codes As String() = {"POSITIVE", "NEGATIVE", "UNDETERMINED"}
+        Dim i As Integer = Array.IndexOf({Resources.GetString("id019").ToString, Resources.GetString("id020").ToString, Resources.GetString("id021").ToString}, texte)
+        Return If(i >= 0, codes(i), texte)
+    End Function
 
     ' Texte d'une cellule de la ligne ("" si la colonne ou la valeur manque)
     Private Function texteCellule(ligne As DataGridViewRow, colonne As String) As String
@@ -281,14 +293,14 @@ Partial Module Module1
         Return If(ligne.Cells(colonne).Value, "").ToString
     End Function
 
-    ''' <summary>Enregistre les colonnes texte de dgvMesures en CSV (séparateur ;) dans ChemDossiers.</summary>
+    ''' <summary>Enregistre les colonnes texte visibles de dgvMesures en CSV (séparateur ;) dans ChemDossiers.</summary>
     Public Sub enregistreMesuresAuFormatCsv()
         If NewFrmMesures Is Nothing OrElse NewFrmMesures.dgvMesures.Rows.Count = 0 Then
             MessageBox.Show(Resources.GetString("id125").ToString, NomApp, MessageBoxButtons.OK)
             Exit Sub
         End If
         Dim dgv As DataGridView = NewFrmMesures.dgvMesures
-        Dim colonnes As List(Of DataGridViewColumn) = dgv.Columns.Cast(Of DataGridViewColumn).Where(Function(c) TypeOf c Is DataGridViewTextBoxColumn).OrderBy(Function(c) c.DisplayIndex).ToList
+        Dim colonnes As List(Of DataGridViewColumn) = dgv.Columns.Cast(Of DataGridViewColumn).Where(Function(c) TypeOf c Is DataGridViewTextBoxColumn AndAlso c.Visible).OrderBy(Function(c) c.DisplayIndex).ToList
         Dim sb As New StringBuilder(String.Join(";", colonnes.Select(Function(c) c.Name)) & vbCrLf)
         For Each r As DataGridViewRow In dgv.Rows
             sb.Append(String.Join(";", colonnes.Select(Function(c) texteCellule(r, c.Name)))).Append(vbCrLf)

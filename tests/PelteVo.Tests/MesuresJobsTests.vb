@@ -318,4 +318,44 @@ Public Class MesuresJobsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub J22_MesuresEnXmlCsvEtFex()
+        Using p As New Programme("type analyseur=FEnX")
+            ' Aucune fenêtre de mesures : CSV refusé (id125).
+            p.Accueil.EnregistrerAuFormatCSVToolStripMenuItem.PerformClick()
+            Assert.Equal({"Aucune mesure"}, p.Boites.Textes)
+            ImporteDeLAnalyseur(p)
+            Choisit("Dupont", Liste.OuvrirToolStripMenuItem)
+            p.Accueil.EnregistrerAuFormatXmlToolStripMenuItem.PerformClick()
+            Dim x As XElement = XElement.Load(Path.Combine(p.Dossiers, "Dupont.xml"))
+            Assert.Equal("Mesures indexées|Dupont|Lyon|0042", String.Join("|", x.Element("Informations").Attribute("typeMesures").Value, x.Element("Informations").Element("Nom").Value, x.Element("Informations").Element("Localisation").Value, x.Element("Informations").Element("NumeroSerie").Value))
+            Assert.Equal({"1 NEGATIVE Salon Mur 0,45", "2 POSITIVE Salon Mur 1,80"}, x.Element("Mesures").Elements.Select(Function(m) String.Join(" ", m.Attribute("numMesure").Value, m.Attribute("imgResult").Value, m.Element("Local").Value, m.Element("Element").Value, m.Element("Concentration").Value)))
+            p.Accueil.EnregistrerAuFormatCSVToolStripMenuItem.PerformClick()
+            Dim csv As String() = File.ReadAllLines(Directory.GetFiles(p.Dossiers, "Mesures_Dupont-*.csv").Single)
+            Assert.Equal(3, csv.Length)
+            Assert.StartsWith("num;numUd;local;niveau;zone;élément;substrat;revetement;état;dégradation;teneur;précision;hauteur;observations;date;livetime", csv(0))
+            Assert.StartsWith("2;1;Salon;;A;Mur;;;;;1,80;", csv(2))
+            ' Mesures directes de l'analyseur enregistrées en .fex : listées et relues telles quelles.
+            Dim fait As Boolean
+            p.Boites.Dialogue = Sub(f)
+                                    If fait Then Exit Sub
+                                    fait = True
+                                    Dim d As PelteVo.frmImportMesuresDirectes = CType(f, PelteVo.frmImportMesuresDirectes)
+                                    d.Button3.PerformClick()
+                                    d.Button1.PerformClick()
+                                End Sub
+            p.Accueil.DepuisLanalyseurToolStripMenuItem.PerformClick()
+            Dim directes As String() = Lignes()
+            p.Accueil.EnregistrerAuFormatPelteVoToolStripMenuItem.PerformClick()
+            Dim fex As String = Directory.GetFiles(p.Dossiers, "Mesures directes *.fex").Single
+            Assert.False(File.Exists(Path.ChangeExtension(fex, ".xml")))
+            p.Accueil.ListeDesFichiersDeMesuresExistantsToolStripMenuItem.PerformClick()
+            Dim nom As String = Path.GetFileNameWithoutExtension(fex)
+            Assert.Equal("Mesures directes|3", Liste.lvDossiers.Items.Cast(Of ListViewItem).Where(Function(i) i.Text = nom).Select(Function(i) i.SubItems(3).Text & "|" & i.SubItems(4).Text).Single)
+            Choisit(nom, Liste.OuvrirToolStripMenuItem)
+            Assert.Equal(directes, Lignes())
+            Assert.Equal("20/05/2024", PelteVo.Module1.NewFrmMesures.dgvMesures.Rows(2).Cells("date").Value)
+        End Using
+    End Sub
+
 End Class
