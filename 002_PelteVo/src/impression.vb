@@ -20,14 +20,23 @@ Public Class impression
 
     Private Sub impression_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
         If Not Visible Then Exit Sub
-        document.DefaultPageSettings.Landscape = CBool(IniFile.GetCle(FichiniPelteVo, "configuration", "mode paysage pour le rapport", "true", ""))
+        ' Sans imprimante installée, la mise en page lève InvalidPrinterException : message, aperçu vide.
+        Try
+            document.DefaultPageSettings.Landscape = CBool(IniFile.GetCle(FichiniPelteVo, "configuration", "mode paysage pour le rapport", "true", ""))
+        Catch ex As Printing.InvalidPrinterException
+            MessageBox.Show(ex.Message, NomApp, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        End Try
         apercu.Document = document
         apercu.InvalidatePreview()
     End Sub
 
     Private Sub btnImprimer_Click(sender As Object, e As EventArgs) Handles btnImprimer.Click
         Using dlg As New PrintDialog With {.Document = document}
-            If dlg.ShowDialog() = DialogResult.OK Then document.Print()
+            Try
+                If dlg.ShowDialog() = DialogResult.OK Then document.Print()
+            Catch ex As Printing.InvalidPrinterException
+                MessageBox.Show(ex.Message, NomApp, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            End Try
         End Using
     End Sub
 

@@ -358,4 +358,41 @@ Public Class MesuresJobsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub J23_RapportDeMesuresImprime()
+        Using p As New Programme("type analyseur=FEnX" & vbLf & "société nom=Diag Plomb SARL")
+            ' Sans fenêtre de mesures, le menu n'ouvre rien.
+            p.Accueil.ImprimerLeRapportDeMesuresToolStripMenuItem.PerformClick()
+            Assert.Empty(p.Boites.Textes)
+            ImporteDeLAnalyseur(p)
+            Choisit("Dupont", Liste.OuvrirToolStripMenuItem)
+            p.Boites.Textes.Clear()
+            ' Le rapport : une page dessinée par le document de la fenêtre, puis Imprimer (dialogue
+            ' validé) ; sans imprimante, le message de l'erreur, et la fenêtre reste ouverte.
+            Dim etape As Integer, suite As Boolean = True
+            p.Boites.Dialogue = Sub(f)
+                                    If Not TypeOf f Is PelteVo.impression Then
+                                        f.DialogResult = DialogResult.OK
+                                        f.Close()
+                                        etape = 2
+                                    ElseIf etape = 0 Then
+                                        Dim i As PelteVo.impression = CType(f, PelteVo.impression)
+                                        Using b As New Bitmap(850, 1100), g As Graphics = Graphics.FromImage(b)
+                                            Dim e As New Printing.PrintPageEventArgs(g, New Rectangle(50, 50, 750, 1000), New Rectangle(0, 0, 850, 1100), Nothing)
+                                            GetType(Printing.PrintDocument).GetMethod("OnPrintPage", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(i.document, {e})
+                                            suite = e.HasMorePages
+                                        End Using
+                                        etape = 1
+                                        i.BeginInvoke(New Action(AddressOf i.btnImprimer.PerformClick))
+                                    ElseIf etape = 2 AndAlso p.Boites.Textes.Count = 2 Then
+                                        f.Close()
+                                    End If
+                                End Sub
+            p.Accueil.ImprimerLeRapportDeMesuresToolStripMenuItem.PerformClick()
+            Assert.False(suite)
+            Assert.Equal(2, etape)
+            Assert.Equal({"No printers are installed."}, p.Boites.Textes.Distinct)
+        End Using
+    End Sub
+
 End Class
