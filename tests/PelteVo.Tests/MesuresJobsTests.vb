@@ -16,6 +16,7 @@ Public Class MesuresJobsTests
 
     Public Sub New()
         PelteVo.Echange_FENX.MdpAcces = MotDePasse
+        PelteVo.Module1.NewFrmMesures = Nothing ' comme au lancement (un test précédent a pu la laisser)
         Ecrit("data/studiel/info.txt", "FENXV1" & vbLf & "Serial Number" & vbTab & "0042" & vbLf & "Controller version" & vbTab & "v4.2.1" & vbLf & "Cantor version" & vbTab & "v1.5.2")
         Ecrit("usr/lib/maj003.ok", "")
         Ecrit("data/studiel/config/config_unit", "<Data><Config_Unit><SN_Analyzer>FENX0042</SN_Analyzer></Config_Unit></Data>")
