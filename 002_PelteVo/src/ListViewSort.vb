@@ -1,6 +1,6 @@
 Namespace ListViewSort
 
-    ''' <summary>Compare deux lignes d'une ListView sur une colonne : en dates si les deux textes en sont, sinon en texte.</summary>
+    ''' <summary>Compare deux lignes d'une ListView sur une colonne : en nombres, en dates si les deux textes en sont, sinon en texte.</summary>
     Public Class ListViewItemComparer
         Implements IComparer
 
@@ -13,7 +13,8 @@ Namespace ListViewSort
         Public Function Compare(x As Object, y As Object) As Integer Implements IComparer.Compare
             Dim a As String = CType(x, ListViewItem).SubItems(col).Text
             Dim b As String = CType(y, ListViewItem).SubItems(col).Text
-            Dim da, db As Date
+            Dim da, db As Date, na, nb As Double
+            If Double.TryParse(a, na) AndAlso Double.TryParse(b, nb) Then Return na.CompareTo(nb)
             If Date.TryParse(a, da) AndAlso Date.TryParse(b, db) Then Return Date.Compare(da, db)
             Return String.Compare(a, b, StringComparison.CurrentCultureIgnoreCase)
         End Function

@@ -24,8 +24,8 @@ Public Class MesuresJobsTests
         Mesure(1, "0.45", "0.05", 1, #2024-03-05 09:10:00#, "3 7 2")
         Mesure(2, "1.8", "0.2", 0, #2024-04-10 10:00:00#, "5 6 9 4")
         Mesure(3, "0.9", "0.1", 2, #2024-05-20 11:30:00#, "1 2")
-        Ecrit("data/norvito/files/Dupont.xml", Dossier("Dupont", "Lyon", "<Ud id=""1""><Local>Salon</Local><Zone>A</Zone><Element>Mur</Element><Statut>à mesurer</Statut><Mesures><Mesure Id=""1""><Resultat>Négative</Resultat></Mesure><Mesure Id=""2""><Resultat>Positive</Resultat></Mesure></Mesures></Ud>"))
-        Ecrit("data/norvito/files/Martin.xml", Dossier("Martin", "Nice", "<Ud id=""1""><Local>Cuisine</Local><Element>Porte</Element><Statut>à mesurer</Statut><Mesures><Mesure Id=""3""><Resultat>Indéterminée</Resultat></Mesure></Mesures></Ud>"))
+        Ecrit("data/norvito/files/Dupont.xml", Dossier("Dupont", "Lyon", "01-06-2024", "<Ud id=""1""><Local>Salon</Local><Zone>A</Zone><Element>Mur</Element><Statut>à mesurer</Statut><Mesures><Mesure Id=""1""><Resultat>Négative</Resultat></Mesure><Mesure Id=""2""><Resultat>Positive</Resultat></Mesure></Mesures></Ud>"))
+        Ecrit("data/norvito/files/Martin.xml", Dossier("Martin", "Nice", "15-05-2024", "<Ud id=""1""><Local>Cuisine</Local><Element>Porte</Element><Statut>à mesurer</Statut><Mesures><Mesure Id=""3""><Resultat>Indéterminée</Resultat></Mesure></Mesures></Ud>"))
         Ecrit("data/studiel/dust/dustcount", "2")
         For Each x In {({"0007", "2024-05-20 11:30:00", "12.5", "1.5"}), ({"0008", "2024-05-21 09:00:00", "3.25", "0.5"})}
             Ecrit("data/studiel/dust/" & x(0) & ".xml", "<Dust><Date>" & x(1) & "</Date><Mesure 1><Concentration>1</Concentration></Mesure 1><Moyenne><Concentration>" & x(2) & "</Concentration><Sigma>" & x(3) & "</Sigma><Resultat>POSITIVE</Resultat></Moyenne></Dust>")
@@ -47,8 +47,8 @@ Public Class MesuresJobsTests
         Return f
     End Function
 
-    Private Shared Function Dossier(nom As String, lieu As String, uds As String) As String
-        Return "<Dossier><Informations><Date>01-06-2024 09:05:00</Date><Nom>" & nom & "</Nom><Localisation>" & lieu & "</Localisation></Informations><Uds>" & uds & "</Uds></Dossier>"
+    Private Shared Function Dossier(nom As String, lieu As String, jour As String, uds As String) As String
+        Return "<Dossier><Informations><Date>" & jour & " 09:05:00</Date><Nom>" & nom & "</Nom><Localisation>" & lieu & "</Localisation></Informations><Uds>" & uds & "</Uds></Dossier>"
     End Function
 
     ' Une mesure au format XML de l'analyseur (comme tests/Analyseur.Tests).
@@ -192,8 +192,14 @@ Public Class MesuresJobsTests
             Assert.Single(p.Boites.Textes)
             ImporteDeLAnalyseur(p)
             p.Accueil.ListeDesFichiersDeMesuresExistantsToolStripMenuItem.PerformClick()
-            Dim lignes = Liste.lvDossiers.Items.Cast(Of ListViewItem).Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(x) x.Text)))
-            Assert.Equal({"Dupont|Lyon|2024/06/01|1|2", "Martin|Nice|2024/06/01|1|1"}, lignes.OrderBy(Function(l) l))
+            ' Tri par date (tri=date par défaut), puis par nom au clic sur la colonne, deux fois.
+            Dim lignes = Function() Liste.lvDossiers.Items.Cast(Of ListViewItem).Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(x) x.Text))).ToArray
+            Assert.Equal({"Martin|Nice|2024/05/15|1|1", "Dupont|Lyon|2024/06/01|1|2"}, lignes())
+            Dim colonne = GetType(ListView).GetMethod("OnColumnClick", BindingFlags.NonPublic Or BindingFlags.Instance)
+            colonne.Invoke(Liste.lvDossiers, {New ColumnClickEventArgs(0)})
+            Assert.StartsWith("Dupont", lignes()(0))
+            colonne.Invoke(Liste.lvDossiers, {New ColumnClickEventArgs(0)})
+            Assert.StartsWith("Martin", lignes()(0))
             ' Suppression refusée puis acceptée : le .fex part avec la ligne.
             p.Boites.Reponse = DialogResult.No
             Choisit("Martin", Liste.SupprimerToolStripMenuItem)
@@ -393,6 +399,55 @@ Public Class MesuresJobsTests
             Assert.False(suite)
             Assert.Equal(2, etape)
             Assert.Equal({"No printers are installed."}, p.Boites.Textes.Distinct)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Branches_ImportAnalyseurDebrancheEtXmlDirect()
+        Using p As New Programme("type analyseur=FEnX")
+            Clique(p.Accueil.PictureBoxLogoConnexion)
+            ' Analyseur débranché depuis la vérification : message d'erreur de connexion, rien d'importé.
+            Environment.SetEnvironmentVariable("PELTEVO_ANALYSEUR", Nothing)
+            p.Accueil.ImporterDepuisLanalyseurToolStripMenuItem.PerformClick()
+            Assert.Equal({"Erreur de connexion à l'analyseur (code -2)"}, p.Boites.Textes)
+            Assert.Empty(Directory.GetFiles(p.Dossiers))
+            ' Avec /X, le .xml reste à côté du .fex et la liste lit les .xml.
+            Environment.SetEnvironmentVariable("PELTEVO_ANALYSEUR", analyseur)
+            PelteVo.Module1.XmlDirect = True
+            Try
+                ImporteDeLAnalyseur(p)
+                Assert.Equal({"Dupont.fex", "Dupont.xml", "Martin.fex", "Martin.xml"}, Directory.GetFiles(p.Dossiers).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
+                Assert.Equal(2, Liste.lvDossiers.Items.Count)
+                Assert.Equal(Clair(Path.Combine(p.Dossiers, "Dupont.fex")).OuterXml, XElement.Load(Path.Combine(p.Dossiers, "Dupont.xml")).ToString(SaveOptions.DisableFormatting))
+            Finally
+                PelteVo.Module1.XmlDirect = False
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Branches_FenetreDesMesuresSansSpectreEtMesuresDirectes()
+        Using p As New Programme("type analyseur=FEnX" & vbLf & "chemin parcourir=" & Path.Combine(analyseur, "data/cantor/data/measure"))
+            ImporteDeLAnalyseur(p)
+            Choisit("Dupont", Liste.OuvrirToolStripMenuItem)
+            p.Boites.Textes.Clear()
+            ' Importé sans spectres : le double-clic sur le numéro le dit (id066).
+            Cellule(PelteVo.Module1.NewFrmMesures.dgvMesures, "CellDoubleClick", 0, "num")
+            Assert.Equal({"Pas de spectre pour cette mesure"}, p.Boites.Textes)
+            ' Mesures directes (carte SD) : ni liste de choix (id065), ni teneur modifiable.
+            Dim fait As Boolean
+            p.Boites.Dialogue = Sub(f)
+                                    If fait Then f.Close() : Exit Sub
+                                    fait = True
+                                    CType(f, PelteVo.frmImportMesuresDirectes).Button1.PerformClick()
+                                End Sub
+            p.Accueil.DepuisLaCarteSDToolStripMenuItem.PerformClick()
+            Dim g As DataGridView = PelteVo.Module1.NewFrmMesures.dgvMesures
+            g.CurrentCell = g.Rows(0).Cells("local")
+            PelteVo.Module1.NewFrmMesures.ItemModifier.PerformClick()
+            Cellule(g, "CellDoubleClick", 0, "teneur")
+            Assert.Equal("0,45", g.Rows(0).Cells("teneur").Value)
+            Assert.Equal("Modification impossible pour cette colonne ou pour des mesures directes", p.Boites.Textes.Last)
         End Using
     End Sub
 
