@@ -169,10 +169,15 @@ Public Class MesuresJobsTests
             Assert.Single(p.Boites.Textes)
             Assert.Empty(Directory.GetFiles(p.Dossiers))
         End Using
-        ' Le dossier choisi la dernière fois (chemin parcourir) sert quand le choix est fermé.
-        Using p As New Programme("type analyseur=FEnX" & vbLf & "chemin parcourir=" & Path.Combine(carte, "studiel/dossiers"))
-            p.Boites.Dialogue = Sub(f) Valide(f)
+        ' Le dossier studiel\dossiers de la carte choisi dans le sélecteur, puis tous ses dossiers.
+        Using p As New Programme("type analyseur=FEnX")
+            p.Boites.Dialogue = Sub(f)
+                                    If TypeOf f Is PelteVo.listeDossierToImport Then Valide(f) : Exit Sub
+                                    p.Accueil.FolderBrowserDialog1.SelectedPath = Path.Combine(carte, "studiel/dossiers")
+                                    Valide(f)
+                                End Sub
             p.Accueil.ImporterDepuisLaCarteSDToolStripMenuItem.PerformClick()
+            Assert.Equal(Path.Combine(carte, "studiel/dossiers"), PelteVo.Module1.IniFile.GetCle(PelteVo.Module1.FichiniPelteVo, "configuration", "chemin parcourir", "", ""))
             Assert.Contains(p.Boites.Textes, Function(t) t.Contains("choc 12g"))
             Assert.Equal({"Dupont.fex", "Martin.fex"}, Directory.GetFiles(p.Dossiers).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
             Dim d As XmlDocument = Clair(Path.Combine(p.Dossiers, "Martin.fex"))
@@ -318,7 +323,7 @@ Public Class MesuresJobsTests
             PelteVo.My.MyProject.Forms.frmMesuresPoussieres.btnActualiser.PerformClick()
             Assert.Equal(2, g.Rows.Count)
             Assert.Empty(Directory.GetFiles(Path.Combine(p.Dossiers, "Poussières"), "*.xml"))
-            p.Boites.Reponse = DialogResult.No
+            ' Ouvrir dans Excel : oui ; EXCEL.EXE n'est pas là, l'erreur est montrée par le code.
             p.Accueil.EnregistreLesMesuresPoussièresAuFormatCSVToolStripMenuItem.PerformClick()
             Dim csv As String = Directory.GetFiles(Path.Combine(p.Dossiers, "Poussières"), "Export_Poussières_*.csv").Single
             Assert.Equal("num;date;Concentration;Sigma;Commentaires|0008;21/05/2024 09:00;3,25;0,5;|0007;20/05/2024 11:30;12,5;1,5;", String.Join("|", File.ReadAllLines(csv)))
