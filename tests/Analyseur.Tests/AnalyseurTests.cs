@@ -33,8 +33,8 @@ public class AnalyseurTests
         File.SetLastWriteTime(f, debut.AddHours(2));
     }
 
-    // Chaque dossier (PC ou analyseur) sous un seul dossier temporaire, vidé à chaque exécution.
-    static readonly string Racine = Path.Combine(Path.GetTempPath(), "Analyseur.Tests");
+    // Chaque dossier (PC ou analyseur) sous un seul dossier temporaire propre au processus, vidé au départ.
+    static readonly string Racine = Path.Combine(Path.GetTempPath(), "Analyseur.Tests-" + System.Diagnostics.Process.GetCurrentProcess().Id);
     static AnalyseurTests() { if (Directory.Exists(Racine)) Directory.Delete(Racine, true); }
     static string Local() { string d = Path.Combine(Racine, Guid.NewGuid().ToString("N")); Directory.CreateDirectory(d); return d; }
 
@@ -87,6 +87,7 @@ public class AnalyseurTests
         Assert.Equal(0, f.importFile("dossier1.xml", pc, "", "", "", "", false, false));
         fonctions.mesureindexee m = f.readFile("dossier1.xml", pc).ud[0].mesures[0];
         Assert.Equal(1.8, m.concentration);
+        Assert.Equal(0.2, m.sigma); // écrite en Precision, relue en sigma
         Assert.Equal(D2, m.date);
         Assert.Equal(0, f.killProcessWinscp());
         Assert.Equal(0, f.Deconnexion());
