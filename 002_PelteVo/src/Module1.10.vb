@@ -432,7 +432,7 @@ Partial Module Module1
                 For Each C As DataGridViewCell In NewFrmUd.dgvMesuresDT.SelectedCells
                     If C.RowIndex >= 0 Then
 
-                        NewFrmUd.dgvMesuresDT.Rows.RemoveAt(C.RowIndex)
+                        CType(C.OwningRow.DataBoundItem, DataRowView).Delete()
                     End If
                 Next
             Catch ex As Exception

@@ -102,7 +102,7 @@ Partial Module Module1
         Next
         If couper Then
             For Each r As DataGridViewRow In lignes
-                NewFrmUd.dgvMesuresDT.Rows.Remove(r)
+                CType(r.DataBoundItem, DataRowView).Delete()
             Next
         End If
     End Sub

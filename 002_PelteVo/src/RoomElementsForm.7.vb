@@ -76,7 +76,7 @@ Partial Public Class RoomElementsForm
                 ' 0.46.
                 If IsNumeric(precision) = True Then dgvMesuresDT.Rows(e.RowIndex).Cells("précision").Value = Val(precision).ToString("0.00")
 
-            ElseIf e.ColumnIndex = dgvMesuresDT.Columns("pctdeg").Index Then
+            ElseIf e.ColumnIndex = dgvMesuresDT.Columns("pctDeg").Index Then
                 Dim pourcentDeg As String = InputBox(Resources.GetString("id187").ToString, NomApp, dgvMesuresDT.CurrentCell.Value.ToString)
                 ' The damage percentage is rounded to a whole number, e.g. 12.6 becomes 13.
                 ' Non-numeric or cancelled input leaves the cell unchanged.

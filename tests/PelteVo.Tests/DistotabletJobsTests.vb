@@ -96,7 +96,7 @@ Public Class DistotabletJobsTests
 
     <Fact>
     Public Sub J26_TableauMesuresDt_piecesElementCopieNumerotationValeurs()
-        Using p As Programme = LanceDt()
+        Using p As Programme = LanceDt(Config & vbLf & "valeur positif alea=OUI" & vbLf & "valeur maxi positif=8")
             Dim f As RoomElementsForm = NewFrmUd
             Assert.Equal("Dossier 42", f.nomFichierXML.Text)
             Assert.Equal(1, f.TabControl2.SelectedIndex)
@@ -126,23 +126,54 @@ Public Class DistotabletJobsTests
             f.CollerLesLignesÀLaFinToolStripMenuItem.PerformClick()
             Assert.Equal(9, tableMesuresDt.Rows.Count)
             Assert.Equal({"B", "B"}, Colonne("zone").Skip(7))
+            ' Dupliquer une ligne, la supprimer (confirmé), couper la dernière et la recoller
+            f.dgvMesuresDT.ClearSelection()
+            f.dgvMesuresDT.Rows(0).Cells("num").Selected = True
+            f.Button28.PerformClick()
+            Assert.Equal(10, tableMesuresDt.Rows.Count)
+            f.dgvMesuresDT.ClearSelection()
+            f.dgvMesuresDT.Rows(0).Cells("num").Selected = True
+            f.Button26.PerformClick()
+            Assert.Equal("Supprimer les lignes sélectionnées ?", p.Boites.Textes.Last)
+            Assert.Equal(9, tableMesuresDt.Rows.Count)
+            f.dgvMesuresDT.ClearSelection()
+            f.dgvMesuresDT.Rows(8).Cells("num").Selected = True
+            f.CouperLesLignesDeLaSélectionToolStripMenuItem.PerformClick()
+            Assert.Equal(8, tableMesuresDt.Rows.Count)
+            f.CollerLesLignesÀLaFinToolStripMenuItem.PerformClick()
             f.Button14.PerformClick()
             Assert.Equal(Enumerable.Range(1, 9).Select(Function(i) i.ToString), Colonne("num"))
 
-            ' Valeurs négatives au hasard sur la sélection, sauf la porte non mesurée
+            ' Valeurs au hasard : positives sur le mur A, puis négatives sur le reste, sauf la porte non mesurée
+            f.dgvMesuresDT.ClearSelection()
+            f.dgvMesuresDT.Rows(0).Cells("num").Selected = True
+            f.dgvMesuresDT.Rows(1).Cells("num").Selected = True
+            f.Button19.PerformClick()
             f.dgvMesuresDT.SelectAll()
             f.BtnMesAleatoiresNeg.PerformClick()
             For Each r As DataRow In tableMesuresDt.Rows
                 Dim t As Double = CDbl(r("Teneur"))
-                If r("Statut").ToString = "" Then Assert.InRange(t, 0.1, 0.25) Else Assert.Equal(0, t)
+                If r("Statut").ToString <> "" Then Assert.Equal(0, t) Else If r("zone").ToString = "A" Then Assert.InRange(t, 1, 8) Else Assert.InRange(t, 0.1, 0.25)
             Next
 
+            ' Liste de choix (observations de distotablet.ini) pour la cellule courante
+            f.dgvMesuresDT.CurrentCell = f.dgvMesuresDT.Rows(2).Cells("observations")
+            p.Boites.Dialogue = Sub(c)
+                                    Dim l As frmListechoix = CType(c, frmListechoix)
+                                    Assert.Equal({"Neuf", "Brut"}, l.ListBox1.Items.Cast(Of String))
+                                    l.ListBox1.SelectedIndex = 1
+                                    l.TextBox1.Text = l.ListBox1.Text
+                                    l.Button1.PerformClick()
+                                End Sub
+            f.Button27.PerformClick()
+            Assert.Equal("Brut", f.dgvMesuresDT.Rows(2).Cells("observations").Value)
+
             ' Valeur de l'analyseur : refusée sans analyseur, puis lue dans sa dernière mesure
-            Dim clic = Sub(ligne As Integer)
-                           f.dgvMesuresDT.CurrentCell = f.dgvMesuresDT.Rows(ligne).Cells("acquireFenx")
+            Dim clic = Sub(ligne As Integer, colonne As String)
+                           f.dgvMesuresDT.CurrentCell = f.dgvMesuresDT.Rows(ligne).Cells(colonne)
                            GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.dgvMesuresDT, {New DataGridViewCellEventArgs(f.dgvMesuresDT.CurrentCell.ColumnIndex, ligne)})
                        End Sub
-            clic(0)
+            clic(0, "acquireFenx")
             Assert.Equal("Analyseur non connecté", p.Boites.Textes.Last)
             Dim an As String = Path.Combine(DossierDt, "analyseur")
             Directory.CreateDirectory(Path.Combine(an, "data/cantor/data/measure"))
@@ -153,7 +184,7 @@ Public Class DistotabletJobsTests
             Echange_FENX.MdpAcces = "!FEnX2016"
             p.Accueil.nomFenxConnecte.Text = "FENX-0042"
             Try
-                clic(0)
+                clic(0, "acquireFenx")
             Finally
                 Environment.SetEnvironmentVariable("PELTEVO_ANALYSEUR", Nothing)
                 Echange_FENX.MdpAcces = mdp
@@ -161,6 +192,14 @@ Public Class DistotabletJobsTests
             End Try
             ' FEnX v1 : valeurs tronquées plus le delta correctif de 0,05
             Assert.Equal({"0,47", "0,11", "05/03/2024"}, {"Teneur", "Précision", "Date"}.Select(Function(c) tableMesuresDt.Rows(0)(c).ToString))
+            ' Pourcentage de dégradation tapé dans la boîte de saisie
+            p.Boites.Dialogue = Sub(b)
+                                    Dim c As Control = b.GetNextControl(b, True)
+                                    Do Until TypeOf c Is TextBox : c = b.GetNextControl(c, True) : Loop
+                                    c.Text = "30" : b.AcceptButton.PerformClick()
+                                End Sub
+            clic(3, "pctDeg")
+            Assert.Equal("30", f.dgvMesuresDT.Rows(3).Cells("pctDeg").Value)
 
             ' Filtre sur une pièce, puis toutes
             f.ListBoxLocauxMesuresDisto.SelectedIndex = 1
