@@ -7,7 +7,7 @@ Imports Microsoft.Office.Interop
 ''' Travaux Distotablet (/DT) et voisins (J21, J26 à J32) : tableau des mesures, brouillons,
 ''' étalons, mesures inutiles, transfert et enregistrement Excel, préférences, listes. Le classeur
 ''' que Distotablet laisse ouvert est un fichier au format du stand-in Excel
-''' (PELTEVO_EXCEL_CLASSEUR) ; distotablet.ini est à côté (ChemDisto, comme /PATH:). Les nombres
+''' (PELTEVO_EXCEL_CLASSEUR) ; distotablet.ini est dans le dossier de l'application. Les nombres
 ''' de peltevo.ini sont écrits à la française, comme les écrit la fenêtre des préférences.
 ''' </summary>
 Public Class DistotabletJobsTests
@@ -16,6 +16,8 @@ Public Class DistotabletJobsTests
     Private Shared ReadOnly DossierDt As String = Path.Combine(Path.GetTempPath(), "peltevo-dt-" & Guid.NewGuid.ToString("N"))
     Private Const Config As String = "type analyseur=FEnX" & vbLf & "valeur maxi négatif=0,25" & vbLf & "valeur seuil positif=1,0"
     Private Const Cle As String = "FILE_ENCRYPTION_KEY"
+    ' Sans /PATH:, distotablet.ini est lu dans le dossier de l'application
+    Private Shared ReadOnly DistoIni As String = Path.Combine(ChemAppli, "distotablet.ini")
 
     Shared Sub New()
         Directory.CreateDirectory(DossierDt)
@@ -23,32 +25,32 @@ Public Class DistotabletJobsTests
             "[MESURES_PB]", "@no_dossier=A1", "A1=Dossier 42", "B1=Mes",
             "[DIVERS]", "@DEB_LOCAUX_NON_VISITES=C10", "@locaux_non_visites=C10:C14", "@effondrement=B2", "@COULURES=B3", "@MOISISSURES=B4",
             "[P_Cuisine]", "[P_Salon]"))
-        File.WriteAllText(Path.Combine(DossierDt, "distotablet.ini"), String.Join(vbCrLf,
-            "[etages]", "etage1=RDC", "etage2=R+1", "[construction mur]", "mur1=Plâtre", "mur2=Brique",
-            "[revetements mur]", "mur1=Peinture", "mur2=Papier peint", "[porte]", "p1=Vernis", "[construction porte]", "p1=Bois",
-            "[observations]", "obs1=Neuf", "obs3=Brut", "[mesure]", "me1=Radiateur", "me2=Garde-corps", ""))
         Environment.SetEnvironmentVariable("PELTEVO_EXCEL_CLASSEUR", Path.Combine(DossierDt, "client.xls"))
     End Sub
 
     ' Chaque test part d'un programme neuf : pas de tableau de mesures, pas de brouillon.
     Public Sub New()
         Dispose()
+        File.WriteAllText(DistoIni, String.Join(vbCrLf,
+            "[etages]", "etage1=RDC", "etage2=R+1", "[construction mur]", "mur1=Plâtre", "mur2=Brique",
+            "[revetements mur]", "mur1=Peinture", "mur2=Papier peint", "[porte]", "p1=Vernis", "[construction porte]", "p1=Bois",
+            "[observations]", "obs1=Neuf", "obs3=Brut", "[mesure]", "me1=Radiateur", "me2=Garde-corps", ""))
         For Each f As String In Directory.GetFiles(DossierDt, "*_mesures_*")
             File.Delete(f)
         Next
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        File.Delete(DistoIni)
         LancementAvecDisto = False : InstanceExcelExist = False : MesuresAvecDisto = False
-        ChemDisto = "" : ChemFichierExcel = "" : ExObj = Nothing
+        ChemFichierExcel = "" : ExObj = Nothing
         tableMesuresDt = Nothing : NewFrmUd = Nothing : NewFrmMesures = Nothing
         CurrentLang = langue.fr : CurrentCultureInfo = New Globalization.CultureInfo("fr-FR") : FichiniListes = "listes.ini"
     End Sub
 
-    ' PelteVo lancé avec /DT /PATH:<DossierDt>
+    ' PelteVo lancé avec /DT
     Private Shared Function LanceDt(Optional configuration As String = Config) As Programme
         LancementAvecDisto = True
-        ChemDisto = DossierDt
         Return New Programme(configuration)
     End Function
 
@@ -263,15 +265,18 @@ Public Class DistotabletJobsTests
                                     m.RadioButtonRST.Checked = True
                                     m.TextBox1.Text = "1,1"
                                     m.Button1.PerformClick()
+                                    m.RadioButtonFIN.Checked = True
+                                    m.TextBox1.Text = "1,05"
+                                    m.Button1.PerformClick()
                                     m.Close()
                                 End Sub
             p.Accueil.MesuresDétalonnageToolStripMenuItem.PerformClick()
             Assert.Equal({"Valeur obligatoire", "Valeur numérique obligatoire", ""}, erreurs)
-            ' Chaque vérification en tête du tableau ; DEBUT prend le n° 1, RST le nombre de lignes + 1
-            Assert.Equal({"Verif Etal RST", "Verif Etal DEBUT", "Cuisine"}, Colonne("Localisation").Take(3))
-            Assert.Equal({"7", "1", "2", "3", "4", "5", "6"}, Colonne("num"))
-            Assert.Equal({"1,10", "0,33"}, Colonne("Teneur").Take(2))
-            Assert.Equal({"1.04;0.06;SRM2573;BRINOLOR", "0.31;0.02;SRM2575;BRINOLOR"}, Colonne("Observations").Take(2))
+            ' Chaque vérification en tête du tableau ; DEBUT prend le n° 1, RST le nombre de lignes + 1, FIN le plus haut + 1
+            Assert.Equal({"Verif Etal FIN", "Verif Etal RST", "Verif Etal DEBUT", "Cuisine"}, Colonne("Localisation").Take(4))
+            Assert.Equal({"8", "7", "1", "2", "3", "4", "5", "6"}, Colonne("num"))
+            Assert.Equal({"1,05", "1,10", "0,33"}, Colonne("Teneur").Take(3))
+            Assert.Equal({"1.04;0.06;SRM2573;BRINOLOR", "1.04;0.06;SRM2573;BRINOLOR", "0.31;0.02;SRM2575;BRINOLOR"}, Colonne("Observations").Take(3))
         End Using
     End Sub
 
