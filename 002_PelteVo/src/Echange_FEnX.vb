@@ -47,7 +47,7 @@ Module Echange_FENX
                         dossierFenx = Nothing
                         retVal.erreur = True
                         Cursor.Current = Cursors.Default
-                        Return lectureLastMesureFenx
+                        Return retVal
                     End If
 
                 Catch ex As Exception
@@ -1093,7 +1093,7 @@ Module Echange_FENX
                 Try
 
                     If AvecConnexion Then
-                        resultat = fctUS.exportFile(nomDuDossierAvecAccents & ".xml", Module1.ChemDossiers, "", sshIp, "", "", False)
+                        resultat = fctUS.exportFile(nomDuDossierAvecAccents & ".xml", Module1.ChemDossiers, "", "", sshIp, "", False)
                     Else
                         MessageBox.Show(Module1.Resources.GetString("id185").ToString, NomApp, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
@@ -1114,7 +1114,7 @@ Module Echange_FENX
 
             If XmlDirect = False And AccesDistant = True Then
                 ' After a remote send the local XML is removed unless XmlDirect is set.
-                My.Computer.FileSystem.DeleteFile(ChemDossiers & "\" & nomDuDossierAvecAccents & ".xml", FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                FileIO.FileSystem.DeleteFile(ChemDossiers & "\" & nomDuDossierAvecAccents & ".xml", FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
             End If
 
         End If
