@@ -420,6 +420,7 @@ Module Echange_FENX
 
         retVal.modele = ""
         retVal.connexionType = cls.ConnexionType
+        currentConnection = retVal.connexionType
 
         ' TestFichierExist returns 1 when info.txt exists, 0 when it doesn't, and -1 when no
         ' connection could be opened.

@@ -24,6 +24,8 @@ Public Class AnalyseurJobsTests
         PelteVo.Module1.valDeltaCorrectif = -1
         PelteVo.Module1.currentConnection = PelteVo.typeConnection.filaire
         PelteVo.Module1.NewFrmUd = Nothing
+        Journal("plink")
+        Journal("putty")
         Environment.SetEnvironmentVariable("PELTEVO_ANALYSEUR", Nothing)
         Environment.SetEnvironmentVariable("PELTEVO_WIFI", Nothing)
     End Sub
@@ -65,7 +67,9 @@ Public Class AnalyseurJobsTests
               "<t><tp a=""Tau1_t0"">1</tp><tp a=""TauZn_t1"">1</tp><tp a=""Autre"">1</tp></t><t n=""com::brinolor::nap::AlgorithmParticularities""/></t>" &
               "<t><las a=""amptekConfig""><s>GAIN=2;</s><s>PRET=ON;</s></las></t></t></t>")
         Ecrit(r, "usr/lib/libBrinolorController.so.4.0.5", "ancien")
-        Directory.CreateDirectory(Path.Combine(r, "data/norvito/files"))
+        For Each d As String In {"data/norvito/files", "usr/bin", "usr/lib/qt5/qml/Brinolor/Pages", "usr/lib/qt5/qml/Brinolor/Widgets", "usr/share/cantor/config"}
+            Directory.CreateDirectory(Path.Combine(r, d))
+        Next
         Environment.SetEnvironmentVariable("PELTEVO_ANALYSEUR", r)
         Return r
     End Function
@@ -109,6 +113,12 @@ Public Class AnalyseurJobsTests
             Analyseur()
             Verifie(p)
             Assert.Equal("0042", a.nomFenxConnecte.Text)
+            ' Un FEnX v1 d'avant la mise à jour 003 : elle est proposée à la vérification suivante, une fois.
+            p.Boites.Reponse = DialogResult.No
+            Verifie(p)
+            Verifie(p)
+            Assert.Equal({"La mise à jour FENX1_003 (11/2022) est disponible pour cet appareil." & vbCrLf & "Voulez-vous l'appliquer maintenant ?"}, p.Boites.Textes)
+            p.Boites.Textes.Clear()
 
             ' Boîte d'informations ; 4 entrées dans le dossier des mesures (".", "..", deux mesures) atteignent le seuil.
             PelteVo.My.MySettings.Default.NbMaxMesuresFenX = 4
@@ -249,6 +259,170 @@ Public Class AnalyseurJobsTests
             Assert.Equal("1 salon.png Salon A Mur Plâtre Peinture Mesurée fissures|2 cuisine.png Cuisine B Porte Bois Vernis Non Mesurée ",
                          String.Join("|", doc...<Ud>.Select(Function(u) u.@id & " " & u.<Local>.@Image & " " & String.Join(" ", u.Elements.Where(Function(e) e.Name <> "Mesures").Select(Function(e) e.Value)))))
             Assert.Empty(Directory.GetFiles(p.Dossiers, "*.xml"))
+        End Using
+    End Sub
+
+    ' Chaque InputBox reçoit la réponse suivante et est validée.
+    Private Shared Sub Repond(p As Programme, ParamArray reponses As String())
+        Dim suivante As New Queue(Of String)(reponses)
+        p.Boites.Dialogue = Sub(f As Form)
+                                f.Controls.OfType(Of TextBox)().First().Text = suivante.Dequeue()
+                                f.AcceptButton.PerformClick()
+                            End Sub
+    End Sub
+
+    <Fact>
+    Public Sub J19_DetailsDUneMesure_numeroNonNumerique_etMesureAbsente()
+        Using p As New Programme()
+            Analyseur()
+            Verifie(p)
+            Repond(p, "2", "deux", "9")
+            For i As Integer = 1 To 3
+                p.Accueil.InformationsDuneMesureToolStripMenuItem.PerformClick()
+            Next
+            Assert.Equal({"Id : 2" & vbCrLf & "Fichier : measure_000002" & vbCrLf & "Date : 05/02/2024 09:10:00" & vbCrLf & "Durée : 3,5" & vbCrLf &
+                          "Concentration : 1,24 (1,237)" & vbCrLf & "Sigma : 0,11 (0,112)" & vbCrLf & "Résultat : NEGATIVE",
+                          "Le numéro de la mesure doit être un nombre.", "Aucune mesure 9 trouvée"}, p.Boites.Textes)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J24_ReinitialisationDuStockage_apresDeuxConfirmations_annulable()
+        Using p As New Programme()
+            Dim r As String = Analyseur()
+            Ecrit(r, "data/norvito/files/dossier1.xml", "<Dossier/>")
+            Dim menu As ToolStripItem = p.Accueil.RéinitialisationDuStockageSurLeFEnXToolStripMenuItem
+            menu.PerformClick()
+            Verifie(p)
+            p.Boites.Reponse = DialogResult.Cancel
+            menu.PerformClick()
+            Assert.Equal(2, Directory.GetFiles(Path.Combine(r, "data/cantor/data/measure")).Length)
+            p.Boites.Reponse = DialogResult.OK
+            menu.PerformClick()
+            Assert.Empty(Directory.GetFiles(Path.Combine(r, "data/cantor/data/measure")))
+            Assert.Empty(Directory.GetFileSystemEntries(Path.Combine(r, "data/norvito/files")))
+            Dim res = PelteVo.Module1.Resources
+            Dim confirme = Function(id As String) res.GetString(id) & vbCrLf & res.GetString("id099")
+            Assert.Equal({res.GetString("id185"), confirme("id119"), confirme("id119"), confirme("id120"), res.GetString("id121")}, p.Boites.Textes)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J33_MisesAJourFEnX1_001_002_003_fichiersConfigurationsEtScript()
+        Using p As New Programme()
+            Dim a As PelteVo.accueil = p.Accueil
+            a.AppliquerLaMiseÀJourFENX1V10ToolStripMenuItem.PerformClick()
+            Dim r As String = Analyseur()
+            Verifie(p)
+            a.AppliquerLaMiseÀJourFENX1V10ToolStripMenuItem.PerformClick()
+            a.AppliquerLaMiseÀJourFENX1V10ToolStripMenuItem.PerformClick()
+            a.AppliquerLaMiseÀJourFENX1002ToolStripMenuItem.PerformClick()
+            a.AppliquerLaMiseÀJourFENX1003ToolStripMenuItem.PerformClick()
+            For Each f As String In {"usr/lib/maj001.ok", "usr/lib/maj002.ok", "usr/lib/maj003.ok", "usr/bin/IHM_Premium", "usr/bin/nap_server", "usr/lib/libMSPPremium.so.4.0.3",
+                                     "usr/lib/libCantor.so.1.4.0", "usr/lib/qt5/qml/Brinolor/Pages/AccuracyPage.qml", "usr/lib/qt5/qml/Brinolor/Widgets/PopupWidget.qml", "usr/share/cantor/config/config_default"}
+                Assert.True(File.Exists(Path.Combine(r, f)), f)
+            Next
+            ' 001 garde l'ancienne bibliothèque en .bak et met la nouvelle sous l'ancien nom ; 002 refait de même.
+            Assert.Equal("", File.ReadAllText(Path.Combine(r, "usr/lib/libBrinolorController.so.4.0.5")))
+            Assert.True(File.Exists(Path.Combine(r, "usr/lib/libBrinolorController.so.4.0.5.bak")))
+            Assert.True(Directory.Exists(Path.Combine(r, "data/studiel/shock")))
+            Assert.Equal("FENX0042 180", String.Join(" ", XElement.Load(Path.Combine(r, "data/studiel/config/config_unit")).<Config_Unit>.Elements.Select(Function(e) e.Value)))
+            Dim config As XElement = XElement.Load(Path.Combine(r, "data/cantor/config/config_current"))
+            Dim blocs As XElement() = config.Elements.ElementAt(1).Elements.ElementAt(1).Elements.ToArray
+            Assert.Equal("Trefvj_0=10.0000 Lim_ratio_vj=0.2 LimiteLalphavj=1.2 Tratiovj_0=10.0 ValeurLalphavjlimite=1.2", String.Join(" ", blocs(0).Elements.Select(Function(e) e.@a & "=" & e.Value)))
+            Assert.Equal("Tau1_t0=5.00000 TauZn_t1=9.00000 Autre=1", String.Join(" ", blocs(3).Elements.Select(Function(e) e.@a & "=" & e.Value)))
+            ' 001 et 002 ajoutent chacune leur limite.
+            Assert.Equal("LimBrKalpha_0=250 LimBrKalpha_0=250", String.Join(" ", blocs(4).Elements.Select(Function(e) e.@a & "=" & e.Value)))
+            Assert.Equal("GAIN=2; PRET=OFF;", String.Join(" ", config...<s>.Select(Function(e) e.Value)))
+            ' 003 lance son script par plink, en filaire.
+            Dim script As String = Appli & "\maj_FEnX1_v3\scriptMaj003.txt"
+            Assert.Equal("-ssh root@192.168.10.2 -pw <ROOT_PASSWORD> -batch -m " & script & vbLf & File.ReadAllText(script), Journal("plink"))
+            Dim fin As String = "Mises à jour effectuées. Eteignez et rallumez l'analyseur pour que les mises à jour soient effectives"
+            Assert.Equal({PelteVo.Module1.Resources.GetString("id185"), "Vous allez appliquer le patch 001 sur le FENX v1." & vbCr & "Continuer ?", fin,
+                          "Vous allez appliquer le patch 001 sur le FENX v1." & vbCr & "Continuer ?", "Impossible, le pacth 001 a déjà été appliqué.",
+                          "Vous allez appliquer le patch 002 sur le FENX v1." & vbCr & "Continuer ?", fin, "Vous allez appliquer le patch 003 sur le FENX v1." & vbCr & "Continuer ?", fin}, p.Boites.Textes)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J33_MiseAJourFEnX2_001_selonLaVersionCantor_inutileSurUnFEnX1()
+        Using p As New Programme()
+            Dim menu As ToolStripItem = p.Accueil.AppliqureLaMiseÀJourFEnX2001032024ToolStripMenuItem
+            For Each cas In {({"FENXV1", "2.2.3"}), ({"FENXV2", "2.2.5"}), ({"FENXV2", "2.2.3"})}
+                Dim r As String = Analyseur(cas(0), "4.3.0", cas(1))
+                Verifie(p)
+                menu.PerformClick()
+                Assert.Equal(cas(1) = "2.2.3" AndAlso cas(0) = "FENXV2", File.Exists(Path.Combine(r, "usr/lib/maj_FENXV2_001.ok")))
+            Next
+            menu.PerformClick()
+            Dim question As String = "Vous allez appliquer le patch FENXV2_001 sur le FENX v2." & vbCr & "Continuer ?"
+            Assert.Equal({"Inutile, le patch ne concerne que les FEnX v2.", question, question,
+                          "Mises à jour effectuées. Eteignez et rallumez l'analyseur pour que les mises à jour soient effectives",
+                          "Inutile, le patch FENXV2_001 a déjà été appliqué."}, p.Boites.Textes)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J34_HeureDeLAnalyseurParPutty_filaireEtWiFi_refuseeNonConnecte()
+        Using p As New Programme()
+            Dim a As PelteVo.accueil = p.Accueil
+            Dim menu As ToolStripItem = a.MiseÀNiveauDateEtHeureToolStripMenuItem
+            menu.PerformClick()
+            Assert.Equal({PelteVo.Module1.Resources.GetString("id185"), "Analyseur non connecté"}, p.Boites.Textes)
+            Analyseur("FENXV1", "4.3.0")
+            Verifie(p)
+            menu.PerformClick()
+            Dim script As String = Appli & "\scriptputty.sh"
+            Dim texte As String = File.ReadAllText(script)
+            Assert.Equal("-ssh root@192.168.10.2 -pw <ROOT_PASSWORD> -m " & script & vbLf & texte, Journal("putty"))
+            ' L'heure du PC moins une heure, gardée par l'horloge matérielle.
+            Dim heure As Date = Date.ParseExact(texte.Split(""""c)(1), "yyyy-MM-dd HH:mm:ss", Nothing)
+            Assert.InRange(Now.AddHours(-1) - heure, TimeSpan.Zero, TimeSpan.FromMinutes(1))
+            Assert.Contains(vbCrLf & "hwclock -w -u" & vbCrLf, texte)
+
+            ' En Wi-Fi (profil "fenx", vu par la détection automatique) : l'adresse du Wi-Fi.
+            Environment.SetEnvironmentVariable("PELTEVO_WIFI", "FEnX-0042")
+            Clic(a.PictureBoxModeDetect)
+            Try
+                Assert.True(Attend(Function() PelteVo.Module1.connectedAnalyseur.connexionType = PelteVo.typeConnection.WiFiDirecte))
+            Finally
+                Clic(a.PictureBoxModeDetect)
+            End Try
+            menu.PerformClick()
+            Assert.StartsWith("-ssh root@192.168.42.1 ", Journal("putty"))
+            Assert.Equal(2, p.Boites.Textes.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J35_CaptureDEcranEnDirect_enregistree_absenteDeLInterfaceOuNonConnecte()
+        ' Le programme reçoit la capture dans Application.StartupPath, qui est ChemAppli sauf sous xunit : un lien l'y mène.
+        Dim recue As String = Path.Combine(Application.StartupPath, "screenshot.png"), vue As String = Path.Combine(Appli, "screenshot.png")
+        temporaires.AddRange({recue, vue, Path.Combine(Appli, "Captures")})
+        File.Delete(vue)
+        Dim lien As Process = Process.Start("ln", "-s """ & recue & """ """ & vue & """")
+        lien.WaitForExit()
+        Using p As New Programme()
+            Dim menu As ToolStripItem = p.Accueil.ScreenshotToolStripMenuItem
+            menu.PerformClick()
+            Dim r As String = Analyseur()
+            Verifie(p)
+            menu.PerformClick()
+            Assert.True(Attend(Function() Application.OpenForms.OfType(Of PelteVo.frmScreenShot).Count = 0))
+            Ecrit(r, "usr/bin/screenshot", "")
+            Using b As New Bitmap(4, 3)
+                b.Save(Path.Combine(r, "usr/bin/screenshot.png"), Imaging.ImageFormat.Png)
+            End Using
+            menu.PerformClick()
+            Dim f As PelteVo.frmScreenShot = Application.OpenForms.OfType(Of PelteVo.frmScreenShot).Single
+            Assert.True(Attend(Function() f.PictureBox1.Image IsNot Nothing))
+            Assert.Equal(New Size(4, 3), f.PictureBox1.Image.Size)
+            f.Button3.PerformClick()
+            f.btnStartStop.PerformClick()
+            f.Close()
+            Assert.Single(Directory.GetFiles(Path.Combine(Appli, "Captures"), "Capture_*.png"))
+            Assert.StartsWith("-ssh root@192.168.10.2 -pw <ROOT_PASSWORD> -batch -m " & Appli & "\screenshot.txt" & vbLf & "/usr/bin/screenshot" & vbLf, Journal("plink"))
+            Assert.Equal({"Analyseur non connecté", "Votre version de l'interface du FEnX ne comporte pas la fonction de capture écran 'screenshot'."}, p.Boites.Textes)
         End Using
     End Sub
 
