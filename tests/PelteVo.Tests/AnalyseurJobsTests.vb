@@ -24,6 +24,7 @@ Public Class AnalyseurJobsTests
         PelteVo.Module1.valDeltaCorrectif = -1
         PelteVo.Module1.currentConnection = PelteVo.typeConnection.filaire
         PelteVo.Module1.NewFrmUd = Nothing
+        PelteVo.Module1.AccesDistant = True
         Journal("plink")
         Journal("putty")
         Environment.SetEnvironmentVariable("PELTEVO_ANALYSEUR", Nothing)
@@ -240,7 +241,7 @@ Public Class AnalyseurJobsTests
     End Sub
 
     <Fact>
-    Public Sub J10_ExportDuDossierVersLAnalyseur_refuseSansNomOuNonConnecte()
+    Public Sub J10_ExportDuDossierVersLAnalyseur_refuseSansNomOuNonConnecte_localAvecL()
         Using p As New Programme("type analyseur=FEnX" & vbLf & "ssh=192.168.10.2")
             Dim f As PelteVo.RoomElementsForm = FenetreDesUds(p)
             Dim r As String = Analyseur()
@@ -259,6 +260,12 @@ Public Class AnalyseurJobsTests
             Assert.Equal("1 salon.png Salon A Mur Plâtre Peinture Mesurée fissures|2 cuisine.png Cuisine B Porte Bois Vernis Non Mesurée ",
                          String.Join("|", doc...<Ud>.Select(Function(u) u.@id & " " & u.<Local>.@Image & " " & String.Join(" ", u.Elements.Where(Function(e) e.Name <> "Mesures").Select(Function(e) e.Value)))))
             Assert.Empty(Directory.GetFiles(p.Dossiers, "*.xml"))
+            ' Avec /L, le dossier reste sur le PC.
+            PelteVo.Module1.AccesDistant = False
+            p.Accueil.ExporterVersLeFenXSmartToolStripMenuItem.PerformClick()
+            PelteVo.Module1.AccesDistant = True
+            Assert.Equal(String.Format(res.GetString("id112"), p.Dossiers, "Dossier 12"), p.Boites.Textes.Last)
+            Assert.Equal("Dossier 12", XDocument.Load(Path.Combine(p.Dossiers, "Dossier 12.xml")).<Dossier>.<Informations>.<Nom>.Value)
         End Using
     End Sub
 
