@@ -110,7 +110,9 @@ Public Class AnalyseurJobsTests
         Using p As New Programme()
             Dim a As PelteVo.accueil = p.Accueil
             Verifie(p)
+            Clic(a.PictureBoxLogoFENX)
             Assert.Equal("Analyseur non connecté", a.nomFenxConnecte.Text)
+            Assert.Empty(p.Boites.Textes)
             Analyseur()
             Verifie(p)
             Assert.Equal("0042", a.nomFenxConnecte.Text)
@@ -428,8 +430,13 @@ Public Class AnalyseurJobsTests
             f.btnStartStop.PerformClick()
             f.Close()
             Assert.Single(Directory.GetFiles(Path.Combine(Appli, "Captures"), "Capture_*.png"))
+            ' Analyseur débranché depuis la dernière vérification : la connexion échoue, la fenêtre se ferme.
+            Environment.SetEnvironmentVariable("PELTEVO_ANALYSEUR", Nothing)
+            menu.PerformClick()
+            Assert.True(Attend(Function() Application.OpenForms.OfType(Of PelteVo.frmScreenShot).Count = 0))
             Assert.StartsWith("-ssh root@192.168.10.2 -pw <ROOT_PASSWORD> -batch -m " & Appli & "\screenshot.txt" & vbLf & "/usr/bin/screenshot" & vbLf, Journal("plink"))
-            Assert.Equal({"Analyseur non connecté", "Votre version de l'interface du FEnX ne comporte pas la fonction de capture écran 'screenshot'."}, p.Boites.Textes)
+            Assert.Equal({"Analyseur non connecté", "Votre version de l'interface du FEnX ne comporte pas la fonction de capture écran 'screenshot'.",
+                          String.Format(PelteVo.Module1.Resources.GetString("id003"), -2)}, p.Boites.Textes)
         End Using
     End Sub
 
