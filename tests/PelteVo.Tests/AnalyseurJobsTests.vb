@@ -271,6 +271,20 @@ Public Class AnalyseurJobsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub J10_DossierDUnFEnX2_adresseEtVilleSeparees()
+        Using p As New Programme("type analyseur=FEnX2")
+            Dim f As PelteVo.RoomElementsForm = FenetreDesUds(p)
+            f.nomFichierXML.Text = "Dossier 13"
+            f.adresse.Text = "3 rue des Lilas"
+            f.cpVille.Text = "69000 Lyon"
+            PelteVo.Module1.AccesDistant = False
+            p.Accueil.ExporterVersLeFenXSmartToolStripMenuItem.PerformClick()
+            Dim infos As XElement = XDocument.Load(Path.Combine(p.Dossiers, "Dossier 13.xml")).<Dossier>.<Informations>.Single
+            Assert.Equal("3 rue des Lilas|69000 Lyon|FEnXv2", infos.<Adresse>.Value & "|" & infos.<Localisation>.Value & "|" & infos.<Appareil>.Value)
+        End Using
+    End Sub
+
     ' Chaque InputBox reçoit la réponse suivante et est validée.
     Private Shared Sub Repond(p As Programme, ParamArray reponses As String())
         Dim suivante As New Queue(Of String)(reponses)
