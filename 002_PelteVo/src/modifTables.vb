@@ -250,6 +250,7 @@ Public Class modifTables
 
             If section = "Etalons" Then
 
+                IniFile.DelSection("peltevo.ini", "Etalons", "") ' a shorter list leaves no old key behind
                 Dim i As Integer = 1
                 For Each row As DataGridViewRow In DataGridView1.Rows
                     ' Rows without a NIST number, including the blank new-entry row, are skipped

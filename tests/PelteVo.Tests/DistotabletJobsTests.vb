@@ -444,12 +444,16 @@ Public Class DistotabletJobsTests
                                         m.Button1.PerformClick()
                                         m.ComboBox1.SelectedIndex = 1
                                         m.DataGridView1.Rows.Add("Grenier", "Attic")
+                                        Clipboard.SetText("Cave" & vbTab & "Cellar" & vbCrLf & vbCrLf)
+                                        m.Button3.PerformClick() ' lignes collées depuis un tableur
                                         Valide(m.Button1)
                                     ElseIf etape = 1 AndAlso p.Boites.Textes.Count = 1 Then
-                                        ' Rouverte : les étalons enregistrés se relisent en quatre champs
+                                        ' Rouverte : les étalons enregistrés se relisent en quatre champs ; un étalon retiré
                                         etape = 2
                                         m.ComboBox1.SelectedIndex = 5
                                         etalons.AddRange(lignes())
+                                        m.DataGridView1.Rows.RemoveAt(1)
+                                        m.Button1.PerformClick()
                                         m.Close()
                                     End If
                                 End Sub
@@ -457,15 +461,15 @@ Public Class DistotabletJobsTests
                 p.Accueil.ModificationDesListesToolStripMenuItem.PerformClick()
                 Assert.Equal({"Enregistrement effectué"}, p.Boites.Textes)
                 Dim locaux = XDocument.Load(perso).Root.Element("locaux").Elements("item")
-                Assert.Equal({"Cuisine", "Séjour", "Grenier"}, locaux.Select(Function(x) x.Element("title").Value))
-                Assert.Equal({"vide.png", "Grenier", "Attic"}, locaux.Last.Elements.Select(Function(x) x.Value))
+                Assert.Equal({"Cuisine", "Séjour", "Grenier", "Cave"}, locaux.Select(Function(x) x.Element("title").Value))
+                Assert.Equal({"vide.png", "Cave", "Cellar"}, locaux.Last.Elements.Select(Function(x) x.Value))
             Finally
                 File.WriteAllText(perso, origine)
             End Try
             ' Enregistrés valeur;incertitude;NIST;fabricant, comme à la lecture (et comme les étalons de départ)
             Dim attendus As String() = {"0.31;0.02;SRM2575;BRINOLOR", "0.71;0.08;SRM2574;BRINOLOR", "1.04;0.06;SRM2573;BRINOLOR", "1.5;0.1;SRM2576;NIST"}
-            Assert.Equal(attendus, Enumerable.Range(1, 4).Select(Function(i) IniFile.GetCle(FichiniPelteVo, "Etalons", "valeur" & i, "", "")))
             Assert.Equal(attendus.Take(3).Concat(attendus), etalons.Select(Function(e) String.Join(";", e)))
+            Assert.Equal({attendus(0), attendus(2), attendus(3), ""}, Enumerable.Range(1, 4).Select(Function(i) IniFile.GetCle(FichiniPelteVo, "Etalons", "valeur" & i, "", "")))
         End Using
     End Sub
 
