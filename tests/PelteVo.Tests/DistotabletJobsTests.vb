@@ -11,7 +11,7 @@ Imports Microsoft.Office.Interop
 ''' de peltevo.ini sont écrits à la française, comme les écrit la fenêtre des préférences.
 ''' </summary>
 Public Class DistotabletJobsTests
-    Implements IDisposable
+    Implements IDisposable, IClassFixture(Of DistotabletJobsTests.Nettoyage)
 
     Private Shared ReadOnly DossierDt As String = Path.Combine(Path.GetTempPath(), "peltevo-dt-" & Guid.NewGuid.ToString("N"))
     Private Const Config As String = "type analyseur=FEnX" & vbLf & "valeur maxi négatif=0,25" & vbLf & "valeur seuil positif=1,0"
@@ -42,7 +42,7 @@ Public Class DistotabletJobsTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         File.Delete(DistoIni)
-        LancementAvecDisto = False : InstanceExcelExist = False : MesuresAvecDisto = False
+        LancementAvecDisto = False : InstanceExcelExist = False : MesuresAvecDisto = False : XmlDirect = False
         ChemFichierExcel = "" : ExObj = Nothing
         tableMesuresDt = Nothing : NewFrmUd = Nothing : NewFrmMesures = Nothing
         CurrentLang = langue.fr : CurrentCultureInfo = New Globalization.CultureInfo("fr-FR") : FichiniListes = "listes.ini"
@@ -53,6 +53,14 @@ Public Class DistotabletJobsTests
         LancementAvecDisto = True
         Return New Programme(configuration)
     End Function
+
+    ' Après le dernier test de la classe, le dossier du classeur s'efface
+    Public Class Nettoyage
+        Implements IDisposable
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Directory.Delete(DossierDt, True)
+        End Sub
+    End Class
 
     Private Shared Function Feuille(nom As String) As Excel.Worksheet
         Return ExObj.ActiveWorkbook.Worksheets(nom)
@@ -244,6 +252,19 @@ Public Class DistotabletJobsTests
             p.Accueil.ReprendreUnBrouillonMesuresToolStripMenuItem.PerformClick()
             Assert.Equal({"Cuisine", "Cuisine", "Cuisine", "Cuisine", "Cuisine", "Salon"}, Colonne("Localisation"))
             Assert.Empty(p.Boites.Textes)
+        End Using
+        ' Avec /X, le brouillon reste en XML clair et se recharge tel quel au lancement suivant
+        Dispose()
+        XmlDirect = True
+        Using p As Programme = LanceDt()
+            AjouteCuisine(NewFrmUd)
+            p.Accueil.EnregistreLaSaisieEnCoursToolStripMenuItem.PerformClick()
+            Assert.Equal(5, XDocument.Load(Path.ChangeExtension(brouillon, ".xml")).Descendants("Mesure").Count)
+        End Using
+        Dispose()
+        XmlDirect = True
+        Using p As Programme = LanceDt()
+            Assert.Equal(5, tableMesuresDt.Rows.Count)
         End Using
     End Sub
 
