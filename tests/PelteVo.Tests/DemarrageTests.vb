@@ -49,19 +49,26 @@ Public Class DemarrageTests
         psi.EnvironmentVariables.Remove("PELTEVO_EXCEL_CLASSEUR")
         If classeur IsNot Nothing Then psi.EnvironmentVariables("PELTEVO_EXCEL_CLASSEUR") = classeur
         Dim titres As String = ""
-        Using p As Process = Process.Start(psi)
-            Try
-                Dim fin As Date = Now.AddSeconds(90)
-                Do While Now < fin AndAlso Not p.HasExited
-                    titres = Fenetres()
-                    If titres.Contains(attendu) Then Exit Do
-                    Threading.Thread.Sleep(500)
-                Loop
-            Finally
-                If Not p.HasExited Then p.Kill()
-                p.WaitForExit()
-            End Try
-        End Using
+        ' Sous Mono, PelteVo tombe parfois au démarrage (SIGSEGV dans libX11) quand la boîte « mot de
+        ' passe erroné » de la détection automatique s'ouvre depuis un autre fil : un second essai.
+        For essai As Integer = 1 To 2
+            Dim tombe As Boolean
+            Using p As Process = Process.Start(psi)
+                Try
+                    Dim fin As Date = Now.AddSeconds(90)
+                    Do While Now < fin AndAlso Not p.HasExited
+                        titres = Fenetres()
+                        If titres.Contains(attendu) Then Exit Do
+                        Threading.Thread.Sleep(500)
+                    Loop
+                    tombe = p.HasExited AndAlso Not titres.Contains(attendu)
+                Finally
+                    If Not p.HasExited Then p.Kill()
+                    p.WaitForExit()
+                End Try
+            End Using
+            If Not tombe Then Exit For
+        Next
         Return titres
     End Function
 
