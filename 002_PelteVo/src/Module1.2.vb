@@ -9,9 +9,9 @@ Partial Module Module1
         Dim udsOK As Boolean
 
         For Each form As Form In accueil.MdiChildren
-            ' An open child named frmUd is taken to be NewFrmUd, which is brought forward instead
-            ' of opening a second window.
-            If form.Name = "frmUd" Then
+            ' An open units window (RoomElementsForm, formerly frmUd) is taken to be NewFrmUd, which
+            ' is brought forward instead of opening a second window.
+            If form.Name = "RoomElementsForm" Then
                 NewFrmUd.BringToFront()
                 udsOK = True
             End If

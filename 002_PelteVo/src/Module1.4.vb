@@ -665,8 +665,8 @@ Partial Module Module1
     ''' </summary>
     Public Function RemoveAccents(s As String) As String
         'Returns s in Unacceptable Encodings for filenames and email.  
-        Dim iso As System.Text.Encoding = Encoding.GetEncoding("iso-8859-8")
-        Return iso.GetString(Encoding.Convert(Encoding.UTF8, iso, Encoding.UTF8.GetBytes(s)))
+        ' Mono's iso-8859-8 has no best-fit mapping (é would become "?"): the marks are dropped instead.
+        Return New String(s.Normalize(NormalizationForm.FormD).Where(Function(c) Globalization.CharUnicodeInfo.GetUnicodeCategory(c) <> Globalization.UnicodeCategory.NonSpacingMark).ToArray)
     End Function
 
     Public Sub impressionRapport()

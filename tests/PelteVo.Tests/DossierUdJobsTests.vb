@@ -1,0 +1,98 @@
+Imports System.Xml
+Imports Xunit
+Imports PelteVo
+
+''' <summary>
+''' Jobs de la fenêtre des UD (RoomElementsForm) et des menus de dossier de l'accueil, depuis le
+''' programme démarré : préparer un dossier (J4), ajouter une pièce (J5) ou un élément (J6), le
+''' catalogue (J7), la grille des UD (J8), le brouillon (J11), le CSV (J12), le dossier des dossiers
+''' (J13), le cryptage (J25), l'aide et les versions (J36).
+''' </summary>
+Public Class DossierUdJobsTests
+
+    ' Ouvre la fenêtre des UD par le menu de l'accueil
+    Private Shared Function ouvreUds(p As Programme) As RoomElementsForm
+        p.Accueil.PréparerUnDossierToolStripMenuItem.PerformClick()
+        Application.DoEvents()
+        Return Module1.NewFrmUd
+    End Function
+
+    ' Ajoute une pièce : les éléments cochés (les autres décochés), nbMurs murs
+    Private Shared Sub ajoutePiece(f As RoomElementsForm, piece As String, nbMurs As Integer, ParamArray coches As CheckBox())
+        f.TabControl1.SelectedTab = f.TabPage1
+        f.listeLocalisations.Text = piece
+        For Each c As CheckBox In {f.cbMurs, f.cbPorte, f.cbBatiPorte, f.cbFenetre, f.cbDormFenetre, f.cbVolets, f.cbPlafond, f.cbPlinthe}
+            c.Checked = coches.Contains(c)
+        Next
+        f.nbMurs.Value = nbMurs
+        f.ButtonAjoutePieceListe.PerformClick()
+    End Sub
+
+    ' Texte d'une colonne de chaque ligne de la grille des UD
+    Private Shared Function colonne(f As RoomElementsForm, nom As String) As String
+        Return String.Join(",", f.dgvUds.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(nom).Value)))
+    End Function
+
+    ' Sélectionne une cellule de chacune des lignes données
+    Private Shared Sub selectionne(f As RoomElementsForm, ParamArray lignes As Integer())
+        f.dgvUds.ClearSelection()
+        For Each l In lignes : f.dgvUds.Rows(l).Cells("UniteDiag").Selected = True : Next
+    End Sub
+
+    ' Remplit la boîte de fichier de Mono (zone du nom) et la valide
+    Private Shared Sub choisitFichier(d As Form, chemin As String)
+        Dim liste As New List(Of Control)
+        Dim pile As New Stack(Of Control)(d.Controls.Cast(Of Control))
+        While pile.Count > 0
+            Dim c = pile.Pop() : liste.Add(c)
+            For Each e As Control In c.Controls : pile.Push(e) : Next
+        End While
+        liste.First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso Not c.Text.Contains("(*")).Text = chemin
+        CType(liste.First(Function(c) TypeOf c Is Button AndAlso c.Text = "Open"), Button).PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub J4J5J6_preparerUnDossier_piecesEtElementLibre()
+        Using p As New Programme()
+            Dim f As RoomElementsForm = ouvreUds(p)
+            Assert.Same(f, p.Accueil.ActiveMdiChild)
+            ' Sans localisation : message id073, rien d'ajouté.
+            ajoutePiece(f, "", 2, f.cbMurs)
+            Assert.Equal(0, f.dgvUds.Rows.Count)
+            Assert.Equal("Saisissez ou choisissez une localisation", p.Boites.Textes.Last)
+
+            ' Ouvertures avec les murs (OUI à la création de l'ini) : portes et fenêtres sur le mur A.
+            f.SubMurs.Text = "Plâtre" : f.rvtMurs.Text = "Peinture"
+            ajoutePiece(f, "Cuisine", 2, f.cbMurs, f.cbPorte, f.cbPlafond)
+            Assert.Equal("Mur,Porte (int.),Porte (ext.),Mur,Plafond", colonne(f, "UniteDiag"))
+            Assert.Equal("A,A,A,B,", colonne(f, "Zone"))
+            Assert.Equal("Peinture,Brut,Brut,Peinture,Brut", colonne(f, "revetement"))
+            Assert.Equal("platre.png", f.dgvUds.Rows(0).Cells("ImageSub").ToolTipText)
+            ' Sans : les murs, puis chaque élément coché.
+            f.traiterOuvertureAvecLesMurs.Checked = False
+            Assert.Equal("NON", Module1.IniFile.GetCle(FichiniPelteVo, "configuration", "Ouvertures avec les murs", "", ""))
+            f.cbFenetreNM.Checked = True : f.raisFenetres.Text = "Inaccessible"
+            ajoutePiece(f, "Chambre", 3, f.cbMurs, f.cbFenetre)
+            Assert.Equal("Mur,Mur,Mur,Fenêtre (int.),Fenêtre (ext.)", String.Join(",", colonne(f, "UniteDiag").Split(","c).Skip(5)))
+            Assert.Equal(",,,Non mesurée,Non mesurée|,,,Inaccessible,Inaccessible", String.Join(",", colonne(f, "statut").Split(","c).Skip(5)) & "|" & String.Join(",", colonne(f, "observations").Split(","c).Skip(5)))
+            Assert.Equal({"Cuisine", "Chambre"}, f.ListBoxLocauxUDs.Items.Cast(Of String))
+
+            ' Élément libre : nom vide refusé (id072), puis ajouté en fin.
+            f.TabControl1.SelectedTab = f.TabPage2
+            f.CheckBoxAjouteEltEnFin.Checked = True
+            f.listeLocalisations.Text = "Séjour"
+            f.ButtonAjouteElementListe.PerformClick()
+            Assert.Equal("Saisissez un élément", p.Boites.Textes.Last)
+            f.ElementTxt.Text = "Radiateur" : f.zoneTxt.Text = "C" : f.substratTxt.Text = "Métal" : f.revtTxt.Text = ""
+            f.ButtonAjouteElementListe.PerformClick()
+            Dim r As DataGridViewRow = f.dgvUds.Rows(10)
+            Assert.Equal({"Séjour", "Radiateur", "C", "Métal", "Brut"}, {"Local", "UniteDiag", "Zone", "substrat", "revetement"}.Select(Function(c) CStr(r.Cells(c).Value)))
+            Assert.Equal("metal.png", r.Cells("ImageSub").ToolTipText)
+            Assert.Equal("11 UD", f.nbUds.Text)
+            ' Le menu rouvre la même fenêtre.
+            p.Accueil.PréparerUnDossierToolStripMenuItem.PerformClick()
+            Assert.Single(p.Accueil.MdiChildren)
+        End Using
+    End Sub
+
+End Class
