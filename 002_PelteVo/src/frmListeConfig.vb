@@ -20,6 +20,6 @@ Public Class frmListeConfig
     End Sub
 
     Private Sub frmListeConfig_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
-        If DialogResult = DialogResult.OK Then My.Computer.FileSystem.WriteAllText(ChemAppli & "\" & FichiniListes, TextBox1.Text, False)
+        If DialogResult = DialogResult.OK Then My.Computer.FileSystem.WriteAllText(ChemAppli & "\" & FichiniListes, TextBox1.Text, False, New Text.UTF8Encoding(False))
     End Sub
 End Class

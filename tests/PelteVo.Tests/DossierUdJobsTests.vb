@@ -95,4 +95,112 @@ Public Class DossierUdJobsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub J7_catalogue_listesStandardEtPersonnelles()
+        Dim perso As String = Path.Combine(ChemAppli, "database", "database_unit_perso.xml")
+        Dim origine As Byte() = File.ReadAllBytes(perso)
+        Try
+            Using p As New Programme()
+                Dim f As RoomElementsForm = ouvreUds(p)
+                f.TabControl1.SelectedTab = f.TabPage2
+                f.btnListesPerso.PerformClick()
+                Assert.True(f.btnSaveElement.Enabled)
+                Assert.EndsWith("database_unit_perso.xml", FileXmlDataBaseUnit)
+                f.ElementTxt.Text = "Radiateur fonte" : f.btnSaveElement.PerformClick()
+                f.substratTxt.Text = "Fonte" : f.btnSaveSub.PerformClick()
+                f.revtTxt.Text = "" : f.btnSaveRevet.PerformClick()
+                f.listeLocalisations.Text = "Cellier" : f.btnSaveLoc.PerformClick()
+                Dim doc As New XmlDocument : doc.Load(perso)
+                Dim item As XmlNode = doc.SelectSingleNode("//database_unit/elements/item[title='Radiateur fonte']")
+                Assert.Equal("element|true|vide.png|Radiateur fonte", item.Attributes("type").Value & "|" & item.Attributes("activated").Value & "|" & item("image").InnerText & "|" & item.SelectSingleNode("title[@lang='en']").InnerText)
+                Assert.Equal(CStr(doc.SelectNodes("//elements/item").Count), item.Attributes("order").Value)
+                Assert.NotNull(doc.SelectSingleNode("//substrats/item[@type='substrat'][title='Fonte']"))
+                Assert.NotNull(doc.SelectSingleNode("//locaux/item[@type='local'][title='Cellier']"))
+                ' Revêtement vide : rien d'ajouté.
+                Dim avant As New XmlDocument : avant.Load(New MemoryStream(origine))
+                Assert.Equal(avant.SelectNodes("//revetements/item").Count, doc.SelectNodes("//revetements/item").Count)
+                Assert.Contains("Radiateur fonte", f.ListeElement.Items.Cast(Of Object).Select(Function(o) o.ToString))
+                f.btnListesStd.PerformClick()
+                Assert.False(f.btnSaveElement.Enabled OrElse f.btnSaveSub.Enabled OrElse f.btnSaveRevet.Enabled OrElse f.btnSaveLoc.Enabled)
+                Assert.EndsWith("database_unit.xml", FileXmlDataBaseUnit)
+                Assert.DoesNotContain("Radiateur fonte", f.ListeElement.Items.Cast(Of Object).Select(Function(o) o.ToString))
+            End Using
+        Finally
+            File.WriteAllBytes(perso, origine)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub J8_grilleDesUds_choixCopierCollerDeplacerFiltrerConfig()
+        Dim listes As String = Path.Combine(ChemAppli, "listes.ini")
+        Dim origine As Byte() = File.ReadAllBytes(listes)
+        Try
+            Using p As New Programme("type analyseur=FEnX" & vbLf & "Ouvertures avec les murs=NON")
+                Dim f As RoomElementsForm = ouvreUds(p)
+                ajoutePiece(f, "Cuisine", 3, f.cbMurs)
+                ajoutePiece(f, "Chambre", 1, f.cbMurs, f.cbPlafond)
+                ' Liste de choix sur le substrat du mur B : la liste des substrats, Bois choisi.
+                f.dgvUds.CurrentCell = f.dgvUds.Rows(1).Cells("substrat")
+                Dim choix As New List(Of String)
+                p.Boites.Dialogue = Sub(d)
+                                        Dim l As frmListechoix = CType(d, frmListechoix)
+                                        choix.AddRange(l.ListBox1.Items.Cast(Of Object).Select(Function(o) o.ToString))
+                                        l.TextBox1.Text = "Bois" : l.Button1.PerformClick()
+                                    End Sub
+                f.ItemModifier.PerformClick()
+                Assert.Contains("Métal", choix)
+                Assert.Equal("Bois|bois.png", f.dgvUds.Rows(1).Cells("substrat").Value & "|" & f.dgvUds.Rows(1).Cells("ImageSub").ToolTipText)
+                Assert.Equal("A,B,C,A,", colonne(f, "Zone"))
+
+                ' Copier A et B ; coller en fin, puis en insertion devant la ligne 3.
+                selectionne(f, 0, 1) : f.ItemCopier.PerformClick()
+                f.Itemcoller.PerformClick()
+                Assert.Equal("A,B,C,A,,A,B", colonne(f, "Zone"))
+                Assert.Equal("7 UD", f.nbUds.Text)
+                Assert.Equal("bois.png", f.dgvUds.Rows(6).Cells("ImageSub").ToolTipText)
+                selectionne(f, 3) : f.collerInsert.PerformClick()
+                Assert.Equal("A,B,C,A,B,A,,A,B", colonne(f, "Zone"))
+                ' Couper les deux premières, coller en fin.
+                selectionne(f, 0, 1) : f.CouperLesLignesToolStripMenuItem.PerformClick()
+                Assert.Equal("C,A,B,A,,A,B", colonne(f, "Zone"))
+                f.dgvUds.Rows(0).Cells(2).Selected = True : f.Itemcoller.PerformClick()
+                Assert.Equal("C,A,B,A,,A,B,A,B", colonne(f, "Zone"))
+                ' Dupliquer (menu et bouton), monter, descendre.
+                selectionne(f, 0) : f.DupliquerToolStripMenuItem1.PerformClick()
+                Assert.Equal("C,C,A,B,A,,A,B,A,B", colonne(f, "Zone"))
+                selectionne(f, 3) : f.Button22.PerformClick()
+                Assert.Equal("C,C,A,B,B,A,,A,B,A,B", colonne(f, "Zone"))
+                selectionne(f, 2) : f.Button20.PerformClick()
+                Assert.Equal("C,A,C,B,B,A,,A,B,A,B", colonne(f, "Zone"))
+                f.Button21.PerformClick() : f.Button21.PerformClick()
+                Assert.Equal("C,C,B,A,B,A,,A,B,A,B", colonne(f, "Zone"))
+                ' Supprimer : refusé puis accepté.
+                p.Boites.Reponse = DialogResult.No
+                selectionne(f, 0, 1) : f.Button23.PerformClick()
+                Assert.Equal(11, f.dgvUds.Rows.Count)
+                p.Boites.Reponse = DialogResult.Yes
+                f.supprimeLigne.PerformClick()
+                Assert.Equal("B,A,B,A,,A,B,A,B", colonne(f, "Zone"))
+                Assert.Equal("Supprimer les lignes sélectionnées ?", p.Boites.Textes.Last)
+                ' Filtre par pièce, puis tout.
+                f.ListBoxLocauxUDs.SelectedItem = "Chambre"
+                Assert.Equal("Chambre,Chambre", String.Join(",", f.dgvUds.Rows.Cast(Of DataGridViewRow).Where(Function(r) r.Visible).Select(Function(r) r.Cells("Local").Value)))
+                f.Button13.PerformClick()
+                Assert.Equal(9, f.dgvUds.Rows.GetRowCount(DataGridViewElementStates.Visible))
+
+                ' Configuration des listes : le fichier en usage, enregistré à la validation.
+                p.Boites.Dialogue = Sub(d)
+                                        Dim c As frmListeConfig = CType(d, frmListeConfig)
+                                        Assert.Contains("etage1=Sous-sol", c.TextBox1.Text)
+                                        c.TextBox1.Text = "[etages]" & vbCrLf & "etage1=Combles" & vbCrLf
+                                        CType(c.AcceptButton, Button).PerformClick()
+                                    End Sub
+                f.Button10.PerformClick()
+                Assert.Equal("Combles", Module1.IniFile.GetCle(FichiniListes, "etages", "etage1", "", ""))
+            End Using
+        Finally
+            File.WriteAllBytes(listes, origine)
+        End Try
+    End Sub
+
 End Class
