@@ -214,7 +214,7 @@ Partial Module Module1
                         End If
                     Case "Statut"
                         statut = n3.InnerText
-                    Case "Observations"
+                    Case "Observations", "Observation" ' the dossier library (fonctions.creationUd) writes Observation
                         obs = n3.InnerText
 
                 End Select

@@ -203,4 +203,54 @@ Public Class DossierUdJobsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub J11J12_brouillonEnregistreRechargeEtCsv()
+        Echange_FENX.MdpAcces = "!FEnX2016"
+        Using p As New Programme("type analyseur=FEnX" & vbLf & "saisie teneur dans Ud=True")
+            Dim f As RoomElementsForm = ouvreUds(p)
+            f.SubMurs.Text = "Plâtre" : f.rvtMurs.Text = "Peinture"
+            ajoutePiece(f, "Cuisine", 2, f.cbMurs)
+            f.cbPlafondNM.Checked = True : f.raisPlafonds.Text = "Hauteur"
+            ajoutePiece(f, "Séjour", 1, f.cbMurs, f.cbPlafond)
+            f.dgvUds.Rows(0).Cells("teneur").Value = "1,2" : f.dgvUds.Rows(0).Cells("précision").Value = "0,3"
+            ' Sans nom de dossier : message id108, aucun fichier.
+            p.Accueil.EnregistrerLeBrouillonToolStripMenuItem.PerformClick()
+            Assert.Equal("Donnez un nom au dossier", p.Boites.Textes.Last)
+            Assert.Empty(Directory.GetFiles(p.Dossiers))
+            f.nomFichierXML.Text = "Maison Dupré" : f.adresse.Text = "3 rue des Lilas"
+            p.Accueil.EnregistrerLeBrouillonToolStripMenuItem.PerformClick()
+            Dim dra As String = Path.Combine(p.Dossiers, "Maison Dupre.dra")
+            Assert.Equal({dra}, Directory.GetFiles(p.Dossiers))
+            Dim doc As New XmlDocument
+            doc.LoadXml(New renmeNix.Outils().AES_Decrypt(File.ReadAllText(dra), "FILE_ENCRYPTION_KEY"))
+            Assert.Equal("3 rue des Lilas", doc.SelectSingleNode("//Dossier/Informations/Localisation").InnerText)
+            Assert.Equal("Mur,Mur,Mur,Plafond", String.Join(",", doc.SelectNodes("//Dossier/Uds/Ud/Element").Cast(Of XmlNode).Select(Function(n) n.InnerText)))
+            Assert.Equal("platre.png", doc.SelectSingleNode("//Dossier/Uds/Ud/Substrat/@Image").Value)
+
+            ' CSV avec les valeurs (menu visible avec « saisie teneur dans Ud »).
+            Assert.True(p.Accueil.EnregistrerAuFormatCSVAvecLesValeursToolStripMenuItem.Available)
+            p.Accueil.EnregistrerAuFormatCSVAvecLesValeursToolStripMenuItem.PerformClick()
+            Dim csv As String() = File.ReadAllLines(Directory.GetFiles(p.Dossiers, "UD_Mesures_Maison Dupré-*.csv").Single)
+            Assert.Equal({"Local;UniteDiag;Zone;substrat;revetement;Pb;précision;statut;observations", "Cuisine;Mur;A;Plâtre;Peinture;1,2;0,3;;"}, csv.Take(2))
+            Assert.Equal("Séjour;Plafond;;;Brut;;;Non mesurée;Hauteur", csv(4))
+
+            ' Recharger : la grille vidée est refaite depuis le brouillon choisi.
+            f.dgvUds.Rows.Clear() : f.nomFichierXML.Text = "" : f.adresse.Text = ""
+            p.Boites.Dialogue = Sub(d) choisitFichier(d, dra)
+            p.Accueil.ChargerToolStripMenuItem.PerformClick()
+            Assert.Same(f, Module1.NewFrmUd)
+            Assert.Equal("Mur,Mur,Mur,Plafond", colonne(f, "UniteDiag"))
+            Assert.Equal("Maison Dupre|3 rue des Lilas|peinture.png", f.nomFichierXML.Text & "|" & f.adresse.Text & "|" & f.dgvUds.Rows(0).Cells("ImageRvt").ToolTipText)
+            Assert.Equal("Non Mesurée|Hauteur", f.dgvUds.Rows(3).Cells("statut").Value & "|" & f.dgvUds.Rows(3).Cells("observations").Value)
+
+            ' Un dossier XML en clair d'un autre logiciel (diaginbox) se charge sans décryptage.
+            Dim xml As String = Path.Combine(p.Dossiers, "Autre.xml")
+            doc.SelectSingleNode("//Dossier/Informations").AppendChild(doc.CreateElement("logiciel")).InnerText = "diaginbox"
+            doc.Save(xml)
+            p.Boites.Dialogue = Sub(d) choisitFichier(d, xml)
+            p.Accueil.ChargerToolStripMenuItem.PerformClick()
+            Assert.Equal("Autre|Source : diaginbox|4", f.nomFichierXML.Text & "|" & f.AppliSource.Text & "|" & f.dgvUds.Rows.Count)
+        End Using
+    End Sub
+
 End Class
