@@ -253,4 +253,77 @@ Public Class DossierUdJobsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub J25_crypteEtDecrypteUnFichierDeDossier()
+        Using p As New Programme()
+            ' Sans Ctrl, l'ouverture du menu Fichier cache les deux entrées.
+            p.Accueil.FichierToolStripMenuItem.PerformClick()
+            Assert.False(p.Accueil.CrypteEnFichierFEXToolStripMenuItem.Available OrElse p.Accueil.DécrypteFichierFEXToolStripMenuItem.Available)
+            Dim xml As String = Path.Combine(p.Dossiers, "Dossier A.xml")
+            Dim contenu As String = "<Dossier><Informations><Nom>Dossier A</Nom></Informations><Uds><Ud><Element>Mur</Element></Ud></Uds></Dossier>"
+            File.WriteAllText(xml, contenu)
+            p.Boites.Dialogue = Sub(d) choisitFichier(d, xml)
+            p.Accueil.CrypteEnFichierFEXToolStripMenuItem.PerformClick()
+            Dim fex As String = Path.ChangeExtension(xml, ".fex")
+            Assert.True(File.Exists(xml))
+            Assert.Equal(contenu, New renmeNix.Outils().AES_Decrypt(File.ReadAllText(fex), "FILE_ENCRYPTION_KEY"))
+            Assert.Equal("Fichier crypté créé : " & Path.Combine(p.Dossiers, "Dossier A") & ".fex", p.Boites.Textes.Last.Replace("\", "/"))
+            ' Décrypter le .fex (puis un brouillon .dra) : le .xml refait ; notepad absent, sans erreur.
+            File.Delete(xml)
+            p.Boites.Dialogue = Sub(d) choisitFichier(d, fex)
+            p.Accueil.DécrypteFichierFEXToolStripMenuItem.PerformClick()
+            Assert.Equal(contenu, File.ReadAllText(xml))
+            Dim dra As String = Path.Combine(p.Dossiers, "B.dra")
+            File.WriteAllText(dra, New renmeNix.Outils().AES_Encrypt("<Dossier/>", "FILE_ENCRYPTION_KEY"))
+            p.Boites.Dialogue = Sub(d) choisitFichier(d, dra)
+            p.Accueil.DécrypteFichierFEXToolStripMenuItem.PerformClick()
+            Assert.Equal("<Dossier/>", File.ReadAllText(Path.ChangeExtension(dra, ".xml")))
+            ' Un .fex qui n'est pas crypté : AES_Decrypt rend Nothing, le .xml est vide, sans message.
+            Dim faux As String = Path.Combine(p.Dossiers, "Faux.fex")
+            File.WriteAllText(faux, "pas crypté")
+            Dim nb As Integer = p.Boites.Textes.Count
+            p.Boites.Dialogue = Sub(d) choisitFichier(d, faux)
+            p.Accueil.DécrypteFichierFEXToolStripMenuItem.PerformClick()
+            Assert.Equal(nb, p.Boites.Textes.Count)
+            Assert.Equal("", File.ReadAllText(Path.ChangeExtension(faux, ".xml")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J13J36_dossierAideAssistanceVersions_hotesAbsents()
+        ' Aucune requête ne sort : le proxy par défaut est un port local fermé.
+        Dim proxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:9")
+        Try
+            Using p As New Programme()
+                Dim titres As New List(Of String)
+                p.Boites.Dialogue = Sub(d)
+                                        titres.Add(d.Text)
+                                        If TypeOf d Is frmPreferences Then CType(d, frmPreferences).Button1.PerformClick() : CType(d, frmPreferences).Cancel_Button.PerformClick() Else d.Close()
+                                    End Sub
+                ' Explorateur, visionneuse PDF : absents, erreurs gardées par le code.
+                p.Accueil.OuvreLeRépertoireDesDossiersToolStripMenuItem.PerformClick()
+                p.Accueil.ParamètresToolStripMenuItem.PerformClick()
+                p.Accueil.ToolStripMenuItem2.PerformClick()
+                Assert.Empty(p.Boites.Textes)
+                ' Notes de version, à propos.
+                p.Accueil.ToolStripMenuItem4.PerformClick()
+                p.Accueil.AProposToolStripMenuItem.PerformClick()
+                Assert.Equal(3, titres.Count)
+                Assert.StartsWith("Notes de version - ", titres(1))
+                Assert.StartsWith("À propos de ", titres(2))
+                ' Assistance : AnyDesk absent, message id076.
+                p.Accueil.ToolStripMenuItem5.PerformClick()
+                Assert.StartsWith("Impossible de lancer l'assistance à distance", p.Boites.Textes.Last)
+                ' Nouvelle version : la page ne répond pas, aucun téléchargement.
+                p.Accueil.NouvelleVersionDisponibleToolStripMenuItem.PerformClick()
+                ' (sans réseau du tout, verifVersionEnLigne ne fait rien)
+                Assert.Equal(Net.NetworkInformation.NetworkInterface.GetIsNetworkAvailable(), p.Boites.Textes.Last = "Vous disposez de la dernière version")
+                Assert.Equal("", FileNameSetupPelteVo & "")
+            End Using
+        Finally
+            Net.WebRequest.DefaultWebProxy = proxy
+        End Try
+    End Sub
+
 End Class
