@@ -101,8 +101,9 @@ Partial Module Module1
             Next
         Next
         If couper Then
+            ' Through the view: Mono's grid removes the wrong row of a sorted view.
             For Each r As DataGridViewRow In lignes
-                NewFrmUd.dgvMesuresDT.Rows.Remove(r)
+                CType(r.DataBoundItem, DataRowView).Delete()
             Next
         End If
     End Sub

@@ -326,4 +326,46 @@ Public Class DossierUdJobsTests
         End Try
     End Sub
 
+    ' Mesures Distotablet (onglet 2, /DT) : ajouteAuDgvMesures, renumérotation, copier/couper/coller
+    <Fact>
+    Public Sub MesuresDt_ajoutePieceNumeroteCopierColler()
+        Using p As New Programme()
+            Dim f As RoomElementsForm = ouvreUds(p)
+            Module1.tableMesuresDt = nouvelleTableMesuresDt()
+            Module1.dvMesuresDT = Module1.tableMesuresDt.DefaultView
+            f.dgvMesuresDT.DataSource = Module1.dvMesuresDT
+            Module1.LancementAvecDisto = True
+            Try
+                f.TabControl2.SelectedTab = f.TabPage5
+                Assert.True(Module1.MesuresAvecDisto)
+                ajoutePiece(f, "Cuisine", 2, f.cbMurs)
+                f.cbPlafondNM.Checked = True : f.raisPlafonds.Text = "Hauteur"
+                ajoutePiece(f, "Chambre", 1, f.cbMurs, f.cbPlafond)
+                Dim mesures = Function(c As String) String.Join(",", f.dgvMesuresDT.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(c).Value)))
+                ' Deux mesures par élément, une seule pour le plafond non mesuré ; numéros suivis.
+                Assert.Equal("Mur,Mur,Mur,Mur,Mur,Mur,Plafond", mesures("élément"))
+                Assert.Equal("1,2,3,4,5,6,7", mesures("num"))
+                Assert.Equal("1,2,1,2,1,2,1", mesures("Mes123"))
+                Assert.Equal("000,000,000,000,001,001,001", mesures("OrdrePiece"))
+                Assert.Equal("Non mesurée|Hauteur", f.dgvMesuresDT.Rows(6).Cells("Statut").Value & "|" & f.dgvMesuresDT.Rows(6).Cells("observations").Value)
+                ' Copier les deux mesures du mur B, coller devant la ligne 5, puis couper la première.
+                f.dgvMesuresDT.ClearSelection()
+                f.dgvMesuresDT.Rows(2).Cells("zone").Selected = True : f.dgvMesuresDT.Rows(3).Cells("zone").Selected = True
+                copierLignesMesuresDt(False)
+                f.dgvMesuresDT.ClearSelection() : f.dgvMesuresDT.Rows(4).Cells("zone").Selected = True
+                collerLignesDgvMesuresDt(True)
+                Assert.Equal("A,A,B,B,B,B,A,A,", mesures("zone"))
+                f.dgvMesuresDT.ClearSelection() : f.dgvMesuresDT.Rows(0).Cells("zone").Selected = True
+                copierLignesMesuresDt(True)
+                Assert.Equal("A,B,B,B,B,A,A,", mesures("zone"))
+                collerLignesDgvMesuresDt(False)
+                Dim derniere As DataRow = tableMesuresDt.Rows(tableMesuresDt.Rows.Count - 1)
+                Assert.Equal("9|Cuisine|A|1", tableMesuresDt.Rows.Count & "|" & derniere("Localisation") & "|" & derniere("zone") & "|" & derniere("mes123"))
+            Finally
+                Module1.LancementAvecDisto = False : Module1.MesuresAvecDisto = False
+                Module1.tableMesuresDt = Nothing
+            End Try
+        End Using
+    End Sub
+
 End Class
