@@ -63,18 +63,26 @@ Public Class DossierUdJobsTests
 
             ' Ouvertures avec les murs (OUI à la création de l'ini) : portes et fenêtres sur le mur A.
             f.SubMurs.Text = "Plâtre" : f.rvtMurs.Text = "Peinture"
-            ajoutePiece(f, "Cuisine", 2, f.cbMurs, f.cbPorte, f.cbPlafond)
-            Assert.Equal("Mur,Porte (int.),Porte (ext.),Mur,Plafond", colonne(f, "UniteDiag"))
-            Assert.Equal("A,A,A,B,", colonne(f, "Zone"))
-            Assert.Equal("Peinture,Brut,Brut,Peinture,Brut", colonne(f, "revetement"))
+            ' Murs des portes par la liste de choix (Button15) : A et C, deux portes.
+            p.Boites.Dialogue = Sub(d)
+                                    Dim l As frmListechoix = CType(d, frmListechoix)
+                                    l.TextBox1.Text = "AC" : l.Button1.PerformClick()
+                                End Sub
+            f.Button15.PerformClick()
+            p.Boites.Dialogue = Nothing
+            Assert.Equal("AC|2", f.posPorteMurs.Text & "|" & f.nbPortes.Value)
+            ajoutePiece(f, "Cuisine", 3, f.cbMurs, f.cbPorte, f.cbPlafond)
+            Assert.Equal("Mur,Porte 1 (int.),Porte 1 (ext.),Mur,Mur,Porte 2 (int.),Porte 2 (ext.),Plafond", colonne(f, "UniteDiag"))
+            Assert.Equal("A,A,A,B,C,C,C,", colonne(f, "Zone"))
+            Assert.Equal("Peinture,Brut,Brut,Peinture,Peinture,Brut,Brut,Brut", colonne(f, "revetement"))
             Assert.Equal("platre.png", f.dgvUds.Rows(0).Cells("ImageSub").ToolTipText)
             ' Sans : les murs, puis chaque élément coché.
             f.traiterOuvertureAvecLesMurs.Checked = False
             Assert.Equal("NON", Module1.IniFile.GetCle(FichiniPelteVo, "configuration", "Ouvertures avec les murs", "", ""))
             f.cbFenetreNM.Checked = True : f.raisFenetres.Text = "Inaccessible"
             ajoutePiece(f, "Chambre", 3, f.cbMurs, f.cbFenetre)
-            Assert.Equal("Mur,Mur,Mur,Fenêtre (int.),Fenêtre (ext.)", String.Join(",", colonne(f, "UniteDiag").Split(","c).Skip(5)))
-            Assert.Equal(",,,Non mesurée,Non mesurée|,,,Inaccessible,Inaccessible", String.Join(",", colonne(f, "statut").Split(","c).Skip(5)) & "|" & String.Join(",", colonne(f, "observations").Split(","c).Skip(5)))
+            Assert.Equal("Mur,Mur,Mur,Fenêtre (int.),Fenêtre (ext.)", String.Join(",", colonne(f, "UniteDiag").Split(","c).Skip(8)))
+            Assert.Equal(",,,Non mesurée,Non mesurée|,,,Inaccessible,Inaccessible", String.Join(",", colonne(f, "statut").Split(","c).Skip(8)) & "|" & String.Join(",", colonne(f, "observations").Split(","c).Skip(8)))
             Assert.Equal({"Cuisine", "Chambre"}, f.ListBoxLocauxUDs.Items.Cast(Of String))
 
             ' Élément libre : nom vide refusé (id072), puis ajouté en fin.
@@ -85,10 +93,10 @@ Public Class DossierUdJobsTests
             Assert.Equal("Saisissez un élément", p.Boites.Textes.Last)
             f.ElementTxt.Text = "Radiateur" : f.zoneTxt.Text = "C" : f.substratTxt.Text = "Métal" : f.revtTxt.Text = ""
             f.ButtonAjouteElementListe.PerformClick()
-            Dim r As DataGridViewRow = f.dgvUds.Rows(10)
+            Dim r As DataGridViewRow = f.dgvUds.Rows(13)
             Assert.Equal({"Séjour", "Radiateur", "C", "Métal", "Brut"}, {"Local", "UniteDiag", "Zone", "substrat", "revetement"}.Select(Function(c) CStr(r.Cells(c).Value)))
             Assert.Equal("metal.png", r.Cells("ImageSub").ToolTipText)
-            Assert.Equal("11 UD", f.nbUds.Text)
+            Assert.Equal("14 UD", f.nbUds.Text)
             ' Le menu rouvre la même fenêtre.
             p.Accueil.PréparerUnDossierToolStripMenuItem.PerformClick()
             Assert.Single(p.Accueil.MdiChildren)
@@ -187,6 +195,11 @@ Public Class DossierUdJobsTests
                 Assert.Equal("Chambre,Chambre", String.Join(",", f.dgvUds.Rows.Cast(Of DataGridViewRow).Where(Function(r) r.Visible).Select(Function(r) r.Cells("Local").Value)))
                 f.Button13.PerformClick()
                 Assert.Equal(9, f.dgvUds.Rows.GetRowCount(DataGridViewElementStates.Visible))
+                ' Replier le panneau des listes, puis le déplier.
+                f.Button4.PerformClick()
+                Assert.Equal("40|False", f.SplitContainer1.SplitterDistance & "|" & f.TabControl1.Visible)
+                f.Button4.PerformClick()
+                Assert.True(f.TabControl1.Visible)
 
                 ' Configuration des listes : le fichier en usage, enregistré à la validation.
                 p.Boites.Dialogue = Sub(d)
