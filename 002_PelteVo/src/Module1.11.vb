@@ -101,6 +101,7 @@ Partial Module Module1
             Next
         Next
         If couper Then
+            ' Through the view: Mono's grid removes the wrong row of a sorted view.
             For Each r As DataGridViewRow In lignes
                 CType(r.DataBoundItem, DataRowView).Delete()
             Next

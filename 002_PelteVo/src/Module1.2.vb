@@ -9,9 +9,9 @@ Partial Module Module1
         Dim udsOK As Boolean
 
         For Each form As Form In accueil.MdiChildren
-            ' An open child named frmUd is taken to be NewFrmUd, which is brought forward instead
-            ' of opening a second window.
-            If form.Name = "frmUd" Then
+            ' An open units window (RoomElementsForm, formerly frmUd) is taken to be NewFrmUd, which
+            ' is brought forward instead of opening a second window.
+            If form.Name = "RoomElementsForm" Then
                 NewFrmUd.BringToFront()
                 udsOK = True
             End If
@@ -438,10 +438,11 @@ Partial Module Module1
         Dim numMes As Integer = 0
         Dim numUd As Integer = 1
 
-        ' The column index of the selected cell is kept so the selection can be put back on the
-        ' same column after the grid is rebound (Mono's grid selects no cell when the first rows
-        ' arrive: column 0 then).
-        Dim indexColSelect = If(NewFrmUd.dgvMesuresDT.SelectedCells.Count = 0, 0, NewFrmUd.dgvMesuresDT.SelectedCells(0).OwningColumn.Index)
+        ' Requires at least one selected cell. Its column index is kept so the selection can be
+        ' put back on the same column after the grid is rebound.
+        ' Mono's grid, unlike .NET's, makes no cell current when a bound table gets its first rows.
+        If NewFrmUd.dgvMesuresDT.CurrentCell Is Nothing Then NewFrmUd.dgvMesuresDT.CurrentCell = NewFrmUd.dgvMesuresDT.Rows(0).Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
+        Dim indexColSelect = NewFrmUd.dgvMesuresDT.SelectedCells(0).OwningColumn.Index
 
         ' Unbinding the grid stops every row edit below from refreshing it. The view is bound
         ' again once the loop ends.
