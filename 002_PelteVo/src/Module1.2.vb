@@ -440,8 +440,9 @@ Partial Module Module1
 
         ' Requires at least one selected cell. Its column index is kept so the selection can be
         ' put back on the same column after the grid is rebound.
-        ' Mono's grid, unlike .NET's, makes no cell current when a bound table gets its first rows.
-        If NewFrmUd.dgvMesuresDT.CurrentCell Is Nothing Then NewFrmUd.dgvMesuresDT.CurrentCell = NewFrmUd.dgvMesuresDT.Rows(0).Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
+        ' Mono's grid, unlike .NET's, selects no cell when a bound table gets its first rows, and
+        ' drops the selection when rows are added to it.
+        If NewFrmUd.dgvMesuresDT.SelectedCells.Count = 0 Then NewFrmUd.dgvMesuresDT.Rows(0).Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible).Selected = True
         Dim indexColSelect = NewFrmUd.dgvMesuresDT.SelectedCells(0).OwningColumn.Index
 
         ' Unbinding the grid stops every row edit below from refreshing it. The view is bound
