@@ -1299,9 +1299,9 @@ Module Echange_FENX
     ''' </summary>
     Function GetFichiersExtremes(cheminBase As String) As (FileInfo, FileInfo)
 
-        Dim dossiers As New DirectoryInfo(cheminBase)
+        If Not My.Computer.FileSystem.DirectoryExists(cheminBase) Then Return Nothing
 
-        If Not My.Computer.FileSystem.DirectoryExists(dossiers.ToString) Then Return Nothing
+        Dim dossiers As New DirectoryInfo(cheminBase)
 
         Dim fichiersFiltres As FileInfo() = dossiers.GetFiles("measure_*", SearchOption.AllDirectories)
 

@@ -308,6 +308,16 @@ Public Class MesuresJobsTests
             Assert.Equal({"1|0,45|Négatif|", "2|1,80|Positif|", "3|0,90|Indéterminé|"}, Lignes())
             Assert.Equal("20/05/2024", PelteVo.Module1.NewFrmMesures.dgvMesures.Rows(2).Cells("date").Value)
         End Using
+        ' Ni carte SD ni chemin parcourir : la fenêtre s'ouvre, sans dates ni importation.
+        Using p As New Programme("type analyseur=FEnX")
+            Dim importable As Boolean? = Nothing
+            p.Boites.Dialogue = Sub(f)
+                                    importable = CType(f, PelteVo.frmImportMesuresDirectes).Button1.Enabled
+                                    f.Close()
+                                End Sub
+            p.Accueil.DepuisLaCarteSDToolStripMenuItem.PerformClick()
+            Assert.False(importable)
+        End Using
     End Sub
 
     <Fact>
