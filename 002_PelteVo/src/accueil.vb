@@ -62,9 +62,9 @@ Public Class accueil
                         ModeDebug = True
 
                     ElseIf ListParam(I).ToUpper.StartsWith("/PATH:") Then
-                        ' The value is upper-cased together with the switch. Substring(6) skips
-                        ' "/PATH:", so "/path:c:\data" gives "C:\DATA".
-                        ChemDisto = ListParam(I).ToUpper.Substring(6)
+                        ' Substring(6) skips "/PATH:"; the folder keeps its case (Mono's file
+                        ' names are case-sensitive), so "/path:c:\data" gives "c:\data".
+                        ChemDisto = ListParam(I).Substring(6)
 
                     ElseIf ListParam(I).ToUpper.StartsWith("/XLNAME:") Then
                         ' Substring(8) skips "/XLNAME:". The file name is upper-cased as well.
