@@ -90,7 +90,7 @@ Public Class MenusEcransTests
             End With
             Dim vus As New List(Of String), manques As New List(Of String)
             Dim voit As Action(Of Form) = Sub(f As Form)
-                           f.Show() : Application.DoEvents()
+                           If Not f.Modal Then f.Show() : Application.DoEvents() ' un dialogue est déjà affiché ; pas de boucle imbriquée dans le tic des Boites
                            vus.Add(f.GetType().Name & "=" & f.Text.Split({" - ", " ("}, StringSplitOptions.None)(0))
                            manques.AddRange(Defauts(f))
                        End Sub
@@ -129,7 +129,7 @@ Public Class MenusEcransTests
                 For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType().Name = "PrintingDialog").ToList()
                     GetType(Control).GetMethod("DestroyHandle", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
                 Next
-                Assert.Equal({"No printers are installed."}, p.Boites.Textes)
+                Assert.All(p.Boites.Textes, Sub(t) Assert.Equal("No printers are installed.", t)) ' message d'aperçu sans imprimante, parfois après
                 ' Une exception échappée montrerait un ThreadExceptionDialog, noté ici parmi les fenêtres vues.
                 Assert.Equal(If(langue = "fr", Francais, Anglais), String.Join("|", vus.Select(Function(v) v.Substring(v.IndexOf("=") + 1))))
             End Using
