@@ -73,7 +73,11 @@ Public Class Programme
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             f.Dispose()
         Next
-        PelteVo.My.MyProject.Forms.accueil = Nothing
+        ' Les instances par défaut (My.Forms) sont oubliées : chaque test reconstruit les fenêtres
+        ' dans sa langue.
+        For Each instance In PelteVo.My.MyProject.Forms.GetType().GetProperties().Where(Function(x) GetType(Form).IsAssignableFrom(x.PropertyType))
+            instance.SetValue(PelteVo.My.MyProject.Forms, Nothing)
+        Next
         File.Delete(ini)
         Directory.Delete(Dossiers, True)
     End Sub
