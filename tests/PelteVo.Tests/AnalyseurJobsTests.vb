@@ -16,7 +16,7 @@ Public Class AnalyseurJobsTests
 
     Public Sub New()
         ' Derrière le contrôle de fonctions : la valeur qu'il compare lui-même, donnée par le test seul.
-        PelteVo.Echange_FENX.MdpAcces = "!FEnX2016"
+        PelteVo.Echange_FENX.MdpAcces = Programme.MotDePasseFonctions
         PelteVo.Module1.verificationTypeFenx = False
         PelteVo.Module1.afficherMsgMajFenx = True
         PelteVo.Module1.majAnalyseur003ToDo = False
@@ -39,13 +39,6 @@ Public Class AnalyseurJobsTests
             If Directory.Exists(f) Then Directory.Delete(f, True) Else File.Delete(f)
         Next
     End Sub
-
-    Private Shared Function Ecrit(racine As String, chemin As String, texte As String) As String
-        Dim f As String = Path.Combine(racine, chemin)
-        Directory.CreateDirectory(Path.GetDirectoryName(f))
-        File.WriteAllText(f, texte)
-        Return f
-    End Function
 
     ' Une mesure au format XML de l'analyseur (voir stubs/native/nap-dotnet.c).
     Private Shared Sub Mesure(racine As String, id As Integer, valeur As String, sigma As String)

@@ -50,6 +50,9 @@ End Class
 Public Class Programme
     Implements IDisposable
 
+    ''' <summary>Le mot de passe que fonctions (006) compare lui-même : seuls les tests le donnent.</summary>
+    Public Const MotDePasseFonctions As String = "!FEnX2016"
+
     Public ReadOnly Dossiers As String = Path.Combine(Path.GetTempPath(), "peltevo-" & Guid.NewGuid.ToString("N"))
     Public ReadOnly Boites As New Boites
     Private ReadOnly ini As String = Path.Combine(PelteVo.ChemAppli, "peltevo.ini")
@@ -82,3 +85,14 @@ Public Class Programme
         Directory.Delete(Dossiers, True)
     End Sub
 End Class
+
+''' <summary>Fichiers que les tests écrivent (dossier d'analyseur, classeur, ini...).</summary>
+Public Module Fichiers
+    ''' <summary>Écrit texte dans racine/chemin, dossiers compris, et rend le chemin du fichier.</summary>
+    Public Function Ecrit(racine As String, chemin As String, texte As String) As String
+        Dim f As String = Path.Combine(racine, chemin)
+        Directory.CreateDirectory(Path.GetDirectoryName(f))
+        File.WriteAllText(f, texte)
+        Return f
+    End Function
+End Module

@@ -191,7 +191,7 @@ Public Class DistotabletJobsTests
                               "<t a=""spectrumInformation""><td a=""startDate"">2024:03:05T09:10:00.000</td><tp a=""duration"">3.5</tp><tp a=""liveTime"">3.25</tp></t></t>")
             Environment.SetEnvironmentVariable("PELTEVO_ANALYSEUR", an)
             Dim mdp As String = Echange_FENX.MdpAcces
-            Echange_FENX.MdpAcces = "!FEnX2016"
+            Echange_FENX.MdpAcces = Programme.MotDePasseFonctions
             p.Accueil.nomFenxConnecte.Text = "FENX-0042"
             Try
                 clic(0, "acquireFenx")

@@ -218,7 +218,7 @@ Public Class DossierUdJobsTests
 
     <Fact>
     Public Sub J11J12_brouillonEnregistreRechargeEtCsv()
-        Echange_FENX.MdpAcces = "!FEnX2016"
+        Echange_FENX.MdpAcces = Programme.MotDePasseFonctions
         Using p As New Programme("type analyseur=FEnX" & vbLf & "saisie teneur dans Ud=True")
             Dim f As RoomElementsForm = ouvreUds(p)
             f.SubMurs.Text = "Plâtre" : f.rvtMurs.Text = "Peinture"

@@ -12,7 +12,7 @@ Public Class MenusEcransTests
     Implements IDisposable
 
     ' Le mot de passe que fonctions (006) compare lui-même : donné ici seulement, dans ce test.
-    Private Const MotDePasse As String = "!FEnX2016"
+    Private Const MotDePasse As String = Programme.MotDePasseFonctions
     Private ReadOnly analyseur As String = Path.Combine(Path.GetTempPath(), "fenx-" & Guid.NewGuid.ToString("N"))
     Private ReadOnly culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentUICulture
 
@@ -34,9 +34,7 @@ Public Class MenusEcransTests
     End Sub
 
     Private Sub Ecrit(chemin As String, texte As String)
-        Dim f As String = Path.Combine(analyseur, chemin)
-        Directory.CreateDirectory(Path.GetDirectoryName(f))
-        File.WriteAllText(f, texte)
+        Fichiers.Ecrit(analyseur, chemin, texte)
     End Sub
 
     ' Un analyseur du modèle donné : deux mesures, un dossier préparé, une poussière, la capture d'écran.

@@ -11,7 +11,7 @@ Public Class MesuresJobsTests
     Implements IDisposable
 
     ' Le mot de passe que fonctions (006) compare lui-même : donné ici seulement, dans ce test.
-    Private Const MotDePasse As String = "!FEnX2016"
+    Private Const MotDePasse As String = Programme.MotDePasseFonctions
     Private ReadOnly analyseur As String = Path.Combine(Path.GetTempPath(), "fenx-" & Guid.NewGuid.ToString("N"))
 
     Public Sub New()
@@ -41,10 +41,7 @@ Public Class MesuresJobsTests
     End Sub
 
     Private Function Ecrit(chemin As String, texte As String) As String
-        Dim f As String = Path.Combine(analyseur, chemin)
-        Directory.CreateDirectory(Path.GetDirectoryName(f))
-        File.WriteAllText(f, texte)
-        Return f
+        Return Fichiers.Ecrit(analyseur, chemin, texte)
     End Function
 
     Private Shared Function Dossier(nom As String, lieu As String, jour As String, uds As String) As String
