@@ -25,6 +25,7 @@ Public Class accueil
             CurrentLang = langue.fr
             FichiniListes = "listes.ini"
             CurrentCultureInfo = New System.Globalization.CultureInfo("fr-FR")
+            CurrentCultureInfo.NumberFormat.NumberDecimalSeparator = New Outils().DecimalSeparator
         End If
         ' Both cultures are set on the current thread, so number and date formatting follow the
         ' chosen language from here on.

@@ -200,6 +200,7 @@ Public Class frmPreferences
             FichiniListes = "listes.ini"
 
             CurrentCultureInfo = New CultureInfo("fr-FR")
+            CurrentCultureInfo.NumberFormat.NumberDecimalSeparator = New renmeNix.Outils().DecimalSeparator
             If langueUtilisee.Text <> langueDuIni Then
                 MessageBox.Show("Vous devez relancer l'application pour appliquer la langue", NomApp, MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If

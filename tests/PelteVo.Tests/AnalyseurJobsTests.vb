@@ -206,13 +206,13 @@ Public Class AnalyseurJobsTests
             Dim f As PelteVo.RoomElementsForm = FenetreDesUds(p)
             Assert.Equal(" ", Acquiert(f, 0))
             Assert.Equal({PelteVo.Module1.Resources.GetString("id185")}, p.Boites.Textes)
-            ' FEnX v1 au contrôleur 4.0.5 : dernière mesure tronquée au centième, plus 0,05.
+            ' FEnX v1 au contrôleur 4.0.5 : dernière mesure tronquée au centième, plus 0.05.
             Dim r As String = Analyseur()
             Verifie(p)
-            Assert.Equal("1,28 0,16", Acquiert(f, 0))
+            Assert.Equal("1.28 0.16", Acquiert(f, 0))
             Mesure(r, 3, "2.5", "0.3")
-            Assert.Equal("2,55 0,35", Acquiert(f, 1))
-            Assert.Equal("1,28", f.dgvUds.Rows(0).Cells("teneur").Value)
+            Assert.Equal("2.55 0.35", Acquiert(f, 1))
+            Assert.Equal("1.28", f.dgvUds.Rows(0).Cells("teneur").Value)
         End Using
     End Sub
 
@@ -224,7 +224,7 @@ Public Class AnalyseurJobsTests
             Assert.True(m.erreur)
             Assert.Equal(1, p.Boites.Textes.Count)
             ' Le correctif ne vaut que pour un FEnX v1 au contrôleur avant 4.0.6.
-            For Each cas In {({"FENXV1", "4.0.6", "1,24 0,11"}), ({"FENXV2", "4.0.5", "1,24 0,11"}), ({"FENXV1", "4.0.5", "1,28 0,16"})}
+            For Each cas In {({"FENXV1", "4.0.6", "1.24 0.11"}), ({"FENXV2", "4.0.5", "1.24 0.11"}), ({"FENXV1", "4.0.5", "1.28 0.16"})}
                 Analyseur(cas(0), cas(1))
                 PelteVo.Module1.dossierFenx = Nothing
                 PelteVo.Module1.valDeltaCorrectif = -1
@@ -296,8 +296,8 @@ Public Class AnalyseurJobsTests
             For i As Integer = 1 To 3
                 p.Accueil.InformationsDuneMesureToolStripMenuItem.PerformClick()
             Next
-            Assert.Equal({"Id : 2" & vbCrLf & "Fichier : measure_000002" & vbCrLf & "Date : 05/02/2024 09:10:00" & vbCrLf & "Durée : 3,5" & vbCrLf &
-                          "Concentration : 1,24 (1,237)" & vbCrLf & "Sigma : 0,11 (0,112)" & vbCrLf & "Résultat : NEGATIVE",
+            Assert.Equal({"Id : 2" & vbCrLf & "Fichier : measure_000002" & vbCrLf & "Date : 05/02/2024 09:10:00" & vbCrLf & "Durée : 3.5" & vbCrLf &
+                          "Concentration : 1.24 (1.237)" & vbCrLf & "Sigma : 0.11 (0.112)" & vbCrLf & "Résultat : NEGATIVE",
                           "Le numéro de la mesure doit être un nombre.", "Aucune mesure 9 trouvée"}, p.Boites.Textes)
         End Using
     End Sub

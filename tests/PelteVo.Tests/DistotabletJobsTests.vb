@@ -7,14 +7,14 @@ Imports Microsoft.Office.Interop
 ''' Travaux Distotablet (/DT) et voisins (J21, J26 à J32) : tableau des mesures, brouillons,
 ''' étalons, mesures inutiles, transfert et enregistrement Excel, préférences, listes. Le classeur
 ''' que Distotablet laisse ouvert est un fichier au format du stand-in Excel
-''' (PELTEVO_EXCEL_CLASSEUR) ; distotablet.ini est dans le dossier de l'application. Les nombres
-''' de peltevo.ini sont écrits à la française, comme les écrit la fenêtre des préférences.
+''' (PELTEVO_EXCEL_CLASSEUR) ; distotablet.ini est dans le dossier de l'application. peltevo.ini
+''' est neuf : ses nombres sont ceux que PelteVo écrit par défaut.
 ''' </summary>
 Public Class DistotabletJobsTests
     Implements IDisposable, IClassFixture(Of DistotabletJobsTests.Nettoyage)
 
     Private Shared ReadOnly DossierDt As String = Path.Combine(Path.GetTempPath(), "peltevo-dt-" & Guid.NewGuid.ToString("N"))
-    Private Const Config As String = "type analyseur=FEnX" & vbLf & "valeur maxi négatif=0,25" & vbLf & "valeur seuil positif=1,0"
+    Private Const Config As String = "type analyseur=FEnX"
     Private Const Cle As String = "FILE_ENCRYPTION_KEY"
     ' Sans /PATH:, distotablet.ini est lu dans le dossier de l'application
     Private Shared ReadOnly DistoIni As String = Path.Combine(ChemAppli, "distotablet.ini")
@@ -85,7 +85,7 @@ Public Class DistotabletJobsTests
     Private Shared Sub Teneurs(ParamArray valeurs As String())
         For i As Integer = 0 To valeurs.Length - 1
             tableMesuresDt.Rows(i)("Teneur") = valeurs(i)
-            tableMesuresDt.Rows(i)("Précision") = "0,05"
+            tableMesuresDt.Rows(i)("Précision") = "0.05"
         Next
     End Sub
 
@@ -154,6 +154,25 @@ Public Class DistotabletJobsTests
             f.Button14.PerformClick()
             Assert.Equal(Enumerable.Range(1, 9).Select(Function(i) i.ToString), Colonne("num"))
 
+            Dim clic = Sub(ligne As Integer, colonne As String)
+                           f.dgvMesuresDT.CurrentCell = f.dgvMesuresDT.Rows(ligne).Cells(colonne)
+                           GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.dgvMesuresDT, {New DataGridViewCellEventArgs(f.dgvMesuresDT.CurrentCell.ColumnIndex, ligne)})
+                       End Sub
+            ' Boîte de saisie remplie (Nothing : acceptée telle quelle)
+            Dim saisit = Sub(valeur As String)
+                             p.Boites.Dialogue = Sub(b)
+                                                     Dim c As Control = b.GetNextControl(b, True)
+                                                     Do Until TypeOf c Is TextBox : c = b.GetNextControl(c, True) : Loop
+                                                     If valeur IsNot Nothing Then c.Text = valeur
+                                                     b.AcceptButton.PerformClick()
+                                                 End Sub
+                         End Sub
+            ' Teneur et précision tapées comme le tableau montre les nombres, puis précision acceptée telle quelle
+            saisit("0.18") : clic(2, "teneur")
+            saisit("0.07") : clic(2, "précision")
+            saisit(Nothing) : clic(2, "précision")
+            Assert.Equal({"0.18", "0.07"}, {"Teneur", "Précision"}.Select(Function(c) tableMesuresDt.Rows(2)(c).ToString))
+
             ' Valeurs au hasard : positives sur le mur A, puis négatives sur le reste, sauf la porte non mesurée
             f.dgvMesuresDT.ClearSelection()
             f.dgvMesuresDT.Rows(0).Cells("num").Selected = True
@@ -179,10 +198,6 @@ Public Class DistotabletJobsTests
             Assert.Equal("Brut", f.dgvMesuresDT.Rows(2).Cells("observations").Value)
 
             ' Valeur de l'analyseur : refusée sans analyseur, puis lue dans sa dernière mesure
-            Dim clic = Sub(ligne As Integer, colonne As String)
-                           f.dgvMesuresDT.CurrentCell = f.dgvMesuresDT.Rows(ligne).Cells(colonne)
-                           GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.dgvMesuresDT, {New DataGridViewCellEventArgs(f.dgvMesuresDT.CurrentCell.ColumnIndex, ligne)})
-                       End Sub
             clic(0, "acquireFenx")
             Assert.Equal("Analyseur non connecté", p.Boites.Textes.Last)
             Dim an As String = Path.Combine(DossierDt, "analyseur")
@@ -200,14 +215,14 @@ Public Class DistotabletJobsTests
                 Echange_FENX.MdpAcces = mdp
                 dossierFenx = Nothing
             End Try
-            ' FEnX v1 : valeurs tronquées plus le delta correctif de 0,05
-            Assert.Equal({"0,47", "0,11", "05/03/2024"}, {"Teneur", "Précision", "Date"}.Select(Function(c) tableMesuresDt.Rows(0)(c).ToString))
+            ' FEnX v1 : valeurs tronquées plus le delta correctif de 0.05
+            Assert.Equal({"0.47", "0.11", "05/03/2024"}, {"Teneur", "Précision", "Date"}.Select(Function(c) tableMesuresDt.Rows(0)(c).ToString))
+            ' Négatifs aléatoires : la valeur lue de l'analyseur reste
+            f.dgvMesuresDT.SelectAll()
+            f.BtnMesAleatoiresNeg.PerformClick()
+            Assert.Equal("0.47", tableMesuresDt.Rows(0)("Teneur"))
             ' Pourcentage de dégradation tapé dans la boîte de saisie
-            p.Boites.Dialogue = Sub(b)
-                                    Dim c As Control = b.GetNextControl(b, True)
-                                    Do Until TypeOf c Is TextBox : c = b.GetNextControl(c, True) : Loop
-                                    c.Text = "30" : b.AcceptButton.PerformClick()
-                                End Sub
+            saisit("30")
             clic(3, "pctDeg")
             Assert.Equal("30", f.dgvMesuresDT.Rows(3).Cells("pctDeg").Value)
 
@@ -226,18 +241,18 @@ Public Class DistotabletJobsTests
         Dim clair = Function() New renmeNix.Outils().AES_Decrypt(File.ReadAllText(brouillon), Cle)
         Using p As Programme = LanceDt()
             AjouteCuisine(NewFrmUd)
-            Teneurs("2,50", "0,30")
+            Teneurs("2.50", "0.30")
             p.Accueil.EnregistreLaSaisieEnCoursToolStripMenuItem.PerformClick()
             Assert.False(File.Exists(Path.ChangeExtension(brouillon, ".xml")))
             Dim xml As XDocument = XDocument.Parse(clair())
             Assert.Equal({"Cuisine", "Cuisine", "Cuisine", "Cuisine", "Cuisine"}, xml.Descendants("Local").Select(Function(x) x.Value))
-            Assert.Equal({"2,50", "0,30", "0", "0", "0"}, xml.Descendants("Concentration").Select(Function(x) x.Value))
+            Assert.Equal({"2.50", "0.30", "0", "0", "0"}, xml.Descendants("Concentration").Select(Function(x) x.Value))
         End Using
         Dispose()
         ' Lancement suivant : le brouillon du dossier du classeur est rechargé
         Using p As Programme = LanceDt()
             Assert.Equal("Dossier 42", NewFrmUd.nomFichierXML.Text)
-            Assert.Equal({"2,50", "0,30", "0", "0", "0"}, Colonne("Teneur"))
+            Assert.Equal({"2.50", "0.30", "0", "0", "0"}, Colonne("Teneur"))
             Assert.Equal({"0002", "0002", "0003", "0003", "0004"}, Colonne("numUd"))
             ' Une ligne de plus, puis la fermeture de la fenêtre enregistre le brouillon
             NewFrmUd.listeLocalisations.Text = "Salon"
@@ -277,17 +292,17 @@ Public Class DistotabletJobsTests
                                     Dim m As mesuresEtalons = CType(f, mesuresEtalons)
                                     m.ComboBox1.SelectedIndex = 0
                                     m.RadioButtonDEBUT.Checked = True
-                                    For Each v As String In {"", "abc", "0,33"}
+                                    For Each v As String In {"", "abc", "0.33"}
                                         m.TextBox1.Text = v
                                         m.Button1.PerformClick()
                                         erreurs.Add(m.ErrorProvider1.GetError(m.TextBox1))
                                     Next
                                     m.ComboBox1.SelectedIndex = 2
                                     m.RadioButtonRST.Checked = True
-                                    m.TextBox1.Text = "1,1"
+                                    m.TextBox1.Text = "1.1"
                                     m.Button1.PerformClick()
                                     m.RadioButtonFIN.Checked = True
-                                    m.TextBox1.Text = "1,05"
+                                    m.TextBox1.Text = "1.05"
                                     m.Button1.PerformClick()
                                     m.Close()
                                 End Sub
@@ -296,7 +311,7 @@ Public Class DistotabletJobsTests
             ' Chaque vérification en tête du tableau ; DEBUT prend le n° 1, RST le nombre de lignes + 1, FIN le plus haut + 1
             Assert.Equal({"Verif Etal FIN", "Verif Etal RST", "Verif Etal DEBUT", "Cuisine"}, Colonne("Localisation").Take(4))
             Assert.Equal({"8", "7", "1", "2", "3", "4", "5", "6"}, Colonne("num"))
-            Assert.Equal({"1,05", "1,10", "0,33"}, Colonne("Teneur").Take(3))
+            Assert.Equal({"1.05", "1.10", "0.33"}, Colonne("Teneur").Take(3))
             Assert.Equal({"1.04;0.06;SRM2573;BRINOLOR", "1.04;0.06;SRM2573;BRINOLOR", "0.31;0.02;SRM2575;BRINOLOR"}, Colonne("Observations").Take(3))
         End Using
     End Sub
@@ -305,18 +320,18 @@ Public Class DistotabletJobsTests
     Public Sub J29_MesuresInutiles_sauvegardeAvantPuisSuppressionApresPositif()
         Using p As Programme = LanceDt()
             AjouteCuisine(NewFrmUd)
-            Teneurs("2,50", "0,30", "0,10", "0,20")
+            Teneurs("2.50", "0.30", "0.10", "0.20")
             ' Plomb avant travaux : rien n'est supprimé, tout est renuméroté
             NewFrmUd.chkPlombTrx.Checked = True
             p.Accueil.SupprimeLesMesuresInutilesToolStripMenuItem.PerformClick()
             Assert.Equal(5, tableMesuresDt.Rows.Count)
             NewFrmUd.chkPlombTrx.Checked = False
             p.Accueil.SupprimeLesMesuresInutilesToolStripMenuItem.PerformClick()
-            Assert.Equal({"2,50", "0,10", "0,20", "0"}, Colonne("Teneur"))
+            Assert.Equal({"2.50", "0.10", "0.20", "0"}, Colonne("Teneur"))
             Assert.Equal({"1", "2", "3", "4"}, Colonne("num"))
             ' Chaque passage a d'abord sauvegardé les mesures (date et heure dans le nom)
             Dim sauvegarde As String = Directory.GetFiles(DossierDt, "sauvegarde_mesures_Dossier 42_DT_" & Now.ToString("yyyy-MM-dd") & "-*.dra").Max
-            Assert.Contains("<Concentration>0,30</Concentration>", New renmeNix.Outils().AES_Decrypt(File.ReadAllText(sauvegarde), Cle))
+            Assert.Contains("<Concentration>0.30</Concentration>", New renmeNix.Outils().AES_Decrypt(File.ReadAllText(sauvegarde), Cle))
             Assert.Empty(p.Boites.Textes)
         End Using
     End Sub
@@ -328,7 +343,7 @@ Public Class DistotabletJobsTests
             p.Accueil.TransfertDesMesuresDansDistotabletToolStripMenuItem.PerformClick()
             Assert.Equal({"Pas de mesures présentes"}, p.Boites.Textes)
             AjouteCuisine(NewFrmUd)
-            Teneurs("2,50", "0,30", "0,10", "0,20")
+            Teneurs("2.50", "0.30", "0.10", "0.20")
             plomb.Range("B2").Value = "vieux" : plomb.Range("N20").Value = "vieux"
             NewFrmUd.cbxEffacerAvantEnvoi.Checked = True
             p.Boites.Reponse = DialogResult.No
@@ -411,22 +426,24 @@ Public Class DistotabletJobsTests
     <Fact>
     Public Sub J31_Preferences_anglaisRefuseAvecFenxPuisReglagesEtLangueGardes()
         Using p As New Programme(Config)
-            Dim etape As Integer = 0
+            Dim etape As Integer = 0, erreur As Exception = Nothing
             p.Boites.Dialogue = Sub(f)
                                     Dim pr As frmPreferences = CType(f, frmPreferences)
                                     If etape = 0 Then
                                         etape = 1 : pr.langueUtilisee.Text = "English" : Valide(pr.OK_Button)
                                     ElseIf etape = 1 AndAlso pr.langueUtilisee.Text = "Français" Then
                                         etape = 2
-                                        pr.socNom.Text = "Labo Plomb" : pr.valseuil.Text = "1,5" : pr.ComboBox1.Text = "Neuf"
+                                        pr.socNom.Text = "Labo Plomb" : pr.valseuil.Text = "1.5" : pr.ComboBox1.Text = "Neuf"
                                         pr.CheckBoxSpectres.Checked = True : pr.triParNom.Checked = True
                                         pr.CbxSaisieTeneurDansUd.Checked = True : pr.CheckBoxTraiteOuvOrdreMurs.Checked = False
-                                        Valide(pr.OK_Button)
+                                        ' Sans boîte de message en français : OK cliqué ici, la fenêtre fermée s'il échoue
+                                        Try : pr.OK_Button.PerformClick() : Catch ex As Exception : erreur = ex : pr.Close() : End Try
                                     End If
                                 End Sub
             p.Accueil.ParamètresToolStripMenuItem.PerformClick()
+            Assert.Null(erreur)
             Assert.Equal({"La langue anglaise n'est pas disponible avec le FEnX"}, p.Boites.Textes)
-            Assert.Equal({"Labo Plomb", "1,5", "Neuf", "OUI", "nom", "True", "NON", "Français"},
+            Assert.Equal({"Labo Plomb", "1.5", "Neuf", "OUI", "nom", "True", "NON", "Français"},
                          {"société nom", "valeur seuil positif", "valeur observation par défaut sur non mesuré", "importation spectres", "tri", "saisie teneur dans Ud", "Ouvertures avec les murs", "langue"}.Select(AddressOf Ini))
             Assert.Equal(1.5, valSeuilPositif)
             ' Le menu des UD avec leurs valeurs suit la saisie de la teneur dans les UD

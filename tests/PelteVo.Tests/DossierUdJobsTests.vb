@@ -225,7 +225,7 @@ Public Class DossierUdJobsTests
             ajoutePiece(f, "Cuisine", 2, f.cbMurs)
             f.cbPlafondNM.Checked = True : f.raisPlafonds.Text = "Hauteur"
             ajoutePiece(f, "Séjour", 1, f.cbMurs, f.cbPlafond)
-            f.dgvUds.Rows(0).Cells("teneur").Value = "1,2" : f.dgvUds.Rows(0).Cells("précision").Value = "0,3"
+            f.dgvUds.Rows(0).Cells("teneur").Value = "1.2" : f.dgvUds.Rows(0).Cells("précision").Value = "0.3"
             ' Sans nom de dossier : message id108, aucun fichier.
             p.Accueil.EnregistrerLeBrouillonToolStripMenuItem.PerformClick()
             Assert.Equal("Donnez un nom au dossier", p.Boites.Textes.Last)
@@ -244,7 +244,7 @@ Public Class DossierUdJobsTests
             Assert.True(p.Accueil.EnregistrerAuFormatCSVAvecLesValeursToolStripMenuItem.Available)
             p.Accueil.EnregistrerAuFormatCSVAvecLesValeursToolStripMenuItem.PerformClick()
             Dim csv As String() = File.ReadAllLines(Directory.GetFiles(p.Dossiers, "UD_Mesures_Maison Dupré-*.csv").Single)
-            Assert.Equal({"Local;UniteDiag;Zone;substrat;revetement;Pb;précision;statut;observations", "Cuisine;Mur;A;Plâtre;Peinture;1,2;0,3;;"}, csv.Take(2))
+            Assert.Equal({"Local;UniteDiag;Zone;substrat;revetement;Pb;précision;statut;observations", "Cuisine;Mur;A;Plâtre;Peinture;1.2;0.3;;"}, csv.Take(2))
             Assert.Equal("Séjour;Plafond;;;Brut;;;Non mesurée;Hauteur", csv(4))
 
             ' Recharger : la grille vidée est refaite depuis le brouillon choisi.

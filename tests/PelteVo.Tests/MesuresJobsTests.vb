@@ -139,7 +139,7 @@ Public Class MesuresJobsTests
             Assert.Equal({"Dupont.fex", "Martin.fex"}, Directory.GetFiles(p.Dossiers).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
             Dim d As XmlDocument = Clair(Path.Combine(p.Dossiers, "Dupont.fex"))
             Assert.Equal("0042", d.SelectSingleNode("/Dossier/Informations/NumeroSerie").InnerText)
-            Assert.Equal("1,8", d.SelectSingleNode("//Mesure[@Id='2']/Concentration").InnerText)
+            Assert.Equal("1.8", d.SelectSingleNode("//Mesure[@Id='2']/Concentration").InnerText)
             Assert.StartsWith("5,6,9,4", d.SelectSingleNode("//Mesure[@Id='2']/spectre").InnerText)
             Assert.Equal("Dupont Martin", String.Join(" ", Liste.lvDossiers.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).OrderBy(Function(t) t)))
         End Using
@@ -214,7 +214,7 @@ Public Class MesuresJobsTests
             Choisit("Dupont", Liste.ToolStripMenuItem1)
             Dim m As PelteVo.frmMesures = PelteVo.Module1.NewFrmMesures
             Assert.Equal("Dupont Lyon 0042", m.nomDossierLu.Text & " " & m.localisation.Text & " " & m.NumserieAnalyseur.Text.Split(" "c).Last)
-            Assert.Equal({"1|Salon|Mur|0,45", "2|Salon|Mur|1,80"}, m.dgvMesures.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("num").Value & "|" & r.Cells("local").Value & "|" & r.Cells("élément").Value & "|" & r.Cells("teneur").Value))
+            Assert.Equal({"1|Salon|Mur|0.45", "2|Salon|Mur|1.80"}, m.dgvMesures.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("num").Value & "|" & r.Cells("local").Value & "|" & r.Cells("élément").Value & "|" & r.Cells("teneur").Value))
             Assert.Equal({"Dupont.fex"}, Directory.GetFiles(p.Dossiers).Select(Function(f) Path.GetFileName(f)))
         End Using
     End Sub
@@ -248,14 +248,14 @@ Public Class MesuresJobsTests
             ' Teneur corrigée (InputBox) : au-dessus du seuil, le résultat devient positif.
             p.Boites.Dialogue = Sub(f) Repond(f, "2.5")
             Cellule(g, "CellDoubleClick", 0, "teneur")
-            Assert.Equal("2,50", g.Rows(0).Cells("teneur").Value)
+            Assert.Equal("2.50", g.Rows(0).Cells("teneur").Value)
             Assert.Equal("Positif", g.Rows(0).Cells("résultat").ToolTipText)
-            ' Précision corrigée, copie de la teneur dans le presse-papiers.
-            p.Boites.Dialogue = Sub(f) Repond(f, "0.3")
+            ' Précision acceptée telle quelle, copie de la teneur dans le presse-papiers.
+            p.Boites.Dialogue = Sub(f) f.AcceptButton.PerformClick()
             Cellule(g, "CellDoubleClick", 0, "précision")
-            Assert.Equal("0,30", g.Rows(0).Cells("précision").Value)
+            Assert.Equal("0.05", g.Rows(0).Cells("précision").Value)
             Cellule(g, "CellClick", 1, "teneur")
-            Assert.Equal("1,80", Clipboard.GetText())
+            Assert.Equal("1.80", Clipboard.GetText())
             ' Avant travaux : état, dégradation et résultat cachés.
             m.CheckBoxavantTrx.Checked = True
             Assert.False(g.Columns("résultat").Visible)
@@ -292,7 +292,7 @@ Public Class MesuresJobsTests
                                     d.BeginInvoke(New Action(AddressOf d.Button1.PerformClick))
                                 End Sub
             p.Accueil.DepuisLanalyseurToolStripMenuItem.PerformClick()
-            Assert.Equal({"2|1,80|Positif|", "3|0,90|Indéterminé|"}, Lignes())
+            Assert.Equal({"2|1.80|Positif|", "3|0.90|Indéterminé|"}, Lignes())
             Assert.Equal("Mesures directes", PelteVo.Module1.NewFrmMesures.mesuresDirectesLabel.Text)
             ' Carte SD (dossier de chemin parcourir) : dates des fichiers, toutes les mesures.
             fait = False
@@ -302,7 +302,7 @@ Public Class MesuresJobsTests
                                     CType(f, PelteVo.frmImportMesuresDirectes).Button1.PerformClick()
                                 End Sub
             p.Accueil.DepuisLaCarteSDToolStripMenuItem.PerformClick()
-            Assert.Equal({"1|0,45|Négatif|", "2|1,80|Positif|", "3|0,90|Indéterminé|"}, Lignes())
+            Assert.Equal({"1|0.45|Négatif|", "2|1.80|Positif|", "3|0.90|Indéterminé|"}, Lignes())
             Assert.Equal("20/05/2024", PelteVo.Module1.NewFrmMesures.dgvMesures.Rows(2).Cells("date").Value)
         End Using
         ' Ni carte SD ni chemin parcourir : la fenêtre s'ouvre, sans dates ni importation.
@@ -326,14 +326,14 @@ Public Class MesuresJobsTests
             Clique(p.Accueil.PictureBoxLogoConnexion)
             p.Accueil.IMmporterLesMesuresDePoussièresToolStripMenuItem.PerformClick()
             Dim g As DataGridView = PelteVo.My.MyProject.Forms.frmMesuresPoussieres.dgvPoussieres
-            Assert.Equal({"0008|3,25|0,5", "0007|12,5|1,5"}, g.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells("num").Value, r.Cells("Concentration").FormattedValue, r.Cells("Sigma").FormattedValue)))
+            Assert.Equal({"0008|3.25|0.5", "0007|12.5|1.5"}, g.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells("num").Value, r.Cells("Concentration").FormattedValue, r.Cells("Sigma").FormattedValue)))
             PelteVo.My.MyProject.Forms.frmMesuresPoussieres.btnActualiser.PerformClick()
             Assert.Equal(2, g.Rows.Count)
             Assert.Empty(Directory.GetFiles(Path.Combine(p.Dossiers, "Poussières"), "*.xml"))
             ' Ouvrir dans Excel : oui ; EXCEL.EXE n'est pas là, l'erreur est montrée par le code.
             p.Accueil.EnregistreLesMesuresPoussièresAuFormatCSVToolStripMenuItem.PerformClick()
             Dim csv As String = Directory.GetFiles(Path.Combine(p.Dossiers, "Poussières"), "Export_Poussières_*.csv").Single
-            Assert.Equal("num;date;Concentration;Sigma;Commentaires|0008;21/05/2024 09:00;3,25;0,5;|0007;20/05/2024 11:30;12,5;1,5;", String.Join("|", File.ReadAllLines(csv)))
+            Assert.Equal("num;date;Concentration;Sigma;Commentaires|0008;21/05/2024 09:00;3.25;0.5;|0007;20/05/2024 11:30;12.5;1.5;", String.Join("|", File.ReadAllLines(csv)))
         End Using
     End Sub
 
@@ -348,12 +348,12 @@ Public Class MesuresJobsTests
             p.Accueil.EnregistrerAuFormatXmlToolStripMenuItem.PerformClick()
             Dim x As XElement = XElement.Load(Path.Combine(p.Dossiers, "Dupont.xml"))
             Assert.Equal("Mesures indexées|Dupont|Lyon|0042", String.Join("|", x.Element("Informations").Attribute("typeMesures").Value, x.Element("Informations").Element("Nom").Value, x.Element("Informations").Element("Localisation").Value, x.Element("Informations").Element("NumeroSerie").Value))
-            Assert.Equal({"1 NEGATIVE Salon Mur 0,45", "2 POSITIVE Salon Mur 1,80"}, x.Element("Mesures").Elements.Select(Function(m) String.Join(" ", m.Attribute("numMesure").Value, m.Attribute("imgResult").Value, m.Element("Local").Value, m.Element("Element").Value, m.Element("Concentration").Value)))
+            Assert.Equal({"1 NEGATIVE Salon Mur 0.45", "2 POSITIVE Salon Mur 1.80"}, x.Element("Mesures").Elements.Select(Function(m) String.Join(" ", m.Attribute("numMesure").Value, m.Attribute("imgResult").Value, m.Element("Local").Value, m.Element("Element").Value, m.Element("Concentration").Value)))
             p.Accueil.EnregistrerAuFormatCSVToolStripMenuItem.PerformClick()
             Dim csv As String() = File.ReadAllLines(Directory.GetFiles(p.Dossiers, "Mesures_Dupont-*.csv").Single)
             Assert.Equal(3, csv.Length)
             Assert.StartsWith("num;numUd;local;niveau;zone;élément;substrat;revetement;état;dégradation;teneur;précision;hauteur;observations;date;livetime", csv(0))
-            Assert.StartsWith("2;1;Salon;;A;Mur;;;;;1,80;", csv(2))
+            Assert.StartsWith("2;1;Salon;;A;Mur;;;;;1.80;", csv(2))
             ' Mesures directes de l'analyseur enregistrées en .fex : listées et relues telles quelles.
             Dim fait As Boolean
             p.Boites.Dialogue = Sub(f)
@@ -458,7 +458,7 @@ Public Class MesuresJobsTests
             g.CurrentCell = g.Rows(0).Cells("local")
             PelteVo.Module1.NewFrmMesures.ItemModifier.PerformClick()
             Cellule(g, "CellDoubleClick", 0, "teneur")
-            Assert.Equal("0,45", g.Rows(0).Cells("teneur").Value)
+            Assert.Equal("0.45", g.Rows(0).Cells("teneur").Value)
             Assert.Equal("Modification impossible pour cette colonne ou pour des mesures directes", p.Boites.Textes.Last)
         End Using
     End Sub
