@@ -281,10 +281,7 @@ Public Class AnalyseurJobsTests
     ' Chaque InputBox reçoit la réponse suivante et est validée.
     Private Shared Sub Repond(p As Programme, ParamArray reponses As String())
         Dim suivante As New Queue(Of String)(reponses)
-        p.Boites.Dialogue = Sub(f As Form)
-                                f.Controls.OfType(Of TextBox)().First().Text = suivante.Dequeue()
-                                f.AcceptButton.PerformClick()
-                            End Sub
+        p.Boites.Dialogue = Sub(f As Form) Boites.Repond(f, suivante.Dequeue())
     End Sub
 
     <Fact>

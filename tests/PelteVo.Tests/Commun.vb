@@ -35,6 +35,16 @@ Public Class Boites
         Next
     End Sub
 
+    ''' <summary>Une réponse tapée dans une InputBox, puis OK.</summary>
+    Public Shared Sub Repond(f As Form, texte As String)
+        Dim t As Control = f
+        While Not TypeOf t Is TextBox
+            t = t.Controls.Cast(Of Control).FirstOrDefault(Function(c) TypeOf c Is TextBox OrElse c.Controls.Count > 0)
+        End While
+        t.Text = texte
+        f.AcceptButton.PerformClick()
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         minuterie.Dispose()
     End Sub

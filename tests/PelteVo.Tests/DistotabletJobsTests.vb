@@ -158,19 +158,13 @@ Public Class DistotabletJobsTests
                            f.dgvMesuresDT.CurrentCell = f.dgvMesuresDT.Rows(ligne).Cells(colonne)
                            GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.dgvMesuresDT, {New DataGridViewCellEventArgs(f.dgvMesuresDT.CurrentCell.ColumnIndex, ligne)})
                        End Sub
-            ' Boîte de saisie remplie (Nothing : acceptée telle quelle)
-            Dim saisit = Sub(valeur As String)
-                             p.Boites.Dialogue = Sub(b)
-                                                     Dim c As Control = b.GetNextControl(b, True)
-                                                     Do Until TypeOf c Is TextBox : c = b.GetNextControl(c, True) : Loop
-                                                     If valeur IsNot Nothing Then c.Text = valeur
-                                                     b.AcceptButton.PerformClick()
-                                                 End Sub
-                         End Sub
             ' Teneur et précision tapées comme le tableau montre les nombres, puis précision acceptée telle quelle
-            saisit("0.18") : clic(2, "teneur")
-            saisit("0.07") : clic(2, "précision")
-            saisit(Nothing) : clic(2, "précision")
+            p.Boites.Dialogue = Sub(b) Boites.Repond(b, "0.18")
+            clic(2, "teneur")
+            p.Boites.Dialogue = Sub(b) Boites.Repond(b, "0.07")
+            clic(2, "précision")
+            p.Boites.Dialogue = Sub(b) b.AcceptButton.PerformClick()
+            clic(2, "précision")
             Assert.Equal({"0.18", "0.07"}, {"Teneur", "Précision"}.Select(Function(c) tableMesuresDt.Rows(2)(c).ToString))
 
             ' Valeurs au hasard : positives sur le mur A, puis négatives sur le reste, sauf la porte non mesurée
@@ -222,7 +216,7 @@ Public Class DistotabletJobsTests
             f.BtnMesAleatoiresNeg.PerformClick()
             Assert.Equal("0.47", tableMesuresDt.Rows(0)("Teneur"))
             ' Pourcentage de dégradation tapé dans la boîte de saisie
-            saisit("30")
+            p.Boites.Dialogue = Sub(b) Boites.Repond(b, "30")
             clic(3, "pctDeg")
             Assert.Equal("30", f.dgvMesuresDT.Rows(3).Cells("pctDeg").Value)
 

@@ -78,16 +78,6 @@ Public Class MesuresJobsTests
         f.Close()
     End Sub
 
-    ' Une réponse tapée dans une InputBox, puis OK.
-    Private Shared Sub Repond(f As Form, texte As String)
-        Dim t As Control = f
-        While Not TypeOf t Is TextBox
-            t = t.Controls.Cast(Of Control).FirstOrDefault(Function(c) TypeOf c Is TextBox OrElse c.Controls.Count > 0)
-        End While
-        t.Text = texte
-        f.AcceptButton.PerformClick()
-    End Sub
-
     ' Un événement de la grille de mesures (CellClick, CellDoubleClick, CellMouseClick) sur une cellule.
     Private Shared Sub Cellule(g As DataGridView, evenement As String, ligne As Integer, colonne As String)
         g.CurrentCell = g.Rows(ligne).Cells(colonne)
@@ -246,7 +236,7 @@ Public Class MesuresJobsTests
             m.ItemModifier.PerformClick()
             Assert.Equal("Cuisine", g.Rows(0).Cells("local").Value)
             ' Teneur corrigée (InputBox) : au-dessus du seuil, le résultat devient positif.
-            p.Boites.Dialogue = Sub(f) Repond(f, "2.5")
+            p.Boites.Dialogue = Sub(f) Boites.Repond(f, "2.5")
             Cellule(g, "CellDoubleClick", 0, "teneur")
             Assert.Equal("2.50", g.Rows(0).Cells("teneur").Value)
             Assert.Equal("Positif", g.Rows(0).Cells("résultat").ToolTipText)
