@@ -429,11 +429,9 @@ Partial Module Module1
     Public Sub suprimeLignesDgvMesuresDt()
         If MessageBox.Show(Resources.GetString("id151").ToString, NomApp, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
             Try
-                For Each C As DataGridViewCell In NewFrmUd.dgvMesuresDT.SelectedCells
-                    If C.RowIndex >= 0 Then
-
-                        CType(C.OwningRow.DataBoundItem, DataRowView).Delete()
-                    End If
+                ' Les lignes sont relevées avant la première suppression : une ligne supprimée n'a plus de DataBoundItem.
+                For Each ligne As DataRowView In lignesSelectionnees(NewFrmUd.dgvMesuresDT).Select(Function(l) CType(l.DataBoundItem, DataRowView)).ToList
+                    ligne.Delete()
                 Next
             Catch ex As Exception
                 MessageBox.Show(ex.Message)

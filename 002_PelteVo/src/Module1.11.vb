@@ -213,8 +213,10 @@ Partial Module Module1
         Return valMaxColonne("OrdrePiece")
     End Function
 
+    ' Sans les vérifications FIN, dont le numéro est celui-ci plus un : renumérotée, FIN reste juste après la dernière mesure.
     Public Function valMaxNumMesures() As Integer
-        Return valMaxColonne("num")
+        If tableMesuresDt Is Nothing Then Return 0
+        Return tableMesuresDt.Rows.Cast(Of DataRow).Where(Function(r) r("localisation").ToString <> "Verif Etal FIN").Select(Function(r) CInt(Val(r("num").ToString))).DefaultIfEmpty(0).Max()
     End Function
 #End Region
 
@@ -254,7 +256,8 @@ Partial Module Module1
         ' Les mesures directes n'ont pas de nom de dossier : elles prennent le libellé id023 et l'heure.
         Dim directes As Boolean = f.mesuresDirectesLabel.Text = Resources.GetString("id023").ToString
         Dim nom As String = If(f.nomDossierLu.Text <> "", f.nomDossierLu.Text, Resources.GetString("id023").ToString & " " & Now.ToString("yyyy-MM-dd HH-mm"))
-        Dim fichier As String = ChemDossiers & "\" & nom & ".xml"
+        ' L'export XML a son propre nom (Mesures_...) : le nom du dossier est la copie décryptée d'un .fex, que la liste des dossiers efface.
+        Dim fichier As String = ChemDossiers & "\" & If(typeMesures = typesMesures.mesuresXML, "Mesures_", "") & nom & ".xml"
         Try
             ' typeMesures et imgResult (codes de l'analyseur), dates en français : ce que relisent
             ' actualiseListeDossiersMesures et lectureDesMesuresDirectesDuFichier.

@@ -132,6 +132,8 @@ Partial Public Class RoomElementsForm
         ' disposed.
         NewFrmUd = Nothing
         accueil.StartSurveillance()
+        ' La vue partagée dvMesuresDT survit à la fenêtre : la grille s'en détache avant d'être libérée.
+        dgvMesuresDT.DataSource = Nothing
         Me.Dispose()
     End Sub
 

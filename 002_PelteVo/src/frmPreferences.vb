@@ -152,8 +152,8 @@ Public Class frmPreferences
 
         IniFile.SetCle(FichiniPelteVo, "configuration", "saisie teneur dans Ud", CbxSaisieTeneurDansUd.Checked.ToString, "")
         If NewFrmUd IsNot Nothing Then
-            NewFrmUd.dgvUds.Columns("Teneur").Visible = CbxSaisieTeneurDansUd.Checked
-            NewFrmUd.dgvUds.Columns("Précision").Visible = CbxSaisieTeneurDansUd.Checked
+            NewFrmUd.dgvUds.Columns("teneur").Visible = CbxSaisieTeneurDansUd.Checked
+            NewFrmUd.dgvUds.Columns("précision").Visible = CbxSaisieTeneurDansUd.Checked
             NewFrmUd.dgvUds.Columns("acquireFenx").Visible = CbxSaisieTeneurDansUd.Checked
         End If
 

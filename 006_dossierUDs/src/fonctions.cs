@@ -580,7 +580,7 @@ namespace dossierUDs2023
                     nom.InnerText = dossier.nom;
 
                     XmlElement date = doc.CreateElement("Date");
-                    date.InnerText = dossier.date.ToString("dd-MM-yyyy hh:mm:ss");
+                    date.InnerText = dossier.date.ToString("dd-MM-yyyy HH:mm:ss");
 
                     // Date is appended before Nom, so the written order is Date, Nom, then the
                     // device-specific fields. readFile matches these by name, not by position, so
@@ -2029,7 +2029,7 @@ namespace dossierUDs2023
                                             if (date == 0)
                                             {
                                                 XmlElement date_0 = doc.CreateElement("Date");
-                                                date_0.InnerText = NapServer.fromNapServerTimeDate(dataAboutMeasure.spectrumInformation.startDate).ToString("dd-MM-yyyy hh:mm:ss");
+                                                date_0.InnerText = NapServer.fromNapServerTimeDate(dataAboutMeasure.spectrumInformation.startDate).ToString("dd-MM-yyyy HH:mm:ss");
                                                 node_.AppendChild(date_0);
                                             }
 
@@ -2091,7 +2091,7 @@ namespace dossierUDs2023
                                                 foreach (XmlNode node_Mesure in node_.ChildNodes)
                                                 {
                                                     if (node_Mesure.Name.ToLower() == "date")
-                                                        node_Mesure.InnerText = NapServer.fromNapServerTimeDate(dataAboutMeasure.spectrumInformation.startDate).ToString("dd-MM-yyyy hh:mm:ss");
+                                                        node_Mesure.InnerText = NapServer.fromNapServerTimeDate(dataAboutMeasure.spectrumInformation.startDate).ToString("dd-MM-yyyy HH:mm:ss");
                                                 }
                                             }
                                             if (sigma == 1)
@@ -2231,7 +2231,7 @@ namespace dossierUDs2023
                                                             if (date == 0)
                                                             {
                                                                 System.Xml.XmlElement date_ = doc.CreateElement("Date");
-                                                                date_.InnerText = NapServer.fromNapServerTimeDate(dataAboutMeasure.spectrumInformation.startDate).ToString("dd-MM-yyyy hh:mm:ss");
+                                                                date_.InnerText = NapServer.fromNapServerTimeDate(dataAboutMeasure.spectrumInformation.startDate).ToString("dd-MM-yyyy HH:mm:ss");
                                                                 node_Mesure.AppendChild(date_);
                                                             }
                                                             if (evchannel == 0)
@@ -2307,7 +2307,7 @@ namespace dossierUDs2023
                                                                 foreach (XmlNode node3 in node_Mesure.ChildNodes)
                                                                 {
                                                                     if (node3.Name.ToLower() == "date")
-                                                                        node3.InnerText = NapServer.fromNapServerTimeDate(dataAboutMeasure.spectrumInformation.startDate).ToString("dd-MM-yyyy hh:mm:ss");
+                                                                        node3.InnerText = NapServer.fromNapServerTimeDate(dataAboutMeasure.spectrumInformation.startDate).ToString("dd-MM-yyyy HH:mm:ss");
                                                                 }
                                                             }
                                                             if (spectre == 1 && outSpectre == true)

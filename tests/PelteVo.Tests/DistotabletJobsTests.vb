@@ -226,6 +226,20 @@ Public Class DistotabletJobsTests
             Assert.Equal(2, f.dgvMesuresDT.Rows.Count)
             f.Button12.PerformClick()
             Assert.Equal(9, f.dgvMesuresDT.Rows.Count)
+
+            ' Fenêtre fermée puis rouverte : les lignes choisies, et elles seules, sont supprimées
+            f.Close()
+            p.Accueil.PréparerUnDossierToolStripMenuItem.PerformClick()
+            f = NewFrmUd
+            f.dgvMesuresDT.ClearSelection()
+            Dim nums = Function() f.dgvMesuresDT.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("num").Value.ToString).ToArray
+            Dim restent As New List(Of String)(nums())
+            For Each i As Integer In {1, 3, 5}
+                f.dgvMesuresDT.Rows(i).Selected = True
+                restent.Remove(nums()(i))
+            Next
+            f.Button26.PerformClick()
+            Assert.Equal(restent, nums())
         End Using
     End Sub
 
@@ -304,6 +318,9 @@ Public Class DistotabletJobsTests
             Assert.Equal({"Valeur obligatoire", "Valeur numérique obligatoire", ""}, erreurs)
             ' Chaque vérification en tête du tableau ; DEBUT prend le n° 1, RST le nombre de lignes + 1, FIN le plus haut + 1
             Assert.Equal({"Verif Etal FIN", "Verif Etal RST", "Verif Etal DEBUT", "Cuisine"}, Colonne("Localisation").Take(4))
+            Assert.Equal({"8", "7", "1", "2", "3", "4", "5", "6"}, Colonne("num"))
+            ' Renumérotée, FIN reste juste après la dernière mesure
+            NewFrmUd.Button14.PerformClick()
             Assert.Equal({"8", "7", "1", "2", "3", "4", "5", "6"}, Colonne("num"))
             Assert.Equal({"1.05", "1.10", "0.33"}, Colonne("Teneur").Take(3))
             Assert.Equal({"1.04;0.06;SRM2573;BRINOLOR", "1.04;0.06;SRM2573;BRINOLOR", "0.31;0.02;SRM2575;BRINOLOR"}, Colonne("Observations").Take(3))
@@ -442,6 +459,14 @@ Public Class DistotabletJobsTests
             Assert.Equal(1.5, valSeuilPositif)
             ' Le menu des UD avec leurs valeurs suit la saisie de la teneur dans les UD
             Assert.True(p.Accueil.EnregistrerAuFormatCSVAvecLesValeursToolStripMenuItem.Available)
+            ' La fenêtre des UD ouverte suit la saisie de la teneur (Préférences montrées sans boucle modale, que le test ne peut quitter)
+            p.Accueil.PréparerUnDossierToolStripMenuItem.PerformClick()
+            Dim pref As New frmPreferences
+            pref.Show()
+            pref.CbxSaisieTeneurDansUd.Checked = False
+            pref.OK_Button.PerformClick()
+            Assert.False(NewFrmUd.dgvUds.Columns("précision").Visible)
+            NewFrmUd.Close()
         End Using
         ' Avec le FEnX2, l'anglais est gardé et demande un redémarrage
         Using p As New Programme(Config.Replace("FEnX", "FEnX2"))

@@ -23,7 +23,7 @@ Public Class MesuresJobsTests
         Ecrit("data/studiel/shock/shock.xml", "<history_shocks><shock>05/03/2024 choc 12g</shock></history_shocks>")
         Mesure(1, "0.45", "0.05", 1, #2024-03-05 09:10:00#, "3 7 2")
         Mesure(2, "1.8", "0.2", 0, #2024-04-10 10:00:00#, "5 6 9 4")
-        Mesure(3, "0.9", "0.1", 2, #2024-05-20 11:30:00#, "1 2")
+        Mesure(3, "0.9", "0.1", 2, #2024-05-20 14:05:00#, "1 2")
         Ecrit("data/norvito/files/Dupont.xml", Dossier("Dupont", "Lyon", "01-06-2024", "<Ud id=""1""><Local>Salon</Local><Zone>A</Zone><Element>Mur</Element><Statut>à mesurer</Statut><Mesures><Mesure Id=""1""><Resultat>Négative</Resultat></Mesure><Mesure Id=""2""><Resultat>Positive</Resultat></Mesure></Mesures></Ud>"))
         Ecrit("data/norvito/files/Martin.xml", Dossier("Martin", "Nice", "15-05-2024", "<Ud id=""1""><Local>Cuisine</Local><Element>Porte</Element><Statut>à mesurer</Statut><Mesures><Mesure Id=""3""><Resultat>Indéterminée</Resultat></Mesure></Mesures></Ud>"))
         Ecrit("data/studiel/dust/dustcount", "2")
@@ -131,6 +131,8 @@ Public Class MesuresJobsTests
             Assert.Equal("0042", d.SelectSingleNode("/Dossier/Informations/NumeroSerie").InnerText)
             Assert.Equal("1.8", d.SelectSingleNode("//Mesure[@Id='2']/Concentration").InnerText)
             Assert.StartsWith("5,6,9,4", d.SelectSingleNode("//Mesure[@Id='2']/spectre").InnerText)
+            ' Heure de l'après-midi sur 24 heures
+            Assert.Equal(#2024-05-20 14:05:00#, Date.Parse(Clair(Path.Combine(p.Dossiers, "Martin.fex")).SelectSingleNode("//Mesure[@Id='3']/Date").InnerText))
             Assert.Equal("Dupont Martin", String.Join(" ", Liste.lvDossiers.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).OrderBy(Function(t) t)))
         End Using
     End Sub
@@ -169,7 +171,7 @@ Public Class MesuresJobsTests
             Assert.Equal({"Dupont.fex", "Martin.fex"}, Directory.GetFiles(p.Dossiers).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
             Dim d As XmlDocument = Clair(Path.Combine(p.Dossiers, "Martin.fex"))
             Assert.Equal("0042 FENX", d.SelectSingleNode("/Dossier/Informations/NumeroSerie").InnerText & " " & d.SelectSingleNode("/Dossier/Informations/Appareil").InnerText)
-            Assert.Equal(#2024-05-20 11:30:00#, Date.Parse(d.SelectSingleNode("//Mesure[@Id='3']/Date").InnerText))
+            Assert.Equal(#2024-05-20 14:05:00#, Date.Parse(d.SelectSingleNode("//Mesure[@Id='3']/Date").InnerText))
             Assert.Equal(2, Liste.lvDossiers.Items.Count)
         End Using
     End Sub
@@ -276,7 +278,7 @@ Public Class MesuresJobsTests
                                     fait = True
                                     Dim d As PelteVo.frmImportMesuresDirectes = CType(f, PelteVo.frmImportMesuresDirectes)
                                     d.Button3.PerformClick()
-                                    Assert.Equal(#2024-05-20 11:30:00#, d.DateTimePicker2.Value)
+                                    Assert.Equal(#2024-05-20 14:05:00#, d.DateTimePicker2.Value)
                                     d.DateTimePicker1.Value = #2024-04-01#
                                     ' Posté : le mot de passe demandé ensuite passe par un nouveau tic des Boites.
                                     d.BeginInvoke(New Action(AddressOf d.Button1.PerformClick))
@@ -336,7 +338,7 @@ Public Class MesuresJobsTests
             ImporteDeLAnalyseur(p)
             Choisit("Dupont", Liste.OuvrirToolStripMenuItem)
             p.Accueil.EnregistrerAuFormatXmlToolStripMenuItem.PerformClick()
-            Dim x As XElement = XElement.Load(Path.Combine(p.Dossiers, "Dupont.xml"))
+            Dim x As XElement = XElement.Load(Path.Combine(p.Dossiers, "Mesures_Dupont.xml"))
             Assert.Equal("Mesures indexées|Dupont|Lyon|0042", String.Join("|", x.Element("Informations").Attribute("typeMesures").Value, x.Element("Informations").Element("Nom").Value, x.Element("Informations").Element("Localisation").Value, x.Element("Informations").Element("NumeroSerie").Value))
             Assert.Equal({"1 NEGATIVE Salon Mur 0.45", "2 POSITIVE Salon Mur 1.80"}, x.Element("Mesures").Elements.Select(Function(m) String.Join(" ", m.Attribute("numMesure").Value, m.Attribute("imgResult").Value, m.Element("Local").Value, m.Element("Element").Value, m.Element("Concentration").Value)))
             p.Accueil.EnregistrerAuFormatCSVToolStripMenuItem.PerformClick()
@@ -363,6 +365,8 @@ Public Class MesuresJobsTests
             Assert.Equal("Mesures directes|3", Liste.lvDossiers.Items.Cast(Of ListViewItem).Where(Function(i) i.Text = nom).Select(Function(i) i.SubItems(3).Text & "|" & i.SubItems(4).Text).Single)
             Choisit(nom, Liste.OuvrirToolStripMenuItem)
             Assert.Equal(directes, Lignes())
+            ' La liste relue n'a pas effacé l'export XML
+            Assert.True(File.Exists(Path.Combine(p.Dossiers, "Mesures_Dupont.xml")))
             Assert.Equal("20/05/2024", PelteVo.Module1.NewFrmMesures.dgvMesures.Rows(2).Cells("date").Value)
         End Using
     End Sub
