@@ -9,6 +9,9 @@ make -s -C stubs/native || exit 1
 dotnet build 002_PelteVo/src/PelteVo.vbproj -nologo -v q -clp:ErrorsOnly >/dev/null || exit 1
 export MONO_IOMAP=all
 export LD_PRELOAD="$PWD/stubs/native/libchemins.so"
+# Les programmes hôtes lancés par leur nom (explorer.exe, EXCEL.EXE) : le stand-in
+# stubs/native/hotes copié à côté de PelteVo.exe
+export PATH="$PWD/${exe%/*}:$PATH"
 lance="mono"
 [ -z "${DISPLAY:-}" ] && lance="xvfb-run -a mono"
 exec $lance "$exe" "$@"

@@ -809,7 +809,7 @@ Public Class accueil
             If ChemDossiers.Length = 0 Then
                 ChemDossiers = IniFile.GetCle(FichiniPelteVo, "configuration", "chemin enregistrement dossiers", "", "")
             End If
-            Process.Start("explorer.exe", ChemDossiers)
+            Process.Start("explorer.exe", """" & ChemDossiers & """")
         Catch ex As Exception
         End Try
     End Sub

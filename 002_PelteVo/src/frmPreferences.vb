@@ -243,7 +243,7 @@ Public Class frmPreferences
         Try
             ' Any failure to open the folder, such as a path that does not exist, is silently
             ' ignored.
-            System.Diagnostics.Process.Start("explorer.exe", ChemDestDossiers.Text)
+            System.Diagnostics.Process.Start("explorer.exe", """" & ChemDestDossiers.Text & """")
         Catch ex As Exception
             Return
         End Try

@@ -83,15 +83,6 @@ Public Class AnalyseurJobsTests
         Return condition()
     End Function
 
-    ' Le journal d'un stand-in (plink ou putty), vidé après lecture.
-    Private Shared Function Journal(nom As String) As String
-        Dim f As String = Path.Combine(Appli, nom & ".log")
-        If Not File.Exists(f) Then Return ""
-        Dim texte As String = File.ReadAllText(f)
-        File.Delete(f)
-        Return texte
-    End Function
-
     ' Vérification manuelle de la connexion (icône de liaison de l'accueil), détection automatique coupée.
     Private Shared Sub Verifie(p As Programme)
         Clic(p.Accueil.PictureBoxLogoConnexion)

@@ -63,6 +63,11 @@ Public Class Programme
     ''' <summary>Le mot de passe que fonctions (006) compare lui-même : seuls les tests le donnent.</summary>
     Public Const MotDePasseFonctions As String = "!FEnX2016"
 
+    ' Les programmes hôtes lancés par leur nom (explorer.exe, EXCEL.EXE) : le stand-in copié à côté, comme ./peltevo.sh
+    Shared Sub New()
+        Environment.SetEnvironmentVariable("PATH", PelteVo.ChemAppli & Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
+    End Sub
+
     Public ReadOnly Dossiers As String = Path.Combine(Path.GetTempPath(), "peltevo-" & Guid.NewGuid.ToString("N"))
     Public ReadOnly Boites As New Boites
     Private ReadOnly ini As String = Path.Combine(PelteVo.ChemAppli, "peltevo.ini")
@@ -104,5 +109,19 @@ Public Module Fichiers
         Directory.CreateDirectory(Path.GetDirectoryName(f))
         File.WriteAllText(f, texte)
         Return f
+    End Function
+
+    ''' <summary>Le journal d'un stand-in des programmes hôtes (plink, putty, explorer...), vidé après lecture.</summary>
+    Public Function Journal(nom As String, Optional secondes As Integer = 0) As String
+        Dim f As String = Path.Combine(PelteVo.ChemAppli, nom & ".log")
+        ' Un programme lancé sans attente écrit son journal un peu après
+        Dim fin As Date = Now.AddSeconds(secondes)
+        While Not File.Exists(f) AndAlso Now < fin
+            Threading.Thread.Sleep(50)
+        End While
+        If Not File.Exists(f) Then Return ""
+        Dim texte As String = File.ReadAllText(f)
+        File.Delete(f)
+        Return texte
     End Function
 End Module

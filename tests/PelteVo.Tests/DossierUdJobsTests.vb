@@ -303,20 +303,26 @@ Public Class DossierUdJobsTests
     End Sub
 
     <Fact>
-    Public Sub J13J36_dossierAideAssistanceVersions_hotesAbsents()
+    Public Sub J13J36_dossierAideAssistanceVersions_programmesHotes()
         ' Aucune requête ne sort : le proxy par défaut est un port local fermé.
         Dim proxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
         Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:9")
         Try
             Using p As New Programme()
-                Dim titres As New List(Of String)
+                Dim titres As New List(Of String), notes As String = Nothing
+                For Each h As String In {"explorer", "AnyDesk"}
+                    Journal(h)
+                Next
                 p.Boites.Dialogue = Sub(d)
                                         titres.Add(d.Text)
-                                        If TypeOf d Is frmPreferences Then CType(d, frmPreferences).Button1.PerformClick() : CType(d, frmPreferences).Cancel_Button.PerformClick() Else d.Close()
+                                        If TypeOf d Is releaseNotes Then notes = CType(d, releaseNotes).TextBox1.Text
+                                        If TypeOf d Is frmPreferences Then CType(d, frmPreferences).ChemDestDossiers.Text = ChemAppli & "\Dossiers" : CType(d, frmPreferences).Button1.PerformClick() : CType(d, frmPreferences).Cancel_Button.PerformClick() Else d.Close()
                                     End Sub
-                ' Explorateur, visionneuse PDF : absents, erreurs gardées par le code.
+                ' L'explorateur sur le dossier des dossiers, depuis le menu puis les préférences. L'aide : Mono ne remet pas le PDF à un ouvreur, l'erreur est gardée par le code
                 p.Accueil.OuvreLeRépertoireDesDossiersToolStripMenuItem.PerformClick()
+                Assert.Equal(p.Dossiers & vbLf, Journal("explorer", 5))
                 p.Accueil.ParamètresToolStripMenuItem.PerformClick()
+                Assert.Equal(ChemAppli & "\Dossiers" & vbLf, Journal("explorer", 5))
                 p.Accueil.ToolStripMenuItem2.PerformClick()
                 Assert.Empty(p.Boites.Textes)
                 ' Notes de version, à propos.
@@ -324,14 +330,15 @@ Public Class DossierUdJobsTests
                 p.Accueil.AProposToolStripMenuItem.PerformClick()
                 Assert.Equal(3, titres.Count)
                 Assert.StartsWith("Notes de version - ", titres(1))
+                Assert.Equal("PelteVo 1.0.0" & vbCrLf, notes)
                 Assert.StartsWith("À propos de ", titres(2))
-                ' Assistance : AnyDesk absent, message id076.
+                ' Assistance : AnyDesk.exe à côté de PelteVo.exe
                 p.Accueil.ToolStripMenuItem5.PerformClick()
-                Assert.StartsWith("Impossible de lancer l'assistance à distance", p.Boites.Textes.Last)
+                Assert.Equal(vbLf, Journal("AnyDesk", 5))
                 ' Nouvelle version : la page ne répond pas, aucun téléchargement.
                 p.Accueil.NouvelleVersionDisponibleToolStripMenuItem.PerformClick()
                 ' (sans réseau du tout, verifVersionEnLigne ne fait rien)
-                Assert.Equal(Net.NetworkInformation.NetworkInterface.GetIsNetworkAvailable(), p.Boites.Textes.Last = "Vous disposez de la dernière version")
+                Assert.Equal(Net.NetworkInformation.NetworkInterface.GetIsNetworkAvailable(), p.Boites.Textes.LastOrDefault = "Vous disposez de la dernière version")
                 Assert.Equal("", FileNameSetupPelteVo & "")
             End Using
         Finally

@@ -322,9 +322,11 @@ Public Class MesuresJobsTests
             PelteVo.My.MyProject.Forms.frmMesuresPoussieres.btnActualiser.PerformClick()
             Assert.Equal(2, g.Rows.Count)
             Assert.Empty(Directory.GetFiles(Path.Combine(p.Dossiers, "Poussières"), "*.xml"))
-            ' Ouvrir dans Excel : oui ; EXCEL.EXE n'est pas là, l'erreur est montrée par le code.
+            ' Ouvrir dans Excel : oui ; EXCEL.EXE reçoit le fichier, chemin entier
+            Journal("EXCEL")
             p.Accueil.EnregistreLesMesuresPoussièresAuFormatCSVToolStripMenuItem.PerformClick()
             Dim csv As String = Directory.GetFiles(Path.Combine(p.Dossiers, "Poussières"), "Export_Poussières_*.csv").Single
+            Assert.Equal(PelteVo.Module1.ChemDust & "\" & Path.GetFileName(csv) & vbLf, Journal("EXCEL", 5))
             Assert.Equal("num;date;Concentration;Sigma;Commentaires|0008;21/05/2024 09:00;3.25;0.5;|0007;20/05/2024 11:30;12.5;1.5;", String.Join("|", File.ReadAllLines(csv)))
         End Using
     End Sub
