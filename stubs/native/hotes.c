@@ -35,13 +35,10 @@ int main(int argc, char **argv)
         FILE *s = script[0] ? fopen(script, "r") : NULL;
         if (s) {
             char bloc[4096];
-            size_t lus, debut = 3;
             /* Le texte du script, sans la marque d'ordre d'octets UTF-8 que PelteVo écrit */
-            while ((lus = fread(bloc, 1, sizeof bloc, s)) > 0) {
-                if (debut && (lus < 3 || memcmp(bloc, "\xEF\xBB\xBF", 3))) debut = 0;
-                fwrite(bloc + debut, 1, lus - debut, j);
-                debut = 0;
-            }
+            size_t lus = fread(bloc, 1, 3, s);
+            if (lus < 3 || memcmp(bloc, "\xEF\xBB\xBF", 3)) fwrite(bloc, 1, lus, j);
+            while ((lus = fread(bloc, 1, sizeof bloc, s)) > 0) fwrite(bloc, 1, lus, j);
             fclose(s);
         } else {
             fprintf(j, "script illisible : %s\n", script);
