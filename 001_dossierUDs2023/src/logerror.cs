@@ -22,9 +22,8 @@ namespace dossierUDs2023
         {
             DateTime aujourdhui = DateTime.Now;
 
-            // Month and day are not zero-padded, so 2023-1-11 and 2023-11-1 both give
-            // "log2023111.txt" and share a file.
-            pathFileLog = Application.StartupPath + @"\log"+aujourdhui.Year.ToString()+ aujourdhui.Month.ToString() + aujourdhui.Day.ToString() +".txt";
+            // Month and day are zero-padded, so each date gives its own file name.
+            pathFileLog = Application.StartupPath + @"\log"+aujourdhui.Year.ToString()+ aujourdhui.Month.ToString("00") + aujourdhui.Day.ToString("00") +".txt";
 
         }
 
