@@ -22,9 +22,8 @@ namespace dossierUDs
         {
             DateTime Jour_c = System.DateTime.Now;
 
-            // Month and day are not zero-padded, so 1 November and 11 January both give
-            // "log2025111.txt" and share one file.
-            pathFileLog = Application.StartupPath + "\\" + "log" + Jour_c.Year.ToString() + Jour_c.Month.ToString() + Jour_c.Day.ToString() + ".txt";
+            // Month and day are zero-padded, so each date gives its own file name.
+            pathFileLog = Application.StartupPath + "\\" + "log" + Jour_c.Year.ToString() + Jour_c.Month.ToString("00") + Jour_c.Day.ToString("00") + ".txt";
         }
 
         //****************** Fonction: Permet d'enregistrer l'erreur dans le fichier txt *** 
