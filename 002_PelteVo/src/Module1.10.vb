@@ -415,7 +415,7 @@ Partial Module Module1
                 MessageBox.Show(ex.Message)
             End Try
             Dim s As String = ""
-            If NewFrmMesures.dgvMesures.Rows.Count >= 1 Then
+            If NewFrmMesures.dgvMesures.Rows.Count > 1 Then
                 s = "s"
             End If
             NewFrmMesures.nbMesures.Text = NewFrmMesures.dgvMesures.Rows.Count & " " & Resources.GetString("id022").ToString & s
@@ -442,7 +442,7 @@ Partial Module Module1
             If NewFrmUd.dgvMesuresDT.Rows.Count = 0 Then
                 afficheUniquementMesuresDuLocal("tout")
             ElseIf NewFrmUd.dgvMesuresDT.Rows.Count >= 1 Then
-                s = "s"
+                If NewFrmUd.dgvMesuresDT.Rows.Count > 1 Then s = "s"
                 ' The measure count is written to nbUds, the same label suprimeLignesDgvUd uses
                 ' for the element count.
                 NewFrmUd.nbUds.Text = NewFrmUd.dgvMesuresDT.Rows.Count & " mesure" & s
