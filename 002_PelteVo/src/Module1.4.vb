@@ -119,6 +119,7 @@ Partial Module Module1
             End If
         Catch ex As Exception
             MessageBox.Show("Problème de lecture : " & ex.Message, NomApp, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            ColorTag.Dispose()
             Exit Sub
         End Try
         ' Must be False before the loop, so VerifieListBoxLocaux fills ListBoxLocauxUDs, not the
@@ -237,6 +238,7 @@ Partial Module Module1
             NewFrmUd.dgvUds.Rows.Add(rw)
             VerifieListBoxLocaux(locUd)
         Next
+        ColorTag.Dispose()
         NewFrmUd.nbUds.Text = NewFrmUd.dgvUds.Rows.Count & " " & Resources.GetString("id106").ToString
     End Sub
 
@@ -267,7 +269,6 @@ Partial Module Module1
             Exit Sub
         End If
 
-        NewFrmUd.dgvMesuresDT.SuspendLayout()
         Dim niv As String
         Dim loc As String
 
