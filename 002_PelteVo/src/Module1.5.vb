@@ -108,16 +108,16 @@ Partial Module Module1
             ' caught by a shorter one. For example, "FENX2-0042" gives serial "2-0042" and model
             ' "FENX", while "FENX20042" gives "0042" and model "FENX2".
             If xNode.InnerText.ToLower.Trim.StartsWith("fenx2-") Or xNode.InnerText.ToLower.Trim.StartsWith("fenx1-") Then
-                numSerieFenx = xNode.InnerText.Substring(4)
+                numSerieFenx = xNode.InnerText.Trim.Substring(4)
                 modeleTypeFenx = "FENX"
             ElseIf xNode.InnerText.ToLower.Trim.StartsWith("fenx2") Then
-                numSerieFenx = xNode.InnerText.Substring(5)
+                numSerieFenx = xNode.InnerText.Trim.Substring(5)
                 modeleTypeFenx = "FENX2"
             ElseIf xNode.InnerText.ToLower.Trim.StartsWith("fenx3") Then
-                numSerieFenx = xNode.InnerText.Substring(5)
+                numSerieFenx = xNode.InnerText.Trim.Substring(5)
                 modeleTypeFenx = "FENX2-DEV"
             ElseIf xNode.InnerText.ToLower.Trim.StartsWith("fenx") Then
-                numSerieFenx = xNode.InnerText.Substring(4)
+                numSerieFenx = xNode.InnerText.Trim.Substring(4)
                 modeleTypeFenx = "FENX"
             Else
                 numSerieFenx = xNode.InnerText
