@@ -38,6 +38,7 @@ Partial Module Module1
             MessageBox.Show(".readFile (" & ex.Message & ")", NomApp, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Cursor.Current = Cursors.Default
             ModFenx = Nothing
+            If XmlDirect = False And keyCtlPressed = False AndAlso My.Computer.FileSystem.FileExists(ChemDossiers & "\" & nomFichier) Then My.Computer.FileSystem.DeleteFile(ChemDossiers & "\" & nomFichier)
             Exit Sub
         End Try
         Dim doc As New Xml.XmlDocument()
@@ -90,7 +91,7 @@ Partial Module Module1
         Dim nbMesures As Integer = 0
         Dim plural As String = ""
 
-        If dossier.ud.Count >= 1 Then plural = "s"
+        If dossier.ud.Count > 1 Then plural = "s"
         NewFrmMesures.nbUds.Visible = False
         NewFrmMesures.nbUds.Text = dossier.ud.Count & " " & Resources.GetString("id106").ToString & plural
 
@@ -98,7 +99,7 @@ Partial Module Module1
             nbMesures += dossier.ud(i).mesures.Count
         Next
 
-        If nbMesures >= 1 Then plural = "s"
+        If nbMesures > 1 Then plural = "s" Else plural = ""
         NewFrmMesures.nbMesures.Text = nbMesures & " " & Resources.GetString("id022").ToString & plural
 
         '##########################################################################################################
@@ -234,8 +235,7 @@ Partial Module Module1
         ModFenx = Nothing
 
         ' Only the decrypted copy is removed; in direct XML mode the file is the source and stays.
-        ' Holding Ctrl keeps the copy, and an early exit on a read failure also leaves it in
-        ' place.
+        ' Holding Ctrl keeps the copy. A read failure removes it in the Catch above.
         If XmlDirect = False And keyCtlPressed = False Then My.Computer.FileSystem.DeleteFile(ChemDossiers & "\" & nomFichier)
 
         Cursor.Current = Cursors.Default
