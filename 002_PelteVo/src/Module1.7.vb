@@ -227,6 +227,7 @@ Partial Friend Module Module1
         ' Excel is shown, maximised, so the user can see the workbook even if it was not saved.
         If ExObj IsNot Nothing Then
             ExObj.DisplayAlerts = True
+            ExObj.ScreenUpdating = True
             ExObj.Visible = True
             ExObj.WindowState = Excel.XlWindowState.xlMaximized
         End If
