@@ -181,14 +181,14 @@ Partial Module Module1
 
                 a = k
                 ' Finds the first empty cell in column C from the start of the unvisited-rooms
-                ' block. It stops at that cell or once a passes l.
-                Do While w.Range("C" & a).Value IsNot Nothing And a < l + 1
+                ' block. It stops at that cell or once a reaches the row after the block.
+                Do While w.Range("C" & a).Value IsNot Nothing And a < k + l
                     a = a + 1
                 Loop
 
                 ' When free rows run short, cells B:G are shifted down from row a. This inserts
                 ' the item count plus one rows, so 3 rooms insert rows a to a+3.
-                If a > l + NewFrmMesures.lvLocauxNV.Items.Count - 3 Then
+                If a + NewFrmMesures.lvLocauxNV.Items.Count > k + l Then
                     w.Range("B" & a & ":" & "G" & (a + NewFrmMesures.lvLocauxNV.Items.Count)).Insert(Microsoft.Office.Interop.Excel.XlInsertShiftDirection.xlShiftDown)
                 End If
                 For i = 0 To NewFrmMesures.lvLocauxNV.Items.Count - 1

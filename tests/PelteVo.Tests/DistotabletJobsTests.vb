@@ -415,13 +415,14 @@ Public Class DistotabletJobsTests
             NewFrmMesures.lvLocauxNV.Items.Add(New ListViewItem({"Cave", "Fermée"}))
             NewFrmMesures.lvLocauxNV.Items.Add(New ListViewItem({"Grenier", "Sans accès"}))
             NewFrmMesures.risqueHumidite.Checked = True
+            Feuille("DIVERS").Range("C10").Value = "Garage"
             p.Accueil.EnregistrerAuFormatExcelxlsxToolStripMenuItem.PerformClick()
             Assert.Equal({"Stockage dans client.xls effectué"}, p.Boites.Textes)
             Dim plomb As Excel.Worksheet = Feuille("MESURES_PB"), divers As Excel.Worksheet = Feuille("DIVERS")
             Assert.Equal({"7", "/", 2.5, 0.2, "'05/03/2024", "8", 0.3}, {"B2", "C2", "H2", "J2", "N2", "B3", "H3"}.Select(Function(a) plomb.Range(a).Value))
             Assert.Null(plomb.Range("B4").Value)
             ' Locaux non visités et risques dans DIVERS, par leurs noms
-            Assert.Equal({"NON", "NON", "OUI", "Cave", "X", "Fermée", "Grenier"}, {"B2", "B3", "B4", "C10", "D10", "G10", "C11"}.Select(Function(a) divers.Range(a).Value))
+            Assert.Equal({"NON", "NON", "OUI", "Garage", "Cave", "X", "Fermée", "Grenier"}, {"B2", "B3", "B4", "C10", "C11", "D11", "G11", "C12"}.Select(Function(a) divers.Range(a).Value))
         End Using
     End Sub
 
