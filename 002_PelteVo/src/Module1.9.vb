@@ -56,6 +56,7 @@ Partial Module Module1 'modul Fen
         compteCProcess = 2
         'on verifie la dernière ligne non vide
         i = ShPlomb.Cells.SpecialCells(Excel.XlCellType.xlCellTypeLastCell).Row + 1
+        If NewFrmUd.cbxEffacerAvantEnvoi.Checked = False Then compteCProcess = i
 
         'on efface le case existant si demande cochée du tableau 1ere empl'
         If NewFrmUd.cbxEffacerAvantEnvoi.Checked = True Then
@@ -83,6 +84,7 @@ Partial Module Module1 'modul Fen
         ExObj.ScreenUpdating = False
 
         Dim compteur1 As Integer = 0
+        Dim transfertOk As Boolean = True
         Try
             If nbMes <> 0 Then
                 Cursor.Current = Cursors.WaitCursor
@@ -141,8 +143,9 @@ Partial Module Module1 'modul Fen
             End If
             accueil.statusText.Text = ""
         Catch ex As Exception
-            ' After an error, execution still runs the restore steps and the completion message
-            ' below.
+            ' After an error, execution still runs the restore steps below, but the completion
+            ' message is not shown.
+            transfertOk = False
             Cursor.Current = Cursors.Default
             MsgBox(ex.Message & " ;" & ex.StackTrace)
         End Try
@@ -152,7 +155,7 @@ Partial Module Module1 'modul Fen
         ShPlomb = Nothing
         accueil.statusText.Text = ""
         Cursor.Current = Cursors.Default
-        MessageBox.Show("Transfert dans " & ExObj.ActiveWorkbook.Name & " effectué", NomApp, MessageBoxButtons.OK)
+        If transfertOk Then MessageBox.Show("Transfert dans " & ExObj.ActiveWorkbook.Name & " effectué", NomApp, MessageBoxButtons.OK)
         ExcelActivate()
     End Sub
     Public Sub supprimeMesuresInutiles()

@@ -369,6 +369,10 @@ Public Class DistotabletJobsTests
             Assert.Equal("=IF(AND(RC[1]>=1,RC[1]<>""NA""),""Pos"",""Nég"")", plomb.Range("G3").FormulaR1C1)
             Assert.Equal("Mes", plomb.Range("B1").Value)
             Assert.Null(plomb.Range("B7").Value) : Assert.Null(plomb.Range("N20").Value)
+            ' Sans effacement, les mesures s'ajoutent après la dernière ligne
+            NewFrmUd.cbxEffacerAvantEnvoi.Checked = False
+            p.Accueil.TransfertDesMesuresDansDistotabletToolStripMenuItem.PerformClick()
+            Assert.Equal(ligne(2), ligne(7))
             ' Classeur sans feuille MESURES_PB : rien n'est transféré
             plomb.Name = "AUTRE"
             Try
