@@ -151,8 +151,10 @@ Partial Module Module1
             Dim sousVersion As String
             Dim sousVersionRef As String
             i = InStr(1, versionToCheck, ".")
+            If i = 0 Then i = Len(versionToCheck) + 1
             sousVersion = Mid(versionToCheck, 1, i - 1)
             j = InStr(1, versionRef, ".")
+            If j = 0 Then j = Len(versionRef) + 1
             sousVersionRef = Mid(versionRef, 1, j - 1)
 
             If Val(sousVersionRef) > Val(sousVersion) Then
@@ -166,8 +168,10 @@ Partial Module Module1
             versionRef = Mid(versionRef, j + 1)
 
             i = InStr(1, versionToCheck, ".")
+            If i = 0 Then i = Len(versionToCheck) + 1
             sousVersion = Mid(versionToCheck, 1, i - 1)
             j = InStr(1, versionRef, ".")
+            If j = 0 Then j = Len(versionRef) + 1
             sousVersionRef = Mid(versionRef, 1, j - 1)
 
             If Val(sousVersionRef) > Val(sousVersion) Then
@@ -275,7 +279,7 @@ Partial Module Module1
             Lcid = GetUserDefaultLCID()
             i = GetLocaleInfo(Lcid, LOCALE_SDECIMAL, vbNullString, 0) - 1
             r = Space$(i)
-            GetLocaleInfo(Lcid, LOCALE_SDECIMAL, r, i)
+            GetLocaleInfo(Lcid, LOCALE_SDECIMAL, r, i + 1)
             DecimalSeparator = r
         End Get
         Set(ByVal Value As String)
@@ -361,6 +365,10 @@ Partial Module Module1
     Private Sub DownloadFileCompleted(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
         accueil.ToolStripProgressBar1.Visible = False
         accueil.statusText.Text = ""
+        If e.Cancelled OrElse e.Error IsNot Nothing Then
+            If e.Error IsNot Nothing Then MessageBox.Show(e.Error.Message, NomApp)
+            Return
+        End If
         If MessageBox.Show(Resources.GetString("id095").ToString(), NomApp, MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
             LancerMaj = True
             accueil.Close()
