@@ -275,10 +275,9 @@ Partial Public Class RoomElementsForm
                     elementTrouve = True
 
                 Else
-                    ' And does not short-circuit in VB, so the lang attribute is read for every
-                    ' child that is not "image", titles or not. Each such child must carry a lang
-                    ' attribute, or the loop throws.
-                    If noeudImage.Name = "title" And noeudImage.Attributes("lang").Value = CurrentLang.ToString Then
+                    ' AndAlso short-circuits, so the lang attribute is read only for title
+                    ' children. Each title child must carry a lang attribute, or the loop throws.
+                    If noeudImage.Name = "title" AndAlso noeudImage.Attributes("lang").Value = CurrentLang.ToString Then
                         titreAssocie = noeudImage.InnerText
                         titreTrouve = True
                     End If
@@ -308,7 +307,7 @@ Partial Public Class RoomElementsForm
                     elt = noeudImage.InnerText
                     elementTrouve = True
                 Else
-                    If noeudImage.Name = "title" And noeudImage.Attributes("lang").Value = CurrentLang.ToString Then
+                    If noeudImage.Name = "title" AndAlso noeudImage.Attributes("lang").Value = CurrentLang.ToString Then
                         titreAssocie = noeudImage.InnerText
                         titreTrouve = True
                     End If
@@ -336,7 +335,7 @@ Partial Public Class RoomElementsForm
                     elt = noeudImage.InnerText
                     elementTrouve = True
                 Else
-                    If noeudImage.Name = "title" And noeudImage.Attributes("lang").Value = CurrentLang.ToString Then
+                    If noeudImage.Name = "title" AndAlso noeudImage.Attributes("lang").Value = CurrentLang.ToString Then
                         titreAssocie = noeudImage.InnerText
                         titreTrouve = True
                     End If
@@ -374,7 +373,7 @@ Partial Public Class RoomElementsForm
                     elt = noeudImage.InnerText
                     elementTrouve = True
                 Else
-                    If noeudImage.Name = "title" And noeudImage.Attributes("lang").Value = CurrentLang.ToString Then
+                    If noeudImage.Name = "title" AndAlso noeudImage.Attributes("lang").Value = CurrentLang.ToString Then
                         titreAssocie = noeudImage.InnerText
                         titreTrouve = True
                     End If
@@ -477,6 +476,7 @@ Partial Public Class RoomElementsForm
         ' Each element gives two measurement rows, with mes123 set to 1 and 2. When the "not
         ' measured" box is ticked, the status holds the id162 text and only the first row is
         ' added.
+        Dim ligneSel As Integer = 0
         For compteur = 1 To 2
 
 
@@ -515,18 +515,17 @@ Partial Public Class RoomElementsForm
 
             dr("OrdrePiece") = numPiece.ToString("000")
 
-            If CheckBoxAjouteEnFin.Checked Then
+            If CheckBoxAjouteEnFin.Checked OrElse dgvMesuresDT.CurrentCell Is Nothing Then
                 tableMesuresDt.Rows.Add(dr)
             Else
                 'ajout d'une nouvelle UD juste après celle sélectionnée
-                Dim ligneSel As Integer = dgvMesuresDT.CurrentCell.RowIndex
-                tableMesuresDt.Rows.InsertAt(dr, ligneSel)
+                If compteur = 1 Then ligneSel = dgvMesuresDT.CurrentCell.RowIndex
+                tableMesuresDt.Rows.InsertAt(dr, ligneSel + compteur - 1)
             End If
         Next
 
-        ' Scrolling follows CheckBoxAjouteEltEnFin, which is a separate box from
-        ' CheckBoxAjouteEnFin used above.
-        If CheckBoxAjouteEltEnFin.Checked Then
+        ' Scrolling follows CheckBoxAjouteEnFin, the same box used above.
+        If CheckBoxAjouteEnFin.Checked Then
             dgvMesuresDT.FirstDisplayedScrollingRowIndex = dgvMesuresDT.RowCount - 1
         End If
         ' Only visible rows are counted, so rows hidden in the grid are left out of the total.
@@ -577,6 +576,7 @@ Partial Public Class RoomElementsForm
         Try
             doc.Load(fileXmlDataBaseUnit)
         Catch ex As Exception
+            couleurDeFond.Dispose()
             MessageBox.Show(Resources.GetString("id075").ToString, NomApp, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End Try
@@ -668,6 +668,7 @@ Partial Public Class RoomElementsForm
         newRow.Cells(colImgElt).Style.BackColor = couleurDeFond.Color
         newRow.Cells(colImgSub).Style.BackColor = couleurDeFond.Color
         newRow.Cells(colImgRvt).Style.BackColor = couleurDeFond.Color
+        couleurDeFond.Dispose()
 
         ' The tooltip shows the picture's file name, which is empty when no picture was found.
         newRow.Cells(ColImgLocal).ToolTipText = imageLocal
@@ -675,7 +676,7 @@ Partial Public Class RoomElementsForm
         newRow.Cells(colImgSub).ToolTipText = imageSub
         newRow.Cells(colImgRvt).ToolTipText = imageRevet
 
-        If CheckBoxAjouteEltEnFin.Checked Then
+        If CheckBoxAjouteEltEnFin.Checked OrElse dgvUds.CurrentCell Is Nothing Then
             dgvUds.Rows.Add(newRow)
         Else
             'ajout d'une nouvelle UD juste après celle sélectionnée
