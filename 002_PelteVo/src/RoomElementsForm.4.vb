@@ -211,10 +211,10 @@ Partial Public Class RoomElementsForm
 
     Private Sub Itemcoller_Click(sender As Object, e As EventArgs) Handles Itemcoller.Click
         Try
-            ' This holds the index of the last displayed row before the paste. For example, 5
-            ' displayed rows give 4. If the row count is still 5 after pasting, nothing was added
+            ' This holds the index of the last row before the paste. For example, 5
+            ' rows give 4. If the row count is still 5 after pasting, nothing was added
             ' and the selection is left alone.
-            Dim derniereLigneOccupeeAvant = dgvUds.Rows.GetRowCount(DataGridViewElementStates.Displayed) - 1
+            Dim derniereLigneOccupeeAvant = dgvUds.Rows.Count - 1
             collerLignesDgvUdEnFin()
             Dim derniereLigneOccupeeApres = dgvUds.Rows.Count
             If derniereLigneOccupeeAvant = derniereLigneOccupeeApres - 1 Then Exit Sub
@@ -401,6 +401,7 @@ Partial Public Class RoomElementsForm
     Private Sub dgvUds_CellMouseDoubleClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles dgvUds.CellMouseDoubleClick
         ' A double-click opens the choice list on every column except acquireFenx, teneur and
         ' précision. The test uses CurrentCell, not the clicked cell given in e.
+        If dgvUds.CurrentCell Is Nothing Then Exit Sub
         If dgvUds.CurrentCell.ColumnIndex <> dgvUds.CurrentRow.Cells("acquireFenx").ColumnIndex AndAlso dgvUds.CurrentCell.ColumnIndex <> dgvUds.CurrentRow.Cells("teneur").ColumnIndex AndAlso dgvUds.CurrentCell.ColumnIndex <> dgvUds.CurrentRow.Cells("précision").ColumnIndex Then
             afficheListeChoix("")
         End If
