@@ -21,6 +21,7 @@ Partial Public Class RoomElementsForm
             ErrorProvider1.SetError(listeLocalisations, Resources.GetString("id074").ToString)
             GoTo finAjout
         End If
+        If murDepart.Text = "" Then Exit Sub
 
         ' The wait cursor is set only after validation, so the early exit above leaves the cursor
         ' unchanged.
@@ -44,7 +45,8 @@ Partial Public Class RoomElementsForm
         ' mémorisation de la position en x du point 1 (départ automatique des éléments sur le mur)
         Dim posX As Integer
         ' Only the first character of the starting wall is used; its character code is the base
-        ' for lettering walls and default opening positions, so murDepart must not be empty here.
+        ' for lettering walls and default opening positions; an empty murDepart stopped the method
+        ' earlier.
         posX = Asc(murDepart.Text.ToString)
 
         ' determination de la couleur de la ligne des elemments
@@ -64,6 +66,7 @@ Partial Public Class RoomElementsForm
             xmlDocUnite.Load(FileXmlDataBaseUnit)
         Catch ex As Exception
             MessageBox.Show(Resources.GetString("id080").ToString & "  " & FileXmlDataBaseUnit, NomApp, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            brosse.Dispose()
             Exit Sub
         End Try
 
@@ -215,12 +218,11 @@ Partial Public Class RoomElementsForm
                 row1.Cells(indiceColVueSubstrat).ToolTipText = nomImageSubstrat
                 row1.Cells(indiceColVueRvt).ToolTipText = nomImageRvt
 
-                If CheckBoxAjouteEnFin.Checked = True Then
+                If CheckBoxAjouteEnFin.Checked = True OrElse dgvUds.CurrentCell Is Nothing Then
                     dgvUds.Rows.Add(row1)
                 Else
-                    ' Insert mode places the new row at the current row's index, so dgvUds must
-                    ' have a current cell. With CheckBoxAjouteEnFin unchecked, an empty grid has
-                    ' no current cell to read.
+                    ' Insert mode places the new row at the current row's index. When dgvUds has
+                    ' no current cell, for example an empty grid, the row is appended instead.
                     ligneIndex = dgvUds.CurrentCell.RowIndex
                     dgvUds.Rows.Insert(ligneIndex, row1)
                 End If
@@ -345,7 +347,7 @@ Partial Public Class RoomElementsForm
                     row2.Cells(indiceColVueRvt).ToolTipText = nomImageRvt
 
                     ' gestion de l'option ajout en fin de liste ou pas
-                    If CheckBoxAjouteEnFin.Checked = True Then
+                    If CheckBoxAjouteEnFin.Checked = True OrElse dgvUds.CurrentCell Is Nothing Then
                         dgvUds.Rows.Add(row2)
                     Else
                         ligneIndex = dgvUds.CurrentCell.RowIndex
@@ -378,7 +380,7 @@ Partial Public Class RoomElementsForm
 
 
                         ' gestion de l'option ajout en fin de liste ou pas
-                        If CheckBoxAjouteEnFin.Checked = True Then
+                        If CheckBoxAjouteEnFin.Checked = True OrElse dgvUds.CurrentCell Is Nothing Then
                             dgvUds.Rows.Add(row2E)
                         Else
                             ligneIndex = dgvUds.CurrentCell.RowIndex
@@ -479,7 +481,7 @@ Partial Public Class RoomElementsForm
 
                     ' gestion de l'option ajout en fin de liste ou pas
 
-                    If CheckBoxAjouteEnFin.Checked = True Then
+                    If CheckBoxAjouteEnFin.Checked = True OrElse dgvUds.CurrentCell Is Nothing Then
                         dgvUds.Rows.Add(row4)
                     Else
                         ligneIndex = dgvUds.CurrentCell.RowIndex
@@ -510,7 +512,7 @@ Partial Public Class RoomElementsForm
 
 
                         ' gestion de l'option ajout en fin de liste ou pas
-                        If CheckBoxAjouteEnFin.Checked = True Then
+                        If CheckBoxAjouteEnFin.Checked = True OrElse dgvUds.CurrentCell Is Nothing Then
                             dgvUds.Rows.Add(row4E)
                         Else
                             ligneIndex = dgvUds.CurrentCell.RowIndex
@@ -588,7 +590,7 @@ Partial Public Class RoomElementsForm
 
                 'attribution de la position des fenetres sur le mur
                 '--------------------------
-                If posFenMurs.Text <> "" Then
+                If posFenMurs.Text <> "" AndAlso indfn3 <= posFenMurs.TextLength Then
                     For posiX As Integer = 1 To posFenMurs.TextLength
                         PosPortes(posiX) = posFenMurs.Text.Substring(posiX - 1, 1)
                     Next posiX
@@ -626,7 +628,7 @@ Partial Public Class RoomElementsForm
                     row3.Cells(indiceColVueRvt).ToolTipText = nomImageRvt1
 
                     ' gestion de l'option ajout en fin de liste ou pas
-                    If CheckBoxAjouteEnFin.Checked = True Then
+                    If CheckBoxAjouteEnFin.Checked = True OrElse dgvUds.CurrentCell Is Nothing Then
                         dgvUds.Rows.Add(row3)
                     Else
                         ligneIndex = dgvUds.CurrentCell.RowIndex
@@ -656,7 +658,7 @@ Partial Public Class RoomElementsForm
                         row3E.Cells(indiceColVueRvt).ToolTipText = nomImageRvt1
 
                         ' gestion de l'option ajout en fin de liste ou pas
-                        If CheckBoxAjouteEnFin.Checked = True Then
+                        If CheckBoxAjouteEnFin.Checked = True OrElse dgvUds.CurrentCell Is Nothing Then
                             dgvUds.Rows.Add(row3E)
                         Else
                             ligneIndex = dgvUds.CurrentCell.RowIndex
@@ -747,7 +749,7 @@ Partial Public Class RoomElementsForm
                     row5.Cells(indiceColVueRvt).ToolTipText = nomImageRvt2
 
                     ' gestion de l'option ajout en fin de liste ou pas
-                    If CheckBoxAjouteEnFin.Checked = True Then
+                    If CheckBoxAjouteEnFin.Checked = True OrElse dgvUds.CurrentCell Is Nothing Then
                         dgvUds.Rows.Add(row5)
                     Else
                         ligneIndex = dgvUds.CurrentCell.RowIndex
@@ -778,7 +780,7 @@ Partial Public Class RoomElementsForm
                         row5E.Cells(indiceColVueRvt).ToolTipText = nomImageRvt2
 
                         ' gestion de l'option ajout en fin de liste ou pas
-                        If CheckBoxAjouteEnFin.Checked = True Then
+                        If CheckBoxAjouteEnFin.Checked = True OrElse dgvUds.CurrentCell Is Nothing Then
                             dgvUds.Rows.Add(row5E)
                         Else
                             ligneIndex = dgvUds.CurrentCell.RowIndex
@@ -857,7 +859,7 @@ Partial Public Class RoomElementsForm
 
                 'attribution de la position des volets sur le mur
                 '--------------------------
-                If posFenMurs.Text <> "" Then
+                If posFenMurs.Text <> "" AndAlso indfn6 <= posFenMurs.TextLength Then
                     For posiX As Integer = 1 To posFenMurs.TextLength
                         PosPortes(posiX) = posFenMurs.Text.Substring(posiX - 1, 1)
                     Next posiX
@@ -891,7 +893,7 @@ Partial Public Class RoomElementsForm
                 row6.Cells(indiceColVueRvt).ToolTipText = nomImageRvt3
 
                 ' gestion de l'option ajout en fin de liste ou pas
-                If CheckBoxAjouteEnFin.Checked = True Then
+                If CheckBoxAjouteEnFin.Checked = True OrElse dgvUds.CurrentCell Is Nothing Then
                     dgvUds.Rows.Add(row6)
                 Else
                     ligneIndex = dgvUds.CurrentCell.RowIndex
@@ -973,7 +975,7 @@ Partial Public Class RoomElementsForm
             row6.Cells(indiceColVueRvt).ToolTipText = nomImageRvt4
 
             ' gestion de l'option ajout en fin de liste ou pas
-            If CheckBoxAjouteEnFin.Checked = True Then
+            If CheckBoxAjouteEnFin.Checked = True OrElse dgvUds.CurrentCell Is Nothing Then
                 dgvUds.Rows.Add(row6)
             Else
                 ligneIndex = dgvUds.CurrentCell.RowIndex
@@ -1048,7 +1050,7 @@ Partial Public Class RoomElementsForm
             row5.Cells(indiceColVueRvt).ToolTipText = nomImageRvt5
 
             ' gestion de l'option ajout en fin de liste ou pas
-            If CheckBoxAjouteEnFin.Checked = True Then
+            If CheckBoxAjouteEnFin.Checked = True OrElse dgvUds.CurrentCell Is Nothing Then
                 dgvUds.Rows.Add(row5)
             Else
                 ligneIndex = dgvUds.CurrentCell.RowIndex
@@ -1068,6 +1070,7 @@ Partial Public Class RoomElementsForm
             dgvUds.FirstDisplayedScrollingRowIndex = dgvUds.RowCount - 1
         End If
 
+        brosse.Dispose()
         Cursor.Current = Cursors.Default
 
 ' Jump target for the missing-location case; nothing else runs after it.
