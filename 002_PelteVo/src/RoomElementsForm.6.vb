@@ -22,6 +22,7 @@ Partial Public Class RoomElementsForm
             ErrorProvider1.SetError(listeLocalisations, Resources.GetString("id074").ToString)
             Exit Sub
         End If
+        If murDepart.Text = "" Then Exit Sub
 
 
         ' The wait cursor is reset at the end. The exit after a failed XML load skips that reset.
@@ -44,8 +45,8 @@ Partial Public Class RoomElementsForm
 
         Dim itemDgvUd As DataGridViewRow
         ' Only the first character of murDepart counts. Its code is the base for wall letters:
-        ' wall i is Chr(c - 1 + i). An empty murDepart makes Asc throw here, before any row is
-        ' added.
+        ' wall i is Chr(c - 1 + i). An empty murDepart stops the method earlier, before the wait
+        ' cursor is set.
         Dim c As Integer = Asc(murDepart.Text.ToString)
 
         ' An analyser value of 0 colours the text cells blue, RGB 30, 107, 176. Any other value
@@ -184,10 +185,10 @@ Partial Public Class RoomElementsForm
         Dim col2 As Integer = 6
         Dim col3 As Integer = 8
 
-        ' The same 21-slot array holds door positions and window positions and is never cleared
-        ' between fills. Slots 1 to 20 are used, so a position list longer than 20 characters, or
-        ' more than 20 doors or windows without a list, runs past its end. Slots beyond the
-        ' current list's length keep whatever an earlier fill left in them.
+        ' The same 21-slot array holds door positions and window positions. It is cleared before
+        ' each wall's doors and before its windows, so a slot beyond the current list's length is
+        ' empty. Slots 1 to 20 are used, so a position list longer than 20 characters, or more
+        ' than 20 doors or windows without a list, runs past its end.
         Dim portesFenetresMur As String() = New String(20) {}
         Dim lettreMur As String
 
@@ -223,9 +224,10 @@ Partial Public Class RoomElementsForm
                 ' Only this path checks that the file exists. Elsewhere, a missing file makes the
                 ' Bitmap constructor throw, and nothing here catches it.
                 If My.Computer.FileSystem.FileExists(My.Application.Info.DirectoryPath & "\" & RepDataBase & "\" & RepLocaux & "\" & localisationPorte) Then
-                    Dim b As New Bitmap(My.Application.Info.DirectoryPath & "\" & RepDataBase & "\" & RepLocaux & "\" & localisationPorte)
+                    Using b As New Bitmap(My.Application.Info.DirectoryPath & "\" & RepDataBase & "\" & RepLocaux & "\" & localisationPorte)
 
-                    ImageResize(b)
+                        ImageResize(b).Dispose()
+                    End Using
                 End If
 
 
@@ -299,7 +301,9 @@ Partial Public Class RoomElementsForm
 
 
             If localisationBatiPorte <> "" Then
-                ImageResize(New Bitmap(My.Application.Info.DirectoryPath & "\" & RepDataBase & "\" & RepLocaux & "\" & localisationBatiPorte))
+                Using b As New Bitmap(My.Application.Info.DirectoryPath & "\" & RepDataBase & "\" & RepLocaux & "\" & localisationBatiPorte)
+                    ImageResize(b).Dispose()
+                End Using
             End If
             '*************charger l'image d'element associé***********
 
@@ -359,7 +363,9 @@ Partial Public Class RoomElementsForm
 
             '*************récupération des 4 images associés à l'upr*************
             If localisationFenetre <> "" Then
-                ImageResize(New Bitmap(My.Application.Info.DirectoryPath & "\" & RepDataBase & "\" & RepLocaux & "\" & localisationFenetre))
+                Using b As New Bitmap(My.Application.Info.DirectoryPath & "\" & RepDataBase & "\" & RepLocaux & "\" & localisationFenetre)
+                    ImageResize(b).Dispose()
+                End Using
             End If
             '*************charger l'image d'element associé***********
 
@@ -420,7 +426,9 @@ Partial Public Class RoomElementsForm
 
             '*************récupération des 4 images associés à l'upr*************
             If localisationDormFenetre <> "" Then
-                ImageResize(New Bitmap(My.Application.Info.DirectoryPath & "\" & RepDataBase & "\" & RepLocaux & "\" & localisationDormFenetre))
+                Using b As New Bitmap(My.Application.Info.DirectoryPath & "\" & RepDataBase & "\" & RepLocaux & "\" & localisationDormFenetre)
+                    ImageResize(b).Dispose()
+                End Using
 
 
             End If
@@ -482,7 +490,9 @@ Partial Public Class RoomElementsForm
 
             '*************récupération des 4 images associés à l'upr*************
             If localisationVolet <> "" Then
-                ImageResize(New Bitmap(My.Application.Info.DirectoryPath & "\" & RepDataBase & "\" & RepLocaux & "\" & localisationVolet))
+                Using b As New Bitmap(My.Application.Info.DirectoryPath & "\" & RepDataBase & "\" & RepLocaux & "\" & localisationVolet)
+                    ImageResize(b).Dispose()
+                End Using
 
 
             End If
@@ -620,13 +630,14 @@ Partial Public Class RoomElementsForm
                     dgvUds.Rows.Add(itemDgvUd)
                 Else
                     'ajoute au debut
-                    j = dgvUds.CurrentCell.RowIndex
+                    j = If(dgvUds.CurrentCell Is Nothing, 0, dgvUds.CurrentCell.RowIndex)
                     dgvUds.Rows.Insert(j, itemDgvUd)
                 End If
 
 
                 '*******ajoute les*****
                 nbporte = nbPortes.Value
+                Array.Clear(portesFenetresMur, 0, portesFenetresMur.Length)
                 '**ajoute les portes devant les murs cochés
                 For p = 1 To nbporte
                     '************Portes UD liés au mur posé**************
@@ -796,6 +807,7 @@ Partial Public Class RoomElementsForm
                 ' nbporte is reused for the window count. From here on, labels and numbering for
                 ' windows, window frames and shutters follow nbFnetres.
                 nbporte = nbFnetres.Value
+                Array.Clear(portesFenetresMur, 0, portesFenetresMur.Length)
 
                 '************Fenetres UD liés à un mur**************
                 For p = 1 To nbporte

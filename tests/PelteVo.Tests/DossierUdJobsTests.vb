@@ -97,6 +97,18 @@ Public Class DossierUdJobsTests
             Assert.Equal({"Séjour", "Radiateur", "C", "Métal", "Brut"}, {"Local", "UniteDiag", "Zone", "substrat", "revetement"}.Select(Function(c) CStr(r.Cells(c).Value)))
             Assert.Equal("metal.png", r.Cells("ImageSub").ToolTipText)
             Assert.Equal("14 UD", f.nbUds.Text)
+            ' Deux fenêtres sur la liste « B » : la deuxième n'a pas de mur, aucune position des portes (« AC ») ne lui en donne un.
+            f.dgvUds.Rows.Clear() : f.traiterOuvertureAvecLesMurs.Checked = True : f.cbFenetreNM.Checked = False
+            f.posFenMurs.Text = "B" : f.nbFnetres.Value = 2
+            ajoutePiece(f, "Salon", 3, f.cbMurs, f.cbPorte, f.cbFenetre)
+            Assert.Equal("Mur,Porte 1 (int.),Porte 1 (ext.),Mur,Fenêtre 1 (int.),Fenêtre 1 (ext.),Mur,Porte 2 (int.),Porte 2 (ext.)", colonne(f, "UniteDiag"))
+            Assert.Equal("A,A,A,B,B,B,C,C,C", colonne(f, "Zone"))
+            ' En insertion, grille vide : les lignes s'ajoutent, avec ou sans les ouvertures avec les murs.
+            For Each avecLesMurs As Boolean In {True, False}
+                f.dgvUds.Rows.Clear() : f.CheckBoxAjouteEnFin.Checked = False : f.traiterOuvertureAvecLesMurs.Checked = avecLesMurs
+                ajoutePiece(f, "Salon", 2, f.cbMurs, f.cbPorte)
+                Assert.Equal(If(avecLesMurs, 4, 6), f.dgvUds.Rows.Count)
+            Next
             ' Le menu rouvre la même fenêtre.
             p.Accueil.PréparerUnDossierToolStripMenuItem.PerformClick()
             Assert.Single(p.Accueil.MdiChildren)
