@@ -63,7 +63,7 @@ Partial Public Class RoomElementsForm
                 If dgvMesuresDT.Rows(e.RowIndex).Cells("statut").Value.ToString.ToLower = Resources.GetString("id162").ToString.ToLower Then Exit Sub
                 Dim preciPropose As String
                 Dim preciSaisie As String = dgvMesuresDT.CurrentCell.Value.ToString
-                If dgvMesuresDT.Rows(e.RowIndex).Cells("précision").Value.ToString = "0" AndAlso chkPlombTrx.Checked = False Then
+                If Val(dgvMesuresDT.Rows(e.RowIndex).Cells("précision").Value.ToString) = 0 AndAlso chkPlombTrx.Checked = False Then
                     Const prMin As Double = 0.01
                     Const prMax As Double = 0.15
                     Randomize()
@@ -74,13 +74,13 @@ Partial Public Class RoomElementsForm
                 ' A cancelled InputBox returns an empty string, which fails IsNumeric, so the cell
                 ' is left unchanged. Accepted input is rounded to two decimals, e.g. 0.456 becomes
                 ' 0.46.
-                If IsNumeric(precision) = True Then dgvMesuresDT.Rows(e.RowIndex).Cells("précision").Value = Val(precision).ToString("0.00")
+                If IsNumeric(precision) = True Then dgvMesuresDT.Rows(e.RowIndex).Cells("précision").Value = CDbl(precision).ToString("0.00")
 
             ElseIf e.ColumnIndex = dgvMesuresDT.Columns("pctDeg").Index Then
                 Dim pourcentDeg As String = InputBox(Resources.GetString("id187").ToString, NomApp, dgvMesuresDT.CurrentCell.Value.ToString)
                 ' The damage percentage is rounded to a whole number, e.g. 12.6 becomes 13.
                 ' Non-numeric or cancelled input leaves the cell unchanged.
-                If IsNumeric(pourcentDeg) = True Then dgvMesuresDT.Rows(e.RowIndex).Cells("pctdeg").Value = Val(pourcentDeg).ToString("0")
+                If IsNumeric(pourcentDeg) = True Then dgvMesuresDT.Rows(e.RowIndex).Cells("pctdeg").Value = CDbl(pourcentDeg).ToString("0")
             ElseIf e.ColumnIndex = dgvMesuresDT.Columns.Item("teneur").Index Then
                 ' Rows with the id162 status are locked against content edits, the same as the
                 ' precision check above.
@@ -99,7 +99,7 @@ Partial Public Class RoomElementsForm
 
                     ' The positive threshold here matches the analyzer branch and RowPrePaint. All
                     ' three must change together, or the prompts and the row colour will disagree.
-                    dgvMesuresDT.Rows(e.RowIndex).Cells("teneur").Value = Val(teneur).ToString("0.00")
+                    dgvMesuresDT.Rows(e.RowIndex).Cells("teneur").Value = CDbl(teneur).ToString("0.00")
                     If Val(teneur) >= 1 AndAlso chkPlombTrx.Checked = False Then
                         Dim lidx As Integer = dgvMesuresDT.CurrentRow.Index
                         Dim colidx As Integer = dgvMesuresDT.CurrentCell.ColumnIndex
@@ -567,8 +567,8 @@ Partial Public Class RoomElementsForm
     Private Sub CollerLesLignesÀLaFinToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CollerLesLignesÀLaFinToolStripMenuItem.Click
         With dgvMesuresDT
             Try
-                ' Only displayed rows are counted, so hidden rows do not shift the anchor.
-                Dim idx As Integer = .Rows.GetRowCount(DataGridViewElementStates.Displayed) - 1
+                ' The anchor is the last row before the paste, so hidden or scrolled rows do not shift it.
+                Dim idx As Integer = .Rows.Count - 1
                 collerLignesDgvMesuresDt(False)
 
                 Dim lignes As Integer = .Rows.Count
