@@ -93,10 +93,10 @@ Partial Public Class RoomElementsForm
     End Sub
 
     ''' <summary>
-    ''' This handler serves both grids but always reads dgvUds, and it stops when dgvUds is empty or
-    ''' the click is on the header row, whose index is -1.
+    ''' This handler serves dgvUds only; dgvMesuresDT has its own (dgvMesuresDT_CellClick). It stops
+    ''' when dgvUds is empty or the click is on the header row, whose index is -1.
     ''' </summary>
-    Private Sub dgvUds_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvUds.CellClick, dgvMesuresDT.CellClick
+    Private Sub dgvUds_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvUds.CellClick
 
         If dgvUds.RowCount = 0 OrElse e.RowIndex < 0 Then
             Exit Sub
