@@ -1447,7 +1447,7 @@ Partial Class RoomElementsForm
         'TableLayoutPanel3
         '
         resources.ApplyResources(Me.TableLayoutPanel3, "TableLayoutPanel3")
-        Me.TableLayoutPanel3.Controls.Add(Me.dgvMesuresDT, 0, 1)
+        Me.TableLayoutPanel3.Controls.Add(Me.dgvMesuresDT, 1, 1)
         Me.TableLayoutPanel3.Controls.Add(Me.ListBoxLocauxMesuresDisto, 0, 0)
         Me.TableLayoutPanel3.Controls.Add(Me.Panel3, 1, 0)
         Me.TableLayoutPanel3.Name = "TableLayoutPanel3"
