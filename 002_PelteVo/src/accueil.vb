@@ -133,8 +133,6 @@ Public Class accueil
         'Mode plein écran 
         '------------------------------------------------------------------------------------------------------------------------------------------------------------------------
         If IniFile.GetCle(FichiniPelteVo, "configuration", "mode plein écran", "OUI", "") = "OUI" Then
-            ' The window is maximised again without any condition a few lines below, so it opens
-            ' maximised whatever this setting holds.
             Me.WindowState = FormWindowState.Maximized
         End If
         '------------------------------------------------------------------------------------------------------------------------------------------------------------------------
@@ -153,7 +151,6 @@ Public Class accueil
         '------------------------------------------------------------------------------------------------------------------------------------------------------------------------
         'Placement Colonne UD 
         '------------------------------------------------------------------------------------------------------------------------------------------------------------------------
-        Me.WindowState = FormWindowState.Maximized
         ColImgLocal = 1
         colImgElt = 3
         colImgSub = 6
@@ -380,7 +377,7 @@ Public Class accueil
     Private Sub deSelectMenuItemClick(ByVal sender As Object, ByVal e As System.EventArgs)
         NewFrmMesures.dgvMesures.EndEdit()
         For Each Cellule As DataGridViewCell In NewFrmMesures.dgvMesures.SelectedCells
-            NewFrmMesures.dgvMesures.Rows(Cellule.RowIndex).Selected = True
+            NewFrmMesures.dgvMesures.Rows(Cellule.RowIndex).Selected = False
         Next
     End Sub
 
@@ -591,7 +588,7 @@ Public Class accueil
         If result = DialogResult.OK Then
             ChemSD = FolderBrowserDialog1.SelectedPath
         End If
-        If ChemSD <> "" Then
+        If result = DialogResult.OK AndAlso ChemSD <> "" Then
             IniFile.SetCle(FichiniPelteVo, "configuration", "chemin parcourir", ChemSD, "")
             ' tempAccesLocal is True only for the length of this import. The analyser import
             ' passes an empty path instead of a folder.
@@ -622,6 +619,7 @@ Public Class accueil
 
         Catch ex As Exception
             logTxt.ecrit_log(VersionApp() & vbTab & If(ex.InnerException IsNot Nothing, ex.InnerException.ToString, "") & ":" & ex.Message & ":" & ex.StackTrace, False)
+            checkConnexionAndFenxmodel = -2
 
         End Try
     End Function
@@ -671,8 +669,8 @@ Public Class accueil
     End Sub
 
     Private Sub SupprimeLesMesuresInutilesToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SupprimeLesMesuresInutilesToolStripMenuItem.Click
-        ' Nothing is done when the grid has no rows.
-        If NewFrmUd.dgvMesuresDT.Rows.Count = 0 Then Exit Sub
+        ' Nothing is done when no UD form is open or the grid has no rows.
+        If NewFrmUd Is Nothing OrElse NewFrmUd.dgvMesuresDT.Rows.Count = 0 Then Exit Sub
         'sauvegarde du brouillon courant - mesures non traitées
         Dim EnregiStatus As Boolean = False
         ' The draft is saved before anything is deleted, so the untreated measures stay
