@@ -421,9 +421,9 @@ Public Class frmImportMesuresDirectes
 
             If codeErreurRepUds <> 0 Then
                 Cursor.Current = Cursors.Default
-                statusText.Text = Resources.GetString("id003").ToString
+                statusText.Text = String.Format(Resources.GetString("id003").ToString, codeErreurRepUds)
                 Me.Refresh()
-                MessageBox.Show(Resources.GetString("id003").ToString & " (" & codeErreurRepUds & ")", NomApp, MessageBoxButtons.OK, MessageBoxIcon.Error) 'problème connexion
+                MessageBox.Show(String.Format(Resources.GetString("id003").ToString, codeErreurRepUds), NomApp, MessageBoxButtons.OK, MessageBoxIcon.Error) 'problème connexion
                 dossierTemp = Nothing
                 Exit Sub
             End If
