@@ -704,7 +704,9 @@ Public Class frmListechoix
             My.Application.Info.DirectoryPath & "\" & RepDataBase & "\" &
             RepLocaux, FileIO.SearchOption.SearchTopLevelOnly, "*.png")
                                 item1 = New ListViewItem(IO.Path.GetFileNameWithoutExtension(fic))
-                                ImageList1.Images.Add(fic, Image.FromFile(fic))
+                                Using img As Image = Image.FromFile(fic)
+                                    ImageList1.Images.Add(fic, New Bitmap(img))
+                                End Using
                                 item1.ImageKey = fic
                                 item1.SubItems.Add(fic)
                                 ListView1.Items.Add(item1)
@@ -723,7 +725,7 @@ Public Class frmListechoix
 
                             Text = Resources.GetString("id032").ToString
 
-                            If Chaine.Contains(";") Then
+                            If Chaine IsNot Nothing AndAlso Chaine.Contains(";") Then
                                 TextBox1.Text = Chaine.Substring(Chaine.IndexOf(";") + 1)
                                 TextBox2.Text = Chaine.Substring(0, Chaine.IndexOf(";"))
                             Else
@@ -808,7 +810,9 @@ Public Class frmListechoix
                             My.Application.Info.DirectoryPath & "\" & RepDataBase & "\" &
                                         repElements, FileIO.SearchOption.SearchTopLevelOnly, "*.png")
                                 item1 = New ListViewItem(IO.Path.GetFileNameWithoutExtension(fic))
-                                ImageList1.Images.Add(fic, Image.FromFile(fic))
+                                Using img As Image = Image.FromFile(fic)
+                                    ImageList1.Images.Add(fic, New Bitmap(img))
+                                End Using
                                 item1.ImageKey = fic
                                 item1.SubItems.Add(fic)
                                 ListView1.Items.Add(item1)
@@ -884,7 +888,9 @@ Public Class frmListechoix
             My.Application.Info.DirectoryPath & "\" & RepDataBase & "\" &
             repSubstrats, FileIO.SearchOption.SearchTopLevelOnly, "*.png")
                                 item1 = New ListViewItem(IO.Path.GetFileNameWithoutExtension(fic))
-                                ImageList1.Images.Add(fic, Image.FromFile(fic))
+                                Using img As Image = Image.FromFile(fic)
+                                    ImageList1.Images.Add(fic, New Bitmap(img))
+                                End Using
                                 item1.ImageKey = fic
                                 item1.SubItems.Add(fic)
                                 ListView1.Items.Add(item1)
@@ -946,7 +952,9 @@ Public Class frmListechoix
             My.Application.Info.DirectoryPath & "\" & RepDataBase & "\" &
             repRevetements, FileIO.SearchOption.SearchTopLevelOnly, "*.png")
                                 item1 = New ListViewItem(IO.Path.GetFileNameWithoutExtension(fic))
-                                ImageList1.Images.Add(fic, Image.FromFile(fic))
+                                Using img As Image = Image.FromFile(fic)
+                                    ImageList1.Images.Add(fic, New Bitmap(img))
+                                End Using
                                 item1.ImageKey = fic
                                 item1.SubItems.Add(fic)
                                 ListView1.Items.Add(item1)
@@ -1081,7 +1089,9 @@ Public Class frmListechoix
     ''' </summary>
     Private Sub ListBox1_DoubleClick(sender As Object, e As EventArgs) Handles ListBox1.DoubleClick
         If _destField <> Nothing Then
-            TextBox1.Text = TextBox1.Text & ListBox1.SelectedItem.ToString
+            If ListBox1.SelectedItem IsNot Nothing Then
+                TextBox1.Text = TextBox1.Text & ListBox1.SelectedItem.ToString
+            End If
         Else
             TextBox1.Text = ListBox1.Text
             envoiValeurListeChoix()
