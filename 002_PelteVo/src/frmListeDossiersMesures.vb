@@ -138,7 +138,7 @@ Public Class frmListeDossiersMesures
                 Try
                     LectureDesMesuresDuDossier(lvDossiers.Items(lvDossiers.FocusedItem.Index).Text, CtrlkeyPress)
                 Catch ex As Exception
-
+                    MessageBox.Show(ex.Message, NomApp, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
             End If
         Catch ex As Exception
