@@ -108,6 +108,8 @@ Public Class frmMesures
     Private Sub ItemModifier_Click(sender As Object, e As EventArgs) Handles ItemModifier.Click
         If mesuresDirectesLabel.Text = Resources.GetString("id023").ToString Then
             MessageBox.Show(Resources.GetString("id065").ToString, NomApp, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+        ElseIf dgvMesures.CurrentCell Is Nothing Then
+            Exit Sub
         Else
             ' These fixed positions must stay in step with the column order creeDgvMesures builds;
             ' moving a column changes which cells open the choice list.
@@ -128,6 +130,7 @@ Public Class frmMesures
 
     Private Sub dgvMesures_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvMesures.CellDoubleClick
         Dim text As String
+        If dgvMesures.CurrentRow Is Nothing Then Exit Sub
 
         If e.ColumnIndex = 1 Then
 
@@ -145,9 +148,10 @@ Public Class frmMesures
                 If text = "" Then Exit Sub
                 ' Val reads up to the first character it cannot parse, so "abc" is stored as 0.00
                 ' and "2.5x" as 2.50.
-                dgvMesures.CurrentRow.Cells("teneur").Value = Val(text).ToString("F2")
+                Dim teneurSaisie As Double = Val(text.Replace(",", "."))
+                dgvMesures.CurrentRow.Cells("teneur").Value = teneurSaisie.ToString("F2")
                 ' modif de l'icone de la colonne resultat si la teneur du mtx atteint la valeur seuil
-                If Val(dgvMesures.CurrentRow.Cells("teneur").Value) >= valSeuilPositif Then
+                If teneurSaisie >= valSeuilPositif Then
                     dgvMesures.CurrentRow.Cells("résultat").Value = My.Resources.close20
                     dgvMesures.CurrentRow.Cells("Résultat").ToolTipText = Resources.GetString("id019").ToString
                 Else
@@ -160,7 +164,7 @@ Public Class frmMesures
             If mesuresDirectesLabel.Text <> Resources.GetString("id023").ToString Then
                 text = InputBox(Resources.GetString("id186").ToString, NomApp, dgvMesures.CurrentRow.Cells("précision").Value.ToString)
                 If text = "" Then Exit Sub
-                dgvMesures.CurrentRow.Cells("précision").Value = Val(text).ToString("F2")
+                dgvMesures.CurrentRow.Cells("précision").Value = Val(text.Replace(",", ".")).ToString("F2")
             End If
         End If
     End Sub
@@ -182,7 +186,8 @@ Public Class frmMesures
             OrElse e.ColumnIndex = dgvMesures.CurrentRow.Cells("date").ColumnIndex) Then
 
             ' Only lead content, precision and date are copied, and a single click is enough.
-            My.Computer.Clipboard.SetText(dgvMesures.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString)
+            Dim texteCellule As String = Convert.ToString(dgvMesures.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)
+            If texteCellule <> "" Then My.Computer.Clipboard.SetText(texteCellule)
         End If
     End Sub
 

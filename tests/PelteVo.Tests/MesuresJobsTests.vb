@@ -242,6 +242,10 @@ Public Class MesuresJobsTests
             Cellule(g, "CellDoubleClick", 0, "teneur")
             Assert.Equal("2.50", g.Rows(0).Cells("teneur").Value)
             Assert.Equal("Positif", g.Rows(0).Cells("résultat").ToolTipText)
+            ' Virgule décimale : la fraction reste.
+            p.Boites.Dialogue = Sub(f) Boites.Repond(f, "0,5")
+            Cellule(g, "CellDoubleClick", 0, "teneur")
+            Assert.Equal("0.50|Négatif", g.Rows(0).Cells("teneur").Value & "|" & g.Rows(0).Cells("résultat").ToolTipText)
             ' Précision acceptée telle quelle, copie de la teneur dans le presse-papiers.
             p.Boites.Dialogue = Sub(f) f.AcceptButton.PerformClick()
             Cellule(g, "CellDoubleClick", 0, "précision")
