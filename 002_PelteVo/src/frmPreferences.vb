@@ -182,9 +182,12 @@ Public Class frmPreferences
         IniFile.SetCle(FichiniPelteVo, "configuration", "valeur maxi négatif", valMaxNegatif.Text, "")
         IniFile.SetCle(FichiniPelteVo, "configuration", "valeur maxi positif", valMaxPositif.Text, "")
         IniFile.SetCle(FichiniPelteVo, "configuration", "valeur seuil positif", valseuil.Text, "")
-        ' CDbl parses with the current culture, so the decimal separator typed must match that
-        ' culture.
-        valSeuilPositif = CDbl(valseuil.Text)
+        ' The threshold is parsed with the current culture first, then with the invariant culture.
+        ' Text that parses with neither keeps the previous value.
+        Dim seuil As Double
+        If Double.TryParse(valseuil.Text, NumberStyles.Float, CultureInfo.CurrentCulture, seuil) OrElse Double.TryParse(valseuil.Text, NumberStyles.Float, CultureInfo.InvariantCulture, seuil) Then
+            valSeuilPositif = seuil
+        End If
         IniFile.SetCle(FichiniPelteVo, "configuration", "langue", langueUtilisee.Text, "")
         ' The globals switch immediately, but screens already built keep their old captions until
         ' the application restarts.
