@@ -7,6 +7,7 @@ Public Class frmScreenShot
     Dim resultConnect As Integer
     Dim retOk As Integer
     Dim thrd As Thread
+    Dim msCapture As MemoryStream
     Private Sub frmScreenShot_Load(sender As Object, e As EventArgs) Handles Me.Load
 
         resultConnect = clsDll.connexion(disableAutoFenxDetection)
@@ -69,11 +70,13 @@ Public Class frmScreenShot
         thrd.Start()
     End Sub
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
-        ' When refresh is stopped the image is Nothing, and the resulting exception is ignored.
+        ' When refresh is stopped the image is Nothing, and the resulting exception is reported.
         Try
             Cursor.Current = Cursors.WaitCursor : Label1.BackColor = Color.Green : PictureBox1.Image.Save(ChemAppli & "\Captures\Capture_" & Now.ToString("yyyy-MM-dd-HH-mm-ss") & ".png")
             Cursor.Current = Cursors.Default
         Catch ex As Exception
+            Cursor.Current = Cursors.Default : Label1.BackColor = Color.Red
+            MessageBox.Show("Erreur ScreenShot : " & ex.Message, NomApp, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Private Sub lanceCapture()
@@ -89,7 +92,11 @@ Public Class frmScreenShot
                     ms = New MemoryStream
                     fs.CopyTo(ms)
                     ms.Seek(0, SeekOrigin.Begin)
+                    Dim oldImg As Image = PictureBox1.Image
                     PictureBox1.Image = Image.FromStream(ms)
+                    If oldImg IsNot Nothing Then oldImg.Dispose()
+                    If msCapture IsNot Nothing Then msCapture.Dispose()
+                    msCapture = ms
                 End Using
                 Label1.BackColor = Color.DodgerBlue : PictureBox1.ResumeLayout()
             Else
