@@ -48,7 +48,7 @@ Public Class ComINI
   CharSet:=CharSet.Ansi)>
     Private Shared Function WritePrivateProfileSection(ByVal lpAppName As String, _
 ByVal lpString As String, _
-ByVal lpFileName As String) As Int64
+ByVal lpFileName As String) As Int32
     End Function
     <DllImport("kernel32.dll", SetLastError:=True,
        EntryPoint:="WritePrivateProfileStringA", ExactSpelling:=True, _
@@ -56,7 +56,7 @@ ByVal lpFileName As String) As Int64
     Private Shared Function WritePrivateProfileString(ByVal lpApplicationName As String, _
      ByVal lpKeyName As String, _
      ByVal lpString As String, _
-     ByVal lpFileName As String) As Int64
+     ByVal lpFileName As String) As Int32
     End Function
 
 #End Region
@@ -85,7 +85,9 @@ ByVal lpFileName As String) As Int64
         Buffer = Marshal.StringToHGlobalAnsi(New String(vbNullChar, 1024))
         ' The API returns the number of characters copied. A section that exists but holds no keys
         ' also gives 0, so it is reported as absent.
-        Return GetPrivateProfileSection(Section, Buffer, 1024, File) <> 0
+        Dim Retour As Int32 = GetPrivateProfileSection(Section, Buffer, 1024, File)
+        Marshal.FreeHGlobal(Buffer)
+        Return Retour <> 0
     End Function
 
     ''' <summary>
@@ -254,7 +256,7 @@ ByVal lpFileName As String) As Int64
         Else
             file = chemin & "\distotablet.ini"
         End If
-        If file = "" Then
+        If file = chemin & "\" Then
             file = chemin & "\distotablet.ini"
         End If
         ' WritePrivateProfileString returns nonzero on success. If the section or key does not
@@ -297,7 +299,7 @@ ByVal lpFileName As String) As Int64
         Else
             file = chemin & "\distotablet.ini"
         End If
-        If file = "" Then
+        If file = chemin & "\" Then
             file = chemin & "\distotablet.ini"
         End If
         Buffer = Marshal.StringToHGlobalAnsi(New String(vbNullChar, 1024))
@@ -337,6 +339,7 @@ ByVal lpFileName As String) As Int64
                     ' Keeps the text up to and including the first ".ini". For example,
                     ' "profil_a.ini\r\n" gives "profil_a.ini", which drops the trailing line
                     ' break.
+                    If leContenuDuBloc.IndexOf(".ini") < 0 Then Return ""
                     leContenuDuBloc = leContenuDuBloc.Substring(0, leContenuDuBloc.IndexOf(".ini") + 4)
                     Return (leContenuDuBloc)
                 Else
@@ -419,9 +422,9 @@ ByVal lpFileName As String) As Int64
             FileOpen(1, File, OpenMode.Output)
             FileClose(1)
         End If
-        Dim Valeur As String = ""
-        ' The empty string leaves the section with no key lines.
-        Return WritePrivateProfileSection(Section, Valeur, File) <> 0
+        Dim Valeur As String = Nothing
+        ' A null key name removes the whole section, header included.
+        Return WritePrivateProfileString(Section, Nothing, Valeur, File) <> 0
     End Function
 
     ''' <summary>
@@ -444,8 +447,8 @@ ByVal lpFileName As String) As Int64
             FileOpen(1, File, OpenMode.Output)
             FileClose(1)
         End If
-        Dim Valeur As String = ""
-        ' The empty string is written as the key's value, so GetCle then returns CleDefaut for
+        Dim Valeur As String = Nothing
+        ' A null value removes the key line, so GetCle then returns CleDefaut for
         ' this key.
         Return WritePrivateProfileString(Section, Cle, Valeur, File) <> 0
     End Function

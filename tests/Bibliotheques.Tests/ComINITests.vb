@@ -17,7 +17,7 @@ Public Class ComINITests
         Assert.True(ini.ExisteSection("peltevo.ini", "Options", dossier))
         ini.DelSection("peltevo.ini", "Options", dossier)
         Assert.False(ini.ExisteSection("peltevo.ini", "Options", dossier))
-        Assert.Equal("[Général]" & vbCrLf & "Langue=fr" & vbCrLf & "Dossier=C:\UDs" & vbCrLf & "[Options]" & vbCrLf,
+        Assert.Equal("[Général]" & vbCrLf & "Langue=fr" & vbCrLf & "Dossier=C:\UDs" & vbCrLf,
                      IO.File.ReadAllText(IO.Path.Combine(dossier, "peltevo.ini")))
     End Sub
 
@@ -32,10 +32,10 @@ Public Class ComINITests
         Assert.Equal("d", ini.GetCle("a.ini", "autre", "vide", "d", dossier))
         Assert.Equal(254, ini.GetCle("a.ini", "s", "long", "d", dossier).Length)
         Assert.Equal("a b", ini.GetCle("a.ini", "s", "q", "d", dossier))
-        ' DelCle garde la clé, vide : le défaut revient.
+        ' DelCle ôte la ligne de la clé : le défaut revient.
         ini.DelCle("a.ini", "s", "q", dossier)
         Assert.Equal("d", ini.GetCle("a.ini", "s", "q", "d", dossier))
-        Assert.Contains("q=", ini.GetSectionCles("a.ini", "s", dossier).Cast(Of String))
+        Assert.DoesNotContain("q=", ini.GetSectionCles("a.ini", "s", dossier).Cast(Of String))
         ' Une section sans clé est dite absente.
         ini.DelSection("a.ini", "s", dossier)
         Assert.False(ini.ExisteSection("a.ini", "s", dossier))
@@ -53,9 +53,10 @@ Public Class ComINITests
         Assert.Equal("1.2", ini.GetCleDisto("Mesures", "seuil", "d", dossier))
         Assert.Equal("1.2", ini.GetCle("profil_a.ini", "Mesures", "seuil", "", dossier))
         Assert.Equal("1.0", ini.GetCle("distotablet.ini", "Mesures", "seuil", "", dossier))
-        ' Sans fichier NOM_DU_INI : pas de profil, défaut à la lecture, écriture refusée.
+        ' Sans fichier NOM_DU_INI : pas de profil, distotablet.ini lui-même.
         IO.File.Delete(IO.Path.Combine(dossier, "NOM_DU_INI_" & Environment.UserName & ".txt"))
-        Assert.Equal("d", ini.GetCleDisto("Mesures", "seuil", "d", dossier))
-        Assert.False(ini.SetCleDisto("Mesures", "seuil", "9", dossier))
+        Assert.Equal("1.0", ini.GetCleDisto("Mesures", "seuil", "d", dossier))
+        Assert.True(ini.SetCleDisto("Mesures", "seuil", "9", dossier))
+        Assert.Equal("9", ini.GetCle("distotablet.ini", "Mesures", "seuil", "", dossier))
     End Sub
 End Class
