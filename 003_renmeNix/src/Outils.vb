@@ -161,7 +161,7 @@ Public Class Outils
             Locale = GetUserDefaultLCID()
             nSize = GetLocaleInfo(Locale, LOCALE_SDECIMAL, "", 0) - 1
             Buffer = Space(nSize)
-            GetLocaleInfo(Locale, LOCALE_SDECIMAL, Buffer, nSize)
+            GetLocaleInfo(Locale, LOCALE_SDECIMAL, Buffer, nSize + 1)
 
             Return Buffer
 
