@@ -177,13 +177,13 @@ Partial Module Module1
 #Region "Valeurs aléatoires"
     ''' <summary>Teneurs négatives tirées au hasard (0,1 à "valeur maxi négatif") sur les mesures sélectionnées encore à 0.</summary>
     Public Sub metValeursAleatoiresNeg()
-        metValeursAleatoires(0.1, CDbl(IniFile.GetCle(FichiniPelteVo, "configuration", "valeur maxi négatif", "0.25", "")))
+        metValeursAleatoires(0.1, Val(IniFile.GetCle(FichiniPelteVo, "configuration", "valeur maxi négatif", "0.25", "").Replace(",", ".")))
     End Sub
 
     ''' <summary>Teneurs positives tirées au hasard ("valeur seuil positif" à "valeur maxi positif") sur les mesures sélectionnées encore à 0.</summary>
     Public Sub metValeursAleatoiresPos()
-        metValeursAleatoires(CDbl(IniFile.GetCle(FichiniPelteVo, "configuration", "valeur seuil positif", "1.0", "")),
-                             CDbl(IniFile.GetCle(FichiniPelteVo, "configuration", "valeur maxi positif", "8", "")))
+        metValeursAleatoires(Val(IniFile.GetCle(FichiniPelteVo, "configuration", "valeur seuil positif", "1.0", "").Replace(",", ".")),
+                             Val(IniFile.GetCle(FichiniPelteVo, "configuration", "valeur maxi positif", "8", "").Replace(",", ".")))
     End Sub
 
     Private Sub metValeursAleatoires(tenMin As Double, tenMax As Double)
