@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports Xunit
 
 ''' <summary>
-''' Jobs de PelteVo avec l'analyseur (J2, J3, J9, J10, J19, J24, J33, J34, J35), menés par ses
+''' Jobs de PelteVo avec l'analyseur, menés par ses
 ''' propres gestionnaires sur un dossier d'analyseur fait ici (PELTEVO_ANALYSEUR), avec les
 ''' stand-ins plink.exe et putty.exe qui notent dans plink.log et putty.log ce qu'on leur donne.
 ''' </summary>
@@ -89,7 +89,7 @@ Public Class AnalyseurJobsTests
     End Sub
 
     <Fact>
-    Public Sub J2_VerificationManuelle_BoiteDInformations_EtDetectionAutomatique()
+    Public Sub VerificationManuelle_BoiteDInformations_EtDetectionAutomatique()
         Dim maxi As Integer = PelteVo.My.MySettings.Default.NbMaxMesuresFenX
         Using p As New Programme()
             Dim a As PelteVo.accueil = p.Accueil
@@ -144,7 +144,7 @@ Public Class AnalyseurJobsTests
     End Function
 
     <Fact>
-    Public Sub J3_ModeleChoisiAuDemarrageSansModele_PuisParLeMenu_refuseFenetreDesUDOuverte()
+    Public Sub ModeleChoisiAuDemarrageSansModele_PuisParLeMenu_refuseFenetreDesUDOuverte()
         Using p As New Programme("")
             ' Au démarrage sans modèle, le choix s'ouvre (ici refermé) : rien n'est écrit ; validé sur FEnX2, il est gardé.
             Assert.Equal("", ModeleDuIni())
@@ -192,7 +192,7 @@ Public Class AnalyseurJobsTests
     End Function
 
     <Fact>
-    Public Sub J9_TeneurDUneUDDepuisLaDerniereMesure_refuseeAnalyseurNonConnecte()
+    Public Sub TeneurDUneUDDepuisLaDerniereMesure_refuseeAnalyseurNonConnecte()
         Using p As New Programme()
             Dim f As PelteVo.RoomElementsForm = FenetreDesUds(p)
             Assert.Equal(" ", Acquiert(f, 0))
@@ -208,7 +208,7 @@ Public Class AnalyseurJobsTests
     End Sub
 
     <Fact>
-    Public Sub J9_Correctif_selonModeleEtVersionDuControleur_etErreurSansConnexion()
+    Public Sub Correctif_selonModeleEtVersionDuControleur_etErreurSansConnexion()
         Using p As New Programme()
             ' Sans analyseur : la lecture échoue (message) et rend une mesure en erreur.
             Dim m As PelteVo.Module1.mesureDuFenx = PelteVo.Echange_FENX.lectureLastMesureFenx()
@@ -227,7 +227,7 @@ Public Class AnalyseurJobsTests
     End Sub
 
     <Fact>
-    Public Sub J10_ExportDuDossierVersLAnalyseur_refuseSansNomOuNonConnecte_localAvecL()
+    Public Sub ExportDuDossierVersLAnalyseur_refuseSansNomOuNonConnecte_localAvecL()
         Using p As New Programme("type analyseur=FEnX" & vbLf & "ssh=192.168.10.2")
             Dim f As PelteVo.RoomElementsForm = FenetreDesUds(p)
             Dim r As String = Analyseur()
@@ -256,7 +256,7 @@ Public Class AnalyseurJobsTests
     End Sub
 
     <Fact>
-    Public Sub J10_DossierDUnFEnX2_adresseEtVilleSeparees()
+    Public Sub DossierDUnFEnX2_adresseEtVilleSeparees()
         Using p As New Programme("type analyseur=FEnX2")
             Dim f As PelteVo.RoomElementsForm = FenetreDesUds(p)
             f.nomFichierXML.Text = "Dossier 13"
@@ -276,7 +276,7 @@ Public Class AnalyseurJobsTests
     End Sub
 
     <Fact>
-    Public Sub J19_DetailsDUneMesure_numeroNonNumerique_etMesureAbsente()
+    Public Sub DetailsDUneMesure_numeroNonNumerique_etMesureAbsente()
         Using p As New Programme()
             Analyseur()
             Verifie(p)
@@ -291,7 +291,7 @@ Public Class AnalyseurJobsTests
     End Sub
 
     <Fact>
-    Public Sub J24_ReinitialisationDuStockage_apresDeuxConfirmations_annulable()
+    Public Sub ReinitialisationDuStockage_apresDeuxConfirmations_annulable()
         Using p As New Programme()
             Dim r As String = Analyseur()
             Ecrit(r, "data/norvito/files/dossier1.xml", "<Dossier/>")
@@ -312,7 +312,7 @@ Public Class AnalyseurJobsTests
     End Sub
 
     <Fact>
-    Public Sub J33_MisesAJourFEnX1_001_002_003_fichiersConfigurationsEtScript()
+    Public Sub MisesAJourFEnX1_001_002_003_fichiersConfigurationsEtScript()
         Using p As New Programme()
             Dim a As PelteVo.accueil = p.Accueil
             a.AppliquerLaMiseÀJourFENX1V10ToolStripMenuItem.PerformClick()
@@ -349,7 +349,7 @@ Public Class AnalyseurJobsTests
     End Sub
 
     <Fact>
-    Public Sub J33_MiseAJourFEnX2_001_selonLaVersionCantor_inutileSurUnFEnX1()
+    Public Sub MiseAJourFEnX2_001_selonLaVersionCantor_inutileSurUnFEnX1()
         Using p As New Programme()
             Dim menu As ToolStripItem = p.Accueil.AppliqureLaMiseÀJourFEnX2001032024ToolStripMenuItem
             For Each cas In {({"FENXV1", "2.2.3"}), ({"FENXV2", "2.2.5"}), ({"FENXV2", "2.2.3"})}
@@ -367,7 +367,7 @@ Public Class AnalyseurJobsTests
     End Sub
 
     <Fact>
-    Public Sub J34_HeureDeLAnalyseurParPutty_filaireEtWiFi_refuseeNonConnecte()
+    Public Sub HeureDeLAnalyseurParPutty_filaireEtWiFi_refuseeNonConnecte()
         Using p As New Programme()
             Dim a As PelteVo.accueil = p.Accueil
             Dim menu As ToolStripItem = a.MiseÀNiveauDateEtHeureToolStripMenuItem
@@ -399,7 +399,7 @@ Public Class AnalyseurJobsTests
     End Sub
 
     <Fact>
-    Public Sub J35_CaptureDEcranEnDirect_enregistree_absenteDeLInterfaceOuNonConnecte()
+    Public Sub CaptureDEcranEnDirect_enregistree_absenteDeLInterfaceOuNonConnecte()
         ' Le programme reçoit la capture dans Application.StartupPath, qui est ChemAppli sauf sous xunit : un lien l'y mène.
         Dim recue As String = Path.Combine(Application.StartupPath, "screenshot.png"), vue As String = Path.Combine(Appli, "screenshot.png")
         temporaires.AddRange({recue, vue, Path.Combine(Appli, "Captures")})

@@ -2,7 +2,7 @@ Imports System.IO
 Imports Xunit
 
 ''' <summary>
-''' Job J1 : PelteVo.exe démarre dans un dossier neuf (copie de sa sortie de build), sous Mono et
+''' PelteVo.exe démarre dans un dossier neuf (copie de sa sortie de build), sous Mono et
 ''' l'affichage X de test.sh ; on lit peltevo.ini et les titres des fenêtres ouvertes (xwininfo),
 ''' puis le processus est arrêté (aucune boîte de dialogue ne reste ouverte).
 ''' </summary>

@@ -4,7 +4,7 @@ Imports PelteVo
 Imports Microsoft.Office.Interop
 
 ''' <summary>
-''' Travaux Distotablet (/DT) et voisins (J21, J26 à J32) : tableau des mesures, brouillons,
+''' Travaux Distotablet (/DT) et voisins : tableau des mesures, brouillons,
 ''' étalons, mesures inutiles, transfert et enregistrement Excel, préférences, listes. Le classeur
 ''' que Distotablet laisse ouvert est un fichier au format du stand-in Excel
 ''' (PELTEVO_EXCEL_CLASSEUR) ; distotablet.ini est dans le dossier de l'application. peltevo.ini
@@ -105,7 +105,7 @@ Public Class DistotabletJobsTests
     End Sub
 
     <Fact>
-    Public Sub J26_TableauMesuresDt_piecesElementCopieNumerotationValeurs()
+    Public Sub TableauMesuresDt_piecesElementCopieNumerotationValeurs()
         Using p As Programme = LanceDt(Config & vbLf & "valeur positif alea=OUI" & vbLf & "valeur maxi positif=8")
             Dim f As RoomElementsForm = NewFrmUd
             Assert.Equal("Dossier 42", f.nomFichierXML.Text)
@@ -244,7 +244,7 @@ Public Class DistotabletJobsTests
     End Sub
 
     <Fact>
-    Public Sub J27_BrouillonMesures_enregistreRepriseAuLancementEtALaFermeture()
+    Public Sub BrouillonMesures_enregistreRepriseAuLancementEtALaFermeture()
         Dim brouillon As String = Path.Combine(DossierDt, "brouillon_mesures_Dossier 42.dra")
         Dim clair = Function() New renmeNix.Outils().AES_Decrypt(File.ReadAllText(brouillon), Cle)
         Using p As Programme = LanceDt()
@@ -292,7 +292,7 @@ Public Class DistotabletJobsTests
     End Sub
 
     <Fact>
-    Public Sub J28_Etalons_valeurObligatoireDebutEtRst()
+    Public Sub Etalons_valeurObligatoireDebutEtRst()
         Using p As Programme = LanceDt()
             AjouteCuisine(NewFrmUd)
             Dim erreurs As New List(Of String)
@@ -328,7 +328,7 @@ Public Class DistotabletJobsTests
     End Sub
 
     <Fact>
-    Public Sub J29_MesuresInutiles_sauvegardeAvantPuisSuppressionApresPositif()
+    Public Sub MesuresInutiles_sauvegardeAvantPuisSuppressionApresPositif()
         Using p As Programme = LanceDt()
             AjouteCuisine(NewFrmUd)
             Teneurs("2.50", "0.30", "0.10", "0.20")
@@ -348,7 +348,7 @@ Public Class DistotabletJobsTests
     End Sub
 
     <Fact>
-    Public Sub J30_TransfertDansDistotablet_feuilleEffaceePuisRemplie()
+    Public Sub TransfertDansDistotablet_feuilleEffaceePuisRemplie()
         Using p As Programme = LanceDt()
             Dim plomb As Excel.Worksheet = Feuille("MESURES_PB")
             p.Accueil.TransfertDesMesuresDansDistotabletToolStripMenuItem.PerformClick()
@@ -396,7 +396,7 @@ Public Class DistotabletJobsTests
     End Sub
 
     <Fact>
-    Public Sub J21_MesuresExcel_classeurEnregistrePuisClasseurDistotablet()
+    Public Sub MesuresExcel_classeurEnregistrePuisClasseurDistotablet()
         Using p As New Programme(Config)
             creeFormMesures(False, True)
             p.Accueil.EnregistrerAuFormatExcelxlsxToolStripMenuItem.PerformClick()
@@ -440,7 +440,7 @@ Public Class DistotabletJobsTests
     End Function
 
     <Fact>
-    Public Sub J31_Preferences_anglaisRefuseAvecFenxPuisReglagesEtLangueGardes()
+    Public Sub Preferences_anglaisRefuseAvecFenxPuisReglagesEtLangueGardes()
         Using p As New Programme(Config)
             Dim etape As Integer = 0, erreur As Exception = Nothing
             p.Boites.Dialogue = Sub(f)
@@ -488,7 +488,7 @@ Public Class DistotabletJobsTests
     End Sub
 
     <Fact>
-    Public Sub J32_ModifTables_etalonsEnQuatreChampsEtCataloguePersonnel()
+    Public Sub ModifTables_etalonsEnQuatreChampsEtCataloguePersonnel()
         Dim perso As String = Path.Combine(ChemAppli, "database", "database_unit_perso.xml")
         Dim origine As String = File.ReadAllText(perso)
         Using p As New Programme(Config)

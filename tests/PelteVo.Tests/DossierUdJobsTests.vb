@@ -4,9 +4,9 @@ Imports PelteVo
 
 ''' <summary>
 ''' Jobs de la fenêtre des UD (RoomElementsForm) et des menus de dossier de l'accueil, depuis le
-''' programme démarré : préparer un dossier (J4), ajouter une pièce (J5) ou un élément (J6), le
-''' catalogue (J7), la grille des UD (J8), le brouillon (J11), le CSV (J12), le dossier des dossiers
-''' (J13), le cryptage (J25), l'aide et les versions (J36).
+''' programme démarré : préparer un dossier, ajouter une pièce ou un élément, le catalogue, la
+''' grille des UD, le brouillon, le CSV, le dossier des dossiers, le cryptage, l'aide et les
+''' versions.
 ''' </summary>
 Public Class DossierUdJobsTests
 
@@ -52,7 +52,7 @@ Public Class DossierUdJobsTests
     End Sub
 
     <Fact>
-    Public Sub J4J5J6_preparerUnDossier_piecesEtElementLibre()
+    Public Sub preparerUnDossier_piecesEtElementLibre()
         Using p As New Programme()
             Dim f As RoomElementsForm = ouvreUds(p)
             Assert.Same(f, p.Accueil.ActiveMdiChild)
@@ -116,7 +116,7 @@ Public Class DossierUdJobsTests
     End Sub
 
     <Fact>
-    Public Sub J7_catalogue_listesStandardEtPersonnelles()
+    Public Sub catalogue_listesStandardEtPersonnelles()
         Dim perso As String = Path.Combine(ChemAppli, "database", "database_unit_perso.xml")
         Dim origine As Byte() = File.ReadAllBytes(perso)
         Try
@@ -151,7 +151,7 @@ Public Class DossierUdJobsTests
     End Sub
 
     <Fact>
-    Public Sub J8_grilleDesUds_choixCopierCollerDeplacerFiltrerConfig()
+    Public Sub grilleDesUds_choixCopierCollerDeplacerFiltrerConfig()
         Dim listes As String = Path.Combine(ChemAppli, "listes.ini")
         Dim origine As Byte() = File.ReadAllBytes(listes)
         Try
@@ -229,7 +229,7 @@ Public Class DossierUdJobsTests
     End Sub
 
     <Fact>
-    Public Sub J11J12_brouillonEnregistreRechargeEtCsv()
+    Public Sub brouillonEnregistreRechargeEtCsv()
         Echange_FENX.MdpAcces = Programme.MotDePasseFonctions
         Using p As New Programme("type analyseur=FEnX" & vbLf & "saisie teneur dans Ud=True")
             Dim f As RoomElementsForm = ouvreUds(p)
@@ -279,7 +279,7 @@ Public Class DossierUdJobsTests
     End Sub
 
     <Fact>
-    Public Sub J25_crypteEtDecrypteUnFichierDeDossier()
+    Public Sub crypteEtDecrypteUnFichierDeDossier()
         Using p As New Programme()
             ' Sans Ctrl, l'ouverture du menu Fichier cache les deux entrées.
             p.Accueil.FichierToolStripMenuItem.PerformClick()
@@ -315,7 +315,7 @@ Public Class DossierUdJobsTests
     End Sub
 
     <Fact>
-    Public Sub J13J36_dossierAideAssistanceVersions_programmesHotes()
+    Public Sub dossierAideAssistanceVersions_programmesHotes()
         ' Aucune requête ne sort : le proxy par défaut est un port local fermé.
         Dim proxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
         Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:9")

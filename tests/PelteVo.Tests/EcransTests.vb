@@ -6,7 +6,7 @@ Imports Xunit
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Écrans de PelteVo créés en français et en anglais (jobs J14, J16, J17, J23, J28, J31, J32) :
+''' Écrans de PelteVo créés en français et en anglais :
 ''' chaque fenêtre se construit sur ses ressources (.resx neutre et en-US) et porte le libellé de la
 ''' langue ; les listes et contrôles que le code compare ou affiche partent comme il l'attend.
 ''' </summary>

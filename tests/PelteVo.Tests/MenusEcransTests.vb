@@ -2,8 +2,7 @@ Imports System.Reflection
 Imports Xunit
 
 ''' <summary>
-''' Issue 5 : chaque écran des jobs J3, J4, J14, J16, J17, J18, J20, J23, J28, J31, J32, J35 et J36
-''' ouvert depuis son menu de l'accueil, en français puis en anglais, sur un petit dossier
+''' Chaque écran ouvert depuis son menu de l'accueil, en français puis en anglais, sur un petit dossier
 ''' d'analyseur (PELTEVO_ANALYSEUR) : son titre dans la langue, chaque bouton, case, étiquette et
 ''' onglet affiché porte un libellé et tient dans son parent, et aucune exception ne s'échappe
 ''' (ni ThreadExceptionDialog ni boîte au texte d'exception).
@@ -111,7 +110,7 @@ Public Class MenusEcransTests
                         If TypeOf f Is PelteVo.frmScreenShot Then f.Close()
                     Next
                 Next
-                ' J17 : le dossier importé ouvert, son spectre, puis son rapport (J23) ; J18 : mesures directes.
+                ' Le dossier importé ouvert, son spectre, puis son rapport ; les mesures directes.
                 Dim l As PelteVo.frmListeDossiersMesures = PelteVo.My.MyProject.Forms.frmListeDossiersMesures
                 l.lvDossiers.Items(0).Selected = True : l.lvDossiers.Items(0).Focused = True
                 l.OuvrirToolStripMenuItem.PerformClick()

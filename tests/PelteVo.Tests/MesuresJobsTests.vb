@@ -3,7 +3,7 @@ Imports System.Xml
 Imports Xunit
 
 ''' <summary>
-''' Jobs des mesures (J14 à J23) dans le processus : un dossier d'analyseur fait ici
+''' Jobs des mesures dans le processus : un dossier d'analyseur fait ici
 ''' (PELTEVO_ANALYSEUR : mesures, dossiers, poussières, chocs, config_unit, info.txt), PelteVo
 ''' mené par ses menus et ses fenêtres ; les fenêtres modales sont remplies par p.Boites.Dialogue.
 ''' </summary>
@@ -94,7 +94,7 @@ Public Class MesuresJobsTests
         Return doc
     End Function
 
-    ' J14 : vérification manuelle de l'analyseur, puis import de tous ses dossiers.
+    ' Vérification manuelle de l'analyseur, puis import de tous ses dossiers.
     Private Shared Sub ImporteDeLAnalyseur(p As Programme)
         Clique(p.Accueil.PictureBoxLogoConnexion)
         p.Boites.Dialogue = Sub(f) Valide(f)
@@ -118,7 +118,7 @@ Public Class MesuresJobsTests
     End Sub
 
     <Fact>
-    Public Sub J14_ImportDesDossiersDeLAnalyseur()
+    Public Sub ImportDesDossiersDeLAnalyseur()
         Using p As New Programme("type analyseur=FEnX" & vbLf & "importation spectres=OUI")
             ' Analyseur non vérifié : le menu refuse (id185).
             p.Accueil.ImporterDepuisLanalyseurToolStripMenuItem.PerformClick()
@@ -138,7 +138,7 @@ Public Class MesuresJobsTests
     End Sub
 
     <Fact>
-    Public Sub J15_ImportDesDossiersDeLaCarteSD()
+    Public Sub ImportDesDossiersDeLaCarteSD()
         ' La carte SD : studiel\dossiers, studiel\config, studiel\shock et cantor\data\measure.
         Dim carte As String = Path.Combine(analyseur, "carte")
         For Each d As String In {"studiel/config", "studiel/shock", "cantor/data/measure"}
@@ -177,7 +177,7 @@ Public Class MesuresJobsTests
     End Sub
 
     <Fact>
-    Public Sub J16_ListeOuvertureEtSuppressionDesDossiers()
+    Public Sub ListeOuvertureEtSuppressionDesDossiers()
         Using p As New Programme("type analyseur=FEnX")
             ' Aucun dossier : la liste est vide, l'ouverture refusée (id058).
             p.Accueil.ListeDesFichiersDeMesuresExistantsToolStripMenuItem.PerformClick()
@@ -212,7 +212,7 @@ Public Class MesuresJobsTests
     End Sub
 
     <Fact>
-    Public Sub J17_RevueDesMesuresEtSpectre()
+    Public Sub RevueDesMesuresEtSpectre()
         Using p As New Programme("type analyseur=FEnX" & vbLf & "importation spectres=OUI")
             ImporteDeLAnalyseur(p)
             Choisit("Dupont", Liste.OuvrirToolStripMenuItem)
@@ -271,7 +271,7 @@ Public Class MesuresJobsTests
     End Function
 
     <Fact>
-    Public Sub J18_MesuresDirectesParDatesDeLAnalyseurEtDeLaCarte()
+    Public Sub MesuresDirectesParDatesDeLAnalyseurEtDeLaCarte()
         Using p As New Programme("type analyseur=FEnX" & vbLf & "importation spectres=OUI" & vbLf & "chemin parcourir=" & Path.Combine(analyseur, "data/cantor/data/measure"))
             Clique(p.Accueil.PictureBoxLogoConnexion)
             Dim fait As Boolean
@@ -314,7 +314,7 @@ Public Class MesuresJobsTests
     End Sub
 
     <Fact>
-    Public Sub J20_PoussieresImporteesPuisEnCsv()
+    Public Sub PoussieresImporteesPuisEnCsv()
         Using p As New Programme("type analyseur=FEnX")
             ' Analyseur non vérifié : refusé (id185), pas de fenêtre.
             p.Accueil.IMmporterLesMesuresDePoussièresToolStripMenuItem.PerformClick()
@@ -336,7 +336,7 @@ Public Class MesuresJobsTests
     End Sub
 
     <Fact>
-    Public Sub J22_MesuresEnXmlCsvEtFex()
+    Public Sub MesuresEnXmlCsvEtFex()
         Using p As New Programme("type analyseur=FEnX")
             ' Aucune fenêtre de mesures : CSV refusé (id125).
             p.Accueil.EnregistrerAuFormatCSVToolStripMenuItem.PerformClick()
@@ -378,7 +378,7 @@ Public Class MesuresJobsTests
     End Sub
 
     <Fact>
-    Public Sub J23_RapportDeMesuresImprime()
+    Public Sub RapportDeMesuresImprime()
         Using p As New Programme("type analyseur=FEnX" & vbLf & "société nom=Diag Plomb SARL")
             ' Sans fenêtre de mesures, le menu n'ouvre rien.
             p.Accueil.ImprimerLeRapportDeMesuresToolStripMenuItem.PerformClick()
