@@ -309,7 +309,7 @@ Partial Module Module1
                 nomTrad = "SetupPelteVo_EN_"
             End If
             l = "http://downloads.example/peltevo/" & nomTrad & versionDispo & ".exe"
-            Dim iii As New WebClient
+            Dim clientWeb As New WebClient
 
             If ClsOutils.versionCompare(versionActuelle, versionDispo) Then
                 If MessageBox.Show(String.Format(Resources.GetString("id092").ToString, versionDispo), NomApp, MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
@@ -322,32 +322,32 @@ Partial Module Module1
 
                         If result Then
                             System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
-                            iii.Proxy = Nothing
+                            clientWeb.Proxy = Nothing
                             Try
                                 ServicePointManager.ServerCertificateValidationCallback = AddressOf AcceptAllCertifications
                                 chVal = urlValide
-                                AddHandler iii.DownloadFileCompleted, AddressOf DownloadFileCompleted
-                                AddHandler iii.DownloadProgressChanged, AddressOf ProgressChanged
-                                iii.UseDefaultCredentials = True
+                                AddHandler clientWeb.DownloadFileCompleted, AddressOf DownloadFileCompleted
+                                AddHandler clientWeb.DownloadProgressChanged, AddressOf ProgressChanged
+                                clientWeb.UseDefaultCredentials = True
                                 If My.Computer.FileSystem.FileExists(FileNameSetupPelteVo) Then
                                     My.Computer.FileSystem.DeleteFile(FileNameSetupPelteVo)
                                 End If
                                 accueil.statusText.Text = Resources.GetString("id093").ToString & " " & nomTrad & versionDispo & ".exe"
                                 accueil.ToolStripProgressBar1.Visible = True
-                                iii.DownloadFileAsync(New Uri(chVal), FileNameSetupPelteVo)
+                                clientWeb.DownloadFileAsync(New Uri(chVal), FileNameSetupPelteVo)
                             Catch ex As Exception
                                 MessageBox.Show(ex.Message, NomApp)
                             End Try
 
-                            iii.Dispose()
-                            iii = Nothing
+                            clientWeb.Dispose()
+                            clientWeb = Nothing
                             System.Windows.Forms.Cursor.Current = Cursors.Default
                         End If
 
                     Catch ex As Exception
                         MessageBox.Show(ex.InnerException.ToString)
                     Finally
-                        iii = Nothing
+                        clientWeb = Nothing
                     End Try
                 End If
             Else
