@@ -422,9 +422,8 @@ ByVal lpFileName As String) As Int32
             FileOpen(1, File, OpenMode.Output)
             FileClose(1)
         End If
-        Dim Valeur As String = Nothing
         ' A null key name removes the whole section, header included.
-        Return WritePrivateProfileString(Section, Nothing, Valeur, File) <> 0
+        Return WritePrivateProfileString(Section, Nothing, Nothing, File) <> 0
     End Function
 
     ''' <summary>
@@ -447,10 +446,9 @@ ByVal lpFileName As String) As Int32
             FileOpen(1, File, OpenMode.Output)
             FileClose(1)
         End If
-        Dim Valeur As String = Nothing
         ' A null value removes the key line, so GetCle then returns CleDefaut for
         ' this key.
-        Return WritePrivateProfileString(Section, Cle, Valeur, File) <> 0
+        Return WritePrivateProfileString(Section, Cle, Nothing, File) <> 0
     End Function
 
 End Class
