@@ -476,7 +476,9 @@ Partial Public Class RoomElementsForm
         ' Each element gives two measurement rows, with mes123 set to 1 and 2. When the "not
         ' measured" box is ticked, the status holds the id162 text and only the first row is
         ' added.
-        Dim ligneSel As Integer = 0
+        ' -1 adds at the end; otherwise both rows go in at the selected row, the second after the first.
+        Dim ligneSel As Integer = -1
+        If Not CheckBoxAjouteEnFin.Checked AndAlso dgvMesuresDT.CurrentCell IsNot Nothing Then ligneSel = dgvMesuresDT.CurrentCell.RowIndex
         For compteur = 1 To 2
 
 
@@ -515,11 +517,10 @@ Partial Public Class RoomElementsForm
 
             dr("OrdrePiece") = numPiece.ToString("000")
 
-            If CheckBoxAjouteEnFin.Checked OrElse dgvMesuresDT.CurrentCell Is Nothing Then
+            If ligneSel < 0 Then
                 tableMesuresDt.Rows.Add(dr)
             Else
                 'ajout d'une nouvelle UD juste après celle sélectionnée
-                If compteur = 1 Then ligneSel = dgvMesuresDT.CurrentCell.RowIndex
                 tableMesuresDt.Rows.InsertAt(dr, ligneSel + compteur - 1)
             End If
         Next
