@@ -175,15 +175,20 @@ Partial Module Module1
     End Sub
 
 #Region "Valeurs aléatoires"
+    ''' <summary>Nombre d'un réglage de [configuration] dans peltevo.ini, écrit avec un point ou une virgule décimale.</summary>
+    Friend Function nombreIni(cle As String, defaut As String) As Double
+        Return Val(IniFile.GetCle(FichiniPelteVo, "configuration", cle, defaut, "").Replace(",", "."))
+    End Function
+
     ''' <summary>Teneurs négatives tirées au hasard (0,1 à "valeur maxi négatif") sur les mesures sélectionnées encore à 0.</summary>
     Public Sub metValeursAleatoiresNeg()
-        metValeursAleatoires(0.1, Val(IniFile.GetCle(FichiniPelteVo, "configuration", "valeur maxi négatif", "0.25", "").Replace(",", ".")))
+        metValeursAleatoires(0.1, nombreIni("valeur maxi négatif", "0.25"))
     End Sub
 
     ''' <summary>Teneurs positives tirées au hasard ("valeur seuil positif" à "valeur maxi positif") sur les mesures sélectionnées encore à 0.</summary>
     Public Sub metValeursAleatoiresPos()
-        metValeursAleatoires(Val(IniFile.GetCle(FichiniPelteVo, "configuration", "valeur seuil positif", "1.0", "").Replace(",", ".")),
-                             Val(IniFile.GetCle(FichiniPelteVo, "configuration", "valeur maxi positif", "8", "").Replace(",", ".")))
+        metValeursAleatoires(nombreIni("valeur seuil positif", "1.0"),
+                             nombreIni("valeur maxi positif", "8"))
     End Sub
 
     Private Sub metValeursAleatoires(tenMin As Double, tenMax As Double)

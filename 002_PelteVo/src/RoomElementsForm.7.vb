@@ -89,7 +89,7 @@ Partial Public Class RoomElementsForm
                 Dim teneurSaisie As String = dgvMesuresDT.CurrentCell.Value.ToString
                 If Val(dgvMesuresDT.Rows(e.RowIndex).Cells("teneur").Value.ToString) = 0 AndAlso chkPlombTrx.Checked = False Then
                     Const tenMin As Double = 0.1
-                    Dim tenMax As Double = Val(IniFile.GetCle(FichiniPelteVo, "configuration", "valeur maxi négatif", "0.25", "").Replace(",", "."))
+                    Dim tenMax As Double = nombreIni("valeur maxi négatif", "0.25")
                     Randomize()
                     teneurPropose = ((tenMax - tenMin) * Rnd() + tenMin).ToString("0.00")
                     If proposerValeurAleatoire Then teneurSaisie = teneurPropose
@@ -248,7 +248,7 @@ Partial Public Class RoomElementsForm
         Dim teneurSaisie As String = dgvMesuresDT.CurrentCell.Value.ToString
         If Val(dgvMesuresDT.CurrentRow.Cells("teneur").Value.ToString) = 0 AndAlso chkPlombTrx.Checked = False Then
             Const tenMin As Double = 0.1
-            Dim tenMax As Double = Val(IniFile.GetCle(FichiniPelteVo, "configuration", "valeur maxi négatif", "0.25", "").Replace(",", "."))
+            Dim tenMax As Double = nombreIni("valeur maxi négatif", "0.25")
             Randomize()
             teneurPropose = ((tenMax - tenMin) * Rnd() + tenMin).ToString("0.00")
             If proposerValeurAleatoire Then teneurSaisie = teneurPropose
