@@ -187,6 +187,7 @@ Public Class Outils
             If Val(part1) > Val(part2) Then
                 Exit Function
             End If
+            If Val(part1) < Val(part2) Then Return True
             version1 = Mid(version1, nPos + 1)
             versionLigne = Mid(versionLigne, nPos2 + 1)
             nPos = InStr(1, version1, ".")
@@ -197,6 +198,7 @@ Public Class Outils
             If Val(part3) > Val(part4) Then
                 Exit Function
             End If
+            If Val(part3) < Val(part4) Then Return True
 
             version1 = Mid(version1, nPos + 1)
             versionLigne = Mid(versionLigne, nPos2 + 1)
@@ -331,14 +333,14 @@ Public Class Outils
         For Each c In System.IO.Path.GetInvalidFileNameChars
             charFound = InStr(nomChainReturn, c)
             If charFound > 0 Then
-                nomChainReturn = Mid(nomChainReturn, 1, charFound - 1) & "-" & Mid(nomChainReturn, charFound + 1)
+                nomChainReturn = nomChainReturn.Replace(c, "-")
             End If
         Next
 
         For Each c In System.IO.Path.GetInvalidPathChars
             charFound = InStr(nomChainReturn, c)
             If charFound > 0 Then
-                nomChainReturn = Mid(nomChainReturn, 1, charFound - 1) & "-" & Mid(nomChainReturn, charFound + 1)
+                nomChainReturn = nomChainReturn.Replace(c, "-")
             End If
         Next
         Return nomChainReturn
@@ -487,6 +489,7 @@ Public Class Outils
             If Not fileItem1.Length = fileItem2.Length Then
                 Return True
             End If
+            If Not fileItem1.SequenceEqual(fileItem2) Then Return True
         Catch ex As Exception
             Return True
         End Try

@@ -51,6 +51,8 @@ Public Class OutilsTests
         ' versionCompare : vrai quand la version en ligne est plus récente.
         Assert.True(o.versionCompare("1.2.3", "1.2.4"))
         Assert.True(o.versionCompare("1.9.3", "1.10.3"))
+        Assert.True(o.versionCompare("1.5.0", "2.1.0"))
+        Assert.True(o.versionCompare("1.2.5", "1.3.1"))
         Assert.False(o.versionCompare("1.2.3", "1.2.3"))
         Assert.False(o.versionCompare("1.3.0", "1.2.9"))
         Assert.False(o.versionCompare("1.2.3", "???Err"))
@@ -84,7 +86,7 @@ Public Class OutilsTests
 
     <Fact> Public Sub TextesEtFichiers()
         Assert.Equal("eleve_a_l_ete", o.UnAccent("élève à l'été"))
-        Assert.Equal("a-b", o.validTexteCharRegex("a/b"))
+        Assert.Equal("a-b-c", o.validTexteCharRegex("a/b/c"))
         Assert.True(o.GetIsValidName("rapport 2023.xlsx"))
         Assert.False(o.GetIsValidName("rapport:2023"))
         Assert.False(o.GetIsValidName("a§b"))
@@ -93,9 +95,10 @@ Public Class OutilsTests
         Assert.Equal(#12/25/2023#, o.DateFrancais("25/12/2023"))
         Assert.Equal(1.24, o.ArrondiSup(1.231))
         Assert.Equal(2.0, o.ArrondiSup(1.2, 0))
-        ' test_difference : vrai si les tailles diffèrent ou si un fichier manque.
+        ' test_difference : vrai si les contenus diffèrent ou si un fichier manque.
         Dim a = Fichier("a.txt", "abc"), b = Fichier("b.txt", "xyz"), c = Fichier("c.txt", "abcd")
-        Assert.False(o.test_difference(a, b))
+        Assert.True(o.test_difference(a, b))
+        Assert.False(o.test_difference(a, Fichier("e.txt", "abc")))
         Assert.True(o.test_difference(a, c))
         Assert.True(o.test_difference(a, Fichier("absent")))
         Assert.True(o.test_difference(Nothing, a))
