@@ -308,7 +308,7 @@ Partial Module Module1
             If CurrentLang = langue.en Then
                 nomTrad = "SetupPelteVo_EN_"
             End If
-            l = "http://downloads.example/peltevo/" & nomTrad & versionDispo & ".exe"
+            l = "https://downloads.example/peltevo/" & nomTrad & versionDispo & ".exe"
             Dim clientWeb As New WebClient
 
             If ClsOutils.versionCompare(versionActuelle, versionDispo) Then
