@@ -183,22 +183,30 @@ namespace dossierUDs2023
         protected bool Exist_MeasureFile(int id, string SourceFile)
         {
 
-            // This can be null for ids over six characters, and then no file name equals it and
-            // the method returns false.
-            string MeasureFile = name_measure_file(id);
-
-            DirectoryInfo dirInfo = new DirectoryInfo(SourceFile);
-
-            // GetFiles throws if the directory does not exist, and nothing here catches it, unlike
-            // the other helpers in this class.
-            FileInfo[] lesFichiers1 = dirInfo.GetFiles(beginNameFileCantor + "*");
-
-            foreach (var item in lesFichiers1)
+            try
             {
-                if (item.Name == MeasureFile) return true;
+                // This can be null for ids over six characters, and then no file name equals it and
+                // the method returns false.
+                string MeasureFile = name_measure_file(id);
 
+                DirectoryInfo dirInfo = new DirectoryInfo(SourceFile);
+
+                // GetFiles throws if the directory does not exist or cannot be read; the catch below
+                // logs it and returns false, like the other helpers in this class.
+                FileInfo[] lesFichiers1 = dirInfo.GetFiles(beginNameFileCantor + "*");
+
+                foreach (var item in lesFichiers1)
+                {
+                    if (item.Name == MeasureFile) return true;
+
+                }
+                return false;
             }
-            return false;
+            catch (Exception e)
+            {
+                msgLog.Log("Erreur dans la fonction Exist_MeasureFile :" + e.ToString());
+                return false;
+            }
 
         }
     }

@@ -202,19 +202,27 @@ namespace dossierUDs
         //****************************************************************************
         protected bool Exist_MeasureFile(int id, string SourceFile)
         {
-            // If the id does not fit six digits this name is null and no listed file matches, so
-            // the result is false.
-            string file_measure_name = name_measure_file(id);
-            DirectoryInfo di = new DirectoryInfo(SourceFile);
-            // Lists only names starting with the prefix, then compares exact names; GetFiles
-            // throws if the folder does not exist, and that exception is not caught here.
-            FileInfo[] fileMeasures = di.GetFiles(beginNameFileCantor + "*");
-            foreach (FileInfo fileMeasure in fileMeasures)
+            try
             {
-                if (fileMeasure.Name == file_measure_name)
-                    return true;
+                // If the id does not fit six digits this name is null and no listed file matches, so
+                // the result is false.
+                string file_measure_name = name_measure_file(id);
+                DirectoryInfo di = new DirectoryInfo(SourceFile);
+                // Lists only names starting with the prefix, then compares exact names; GetFiles
+                // throws if the folder does not exist, and the catch below logs it and returns false.
+                FileInfo[] fileMeasures = di.GetFiles(beginNameFileCantor + "*");
+                foreach (FileInfo fileMeasure in fileMeasures)
+                {
+                    if (fileMeasure.Name == file_measure_name)
+                        return true;
+                }
+                return false;
             }
-            return false;
+            catch (Exception ex)
+            {
+                msgLog.Log("Erreur dans la fonction Exist_MeasureFile :" + ex.ToString());
+                return false;
+            }
         }
     }
 }

@@ -934,10 +934,12 @@ namespace dossierUDs2023
             // Dispose-and-recreate path of the connect methods.
             _Session_Connexion.Abort();
             // The observer is unregistered before the disconnect, keeping the reverse order of
-            // setup. statutConnexion and statutConnectCantor are not reset here, so later calls
-            // still treat both connections as established.
+            // setup. statutConnexion and statutConnectCantor are reset, so later calls connect
+            // again.
             NapServer.nap_unregisterObserver();
             NapServer.nap_disconnect();
+            statutConnexion = false;
+            statutConnectCantor = -1;
             return 0; //return valid
         }
 
@@ -1211,7 +1213,7 @@ namespace dossierUDs2023
                 string nomFichierPCComplet = cheminFichierPC + "\\" + nomFichierPC;
 
                 // statutConnexion is static and shared by every instance. It becomes true after
-                // the first successful open and nothing shown here sets it back to false, so later
+                // the first successful open and only Deconnexion sets it back to false, so later
                 // imports reuse _Session_Connexion without checking Opened.
                 if (statutConnexion == false)//default
                 {
@@ -1985,14 +1987,14 @@ namespace dossierUDs2023
                                         {
                                             try
                                             {
-                                                // A failed fetch is silently ignored.
-                                                // dataAboutMeasure then still holds the previous
-                                                // justesse's values, or the defaults for the first
-                                                // one, and those are written into this node.
-                                                NapServer.nap_get_measure(Convert.ToInt16(node_.Attributes[0].Value.ToString()), out dataAboutMeasure);
+                                                // A failed fetch leaves this node as it is and
+                                                // goes on with the next justesse.
+                                                if (!NapServer.nap_get_measure(Convert.ToInt16(node_.Attributes[0].Value.ToString()), out dataAboutMeasure))
+                                                    continue;
                                             }
                                             catch (Exception)
                                             {
+                                                continue;
                                             }
                                             int sigma = 0;
                                             int concentration = 0;
@@ -2173,19 +2175,18 @@ namespace dossierUDs2023
                                                     {
                                                         try
                                                         {
-                                                            // Sigma and value are reset before each fetch, so a
-                                                            // failed fetch writes zero for these two fields. The
-                                                            // spectrum, the date and the calibration values are
-                                                            // not reset, so they still carry the previous
-                                                            // measurement.
+                                                            // A failed fetch leaves this node as it is and goes
+                                                            // on with the next measurement.
                                                             dataAboutMeasure.detectionResult.sigma = 0;
                                                             dataAboutMeasure.detectionResult.value = 0;
                                                             try
                                                             {
-                                                                NapServer.nap_get_measure(Convert.ToInt16(node_Mesure.Attributes[0].Value.ToString()), out dataAboutMeasure);
+                                                                if (!NapServer.nap_get_measure(Convert.ToInt16(node_Mesure.Attributes[0].Value.ToString()), out dataAboutMeasure))
+                                                                    continue;
                                                             }
                                                             catch (Exception)
                                                             {
+                                                                continue;
                                                             }
                                                             int precision = 0;
                                                             int concentration = 0;
@@ -2404,9 +2405,8 @@ namespace dossierUDs2023
                     retour = Convert.ToInt16(_Session_Connexion.Opened) - 1;
                     typeConnexion = TypeConnection.WiFiDirecte;
                     // statutConnectCantor is static and only connectNapServer sets it to 0. Once a
-                    // NapServer connection has succeeded, later Wi-Fi reconnections skip it, even
-                    // after Deconnexion has called nap_disconnect, because Deconnexion never
-                    // resets the flag.
+                    // NapServer connection has succeeded, later Wi-Fi reconnections skip it, until
+                    // Deconnexion resets the flag.
                     if (statutConnectCantor != 0)
                     {
                         retour = this.connectNapServer(ipAdress);

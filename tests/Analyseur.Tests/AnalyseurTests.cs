@@ -89,9 +89,16 @@ public class AnalyseurTests
         Assert.Equal(1.8, m.concentration);
         Assert.Equal(0.2, m.sigma); // écrite en Precision, relue en sigma
         Assert.Equal(D2, m.date);
+        // Une justesse et une mesure dont l'analyseur n'a pas la mesure 9 : leurs valeurs restent.
+        Ecrit(Environment.GetEnvironmentVariable("PELTEVO_ANALYSEUR"), "data/norvito/files/dossier2.xml", "<Dossier><Justesses><Justesse Id=\"9\"><Concentration>1.05</Concentration></Justesse></Justesses>" +
+            "<Uds><Ud id=\"1\"><Mesures><Mesure Id=\"9\"><Concentration>0.7</Concentration></Mesure></Mesures></Ud></Uds></Dossier>");
+        Assert.Equal(0, f.importFile("dossier2.xml", pc, "", "", "", "", false, false));
+        Assert.Equal(new[] { "1.05", "0.7" }, System.Xml.Linq.XDocument.Load(Path.Combine(pc, "dossier2.xml")).Descendants("Concentration").Select(x => x.Value));
         Assert.Equal(0, f.killProcessWinscp());
         Assert.Equal(0, f.Deconnexion());
         Assert.False(f.isConnected);
+        // Après la déconnexion, une recherche se reconnecte.
+        Assert.Equal(1.8, f.recherche(2, false, false).concentration);
     }
 
     [Fact]
@@ -145,6 +152,9 @@ public class AnalyseurTests
         Assert.False(File.Exists(Path.Combine(pc, "absent.xml")));
         Assert.Equal(0, f.Delete_Folders_Measures());
         Assert.Equal(3, f.nbr_measures()); // ".", ".." et dust
+        // Un dossier de spectres absent : faux, sans exception.
+        foreach (Type t in new[] { typeof(NapServer2023).Assembly.GetType("dossierUDs2023.file"), typeof(fonctions).Assembly.GetType("dossierUDs.file") })
+            Assert.False((bool)t.GetMethod("Exist_MeasureFile", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(Activator.CreateInstance(t, true), new object[] { 1, Path.Combine(pc, "absent") }));
     }
 
     [Fact]
