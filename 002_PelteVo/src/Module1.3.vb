@@ -168,8 +168,8 @@ Partial Module Module1
                 ' on "neutralise" suffixeNomFichier s'il contient des ':'
                 suffixeNomFichier = "_DT_" + suffixeNomFichier
                 ' The colon replacement turns a time such as "14:30" into "14-30", since Windows
-                ' file names cannot contain ':'. On reload everything from "_DT_" onward is cut
-                ' off, and only the id159 prefix is stripped, not id158.
+                ' file names cannot contain ':'. On reload the id158 prefix is stripped and
+                ' everything from "_DT_" onward is cut off.
                 nomSupp = Resources.GetString("id158").ToString + NewFrmUd.nomFichierXML.Text + suffixeNomFichier.Replace(":", "-") + extSupp
             Else
                 nomSupp = Resources.GetString("id159").ToString + NewFrmUd.nomFichierXML.Text + extSupp
@@ -346,16 +346,17 @@ Partial Module Module1
             Exit Sub
         End Try
 
-        ' The form's XML name is rebuilt from the file name. First the id159 prefix is removed,
-        ' then everything from "_DT_" on, then the last four characters, which are ".xml" or
-        ' ".dra". Example: the id159 prefix followed by "Site12.dra" gives "Site12".
+        ' The form's XML name is rebuilt from the file name. First the id159 or id158 prefix is
+        ' removed, then everything from "_DT_" on, or else the last four characters, which are
+        ' ".xml" or ".dra". Example: the id159 prefix followed by "Site12.dra" gives "Site12".
         nomFichier = My.Computer.FileSystem.GetName(nomFichier)
         If nomFichier.StartsWith(Resources.GetString("id159").ToString) Then nomFichier = nomFichier.Substring(Len(Resources.GetString("id159").ToString))
+        If nomFichier.StartsWith(Resources.GetString("id158").ToString) Then nomFichier = nomFichier.Substring(Len(Resources.GetString("id158").ToString))
         ' _DT_ dans le nom... on le supprime
-        If nomFichier.Contains("_DT_") Then nomFichier = nomFichier.Substring(0, nomFichier.IndexOf("_DT_"))
+        If nomFichier.Contains("_DT_") Then nomFichier = nomFichier.Substring(0, nomFichier.IndexOf("_DT_")) Else nomFichier = nomFichier.Substring(0, nomFichier.Length - 4)
 
         ' on met le nom XML...
-        NewFrmUd.nomFichierXML.Text = nomFichier.Substring(0, nomFichier.Length - 4)
+        NewFrmUd.nomFichierXML.Text = nomFichier
 
         MesuresAvecDisto = True ' dans le cas où les mesures sont en chargement, il faut que l'UD attribuée le soit aussi
         ' on stocke les mêmes info que dans un fichier normal

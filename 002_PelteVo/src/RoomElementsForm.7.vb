@@ -241,11 +241,11 @@ Partial Public Class RoomElementsForm
     End Sub
 
     Private Sub saisieTeneurManuelle()
-        ' The prompt starts from the current cell's value. When Enter is pressed on the precision
-        ' column, that is the precision, but the result is written to the content cell.
+        ' The prompt starts from the content cell's value, also when Enter is pressed on the
+        ' precision column, and the result is written to the content cell.
         If dgvMesuresDT.CurrentRow.Cells("statut").Value.ToString.ToLower = Resources.GetString("id162").ToString.ToLower Then Exit Sub
         Dim teneurPropose As String = "0"
-        Dim teneurSaisie As String = dgvMesuresDT.CurrentCell.Value.ToString
+        Dim teneurSaisie As String = dgvMesuresDT.CurrentRow.Cells("teneur").Value.ToString
         If Val(dgvMesuresDT.CurrentRow.Cells("teneur").Value.ToString) = 0 AndAlso chkPlombTrx.Checked = False Then
             Const tenMin As Double = 0.1
             Dim tenMax As Double = nombreIni("valeur maxi négatif", "0.25")
@@ -258,7 +258,7 @@ Partial Public Class RoomElementsForm
 
             ' The result is stored rounded to two decimals. A positive value then runs the same
             ' condition and damage prompts as a click on the content column.
-            dgvMesuresDT.CurrentRow.Cells("teneur").Value = Val(teneur).ToString("0.00")
+            dgvMesuresDT.CurrentRow.Cells("teneur").Value = CDbl(teneur).ToString("0.00")
             If Val(teneur) >= 1 AndAlso chkPlombTrx.Checked = False Then
                 Dim lidx As Integer = dgvMesuresDT.CurrentRow.Index
                 Dim colidx As Integer = dgvMesuresDT.CurrentCell.ColumnIndex

@@ -166,6 +166,16 @@ Public Class DistotabletJobsTests
             p.Boites.Dialogue = Sub(b) b.AcceptButton.PerformClick()
             clic(2, "précision")
             Assert.Equal({"0.18", "0.07"}, {"Teneur", "Précision"}.Select(Function(c) tableMesuresDt.Rows(2)(c).ToString))
+            ' Entrée sur la précision : la saisie part de la teneur et va dans la teneur, virgule décimale comprise
+            Dim entree = Sub()
+                             f.dgvMesuresDT.CurrentCell = f.dgvMesuresDT.Rows(2).Cells("précision")
+                             GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.dgvMesuresDT, {New KeyEventArgs(Keys.Enter)})
+                         End Sub
+            entree()
+            Assert.Equal({"0.18", "0.07"}, {"Teneur", "Précision"}.Select(Function(c) tableMesuresDt.Rows(2)(c).ToString))
+            p.Boites.Dialogue = Sub(b) Boites.Repond(b, "0,2")
+            entree()
+            Assert.Equal("0.20", tableMesuresDt.Rows(2)("Teneur"))
 
             ' Valeurs au hasard : positives sur le mur A, puis négatives sur le reste, sauf la porte non mesurée
             f.dgvMesuresDT.ClearSelection()
@@ -343,6 +353,11 @@ Public Class DistotabletJobsTests
             ' Chaque passage a d'abord sauvegardé les mesures (date et heure dans le nom)
             Dim sauvegarde As String = Directory.GetFiles(DossierDt, "sauvegarde_mesures_Dossier 42_DT_" & Now.ToString("yyyy-MM-dd") & "-*.dra").Max
             Assert.Contains("<Concentration>0.30</Concentration>", New renmeNix.Outils().AES_Decrypt(File.ReadAllText(sauvegarde), Cle))
+            ' La sauvegarde reprise : le nom du dossier sans préfixe ni date
+            NewFrmUd.nomFichierXML.Text = ""
+            p.Boites.Dialogue = Sub(f) ChoisitFichier(f, sauvegarde)
+            p.Accueil.ReprendreUnBrouillonMesuresToolStripMenuItem.PerformClick()
+            Assert.Equal("Dossier 42", NewFrmUd.nomFichierXML.Text)
             Assert.Empty(p.Boites.Textes)
         End Using
     End Sub
