@@ -2177,8 +2177,6 @@ namespace dossierUDs2023
                                                         {
                                                             // A failed fetch leaves this node as it is and goes
                                                             // on with the next measurement.
-                                                            dataAboutMeasure.detectionResult.sigma = 0;
-                                                            dataAboutMeasure.detectionResult.value = 0;
                                                             try
                                                             {
                                                                 if (!NapServer.nap_get_measure(Convert.ToInt16(node_Mesure.Attributes[0].Value.ToString()), out dataAboutMeasure))
